@@ -37,9 +37,9 @@ Partial Module ECLipse2Imex
             nK = NDIVIZ_G
         End If
 
-        zGrid = CStr(vWellData_AG(WorkOver_G.wellGrid, iWell - 1))
+        zGrid = CStr(vWellData_AG(IS_WellLgrName_CG - 1, iWell - 1))
         For nGrid = 1 To nGrids_G
-            If (zGrid = vGrids_AG(nameGrid.gridName, nGrid - 1)) Then Exit For
+            If (zGrid = vGrids_AG(IS_GridName_CG - 1, nGrid - 1)) Then Exit For
         Next nGrid
         If (nGrid = (nGrids_G + 1)) Then nGrid = 1
 
@@ -246,9 +246,9 @@ ErrorHandler:
 
         If (zGrid <> "") And (zGrid <> "GLOBAL") Then
 
-            nI_Grid = CInt(xLGRDef_G(zGrid).iCarfin(nKeyWordPosition.iSplitX))
-            nJ_Grid = CInt(xLGRDef_G(zGrid).iCarfin(nKeyWordPosition.iSplitY))
-            nK_Grid = CInt(xLGRDef_G(zGrid).iCarfin(nKeyWordPosition.iSplitZ))
+            nI_Grid = CInt(xLGRDef_G(zGrid).iCarfin(6))
+            nJ_Grid = CInt(xLGRDef_G(zGrid).iCarfin(7))
+            nK_Grid = CInt(xLGRDef_G(zGrid).iCarfin(8))
 
         Else
 

@@ -179,7 +179,7 @@ Partial Module ECLipse2Imex
 ExitHandler:
         Exit Sub
 ErrorHandler:
-        Call DataImporterDebug("DEBUG", Err.ErrorToString & " in ECLipse2Imex - TransLateEclipseKeysDEPTH", qDefault)
+        Call DataImporterDebug("DEBUG", ErrorToString() & " in ECLipse2Imex - TransLateEclipseKeysDEPTH", qDefault)
         Resume ExitHandler
     End Sub
     Public Sub freeObjRefs()
@@ -246,7 +246,7 @@ ErrorHandler:
 ExitHandler:
         Exit Sub
 ErrorHandler:
-        Call DataImporterDebug("DEBUG", Err.ErrorToString & " in ECLipse2Imex - TransLateEclipseKeyDIMENS", qDefault)
+        Call DataImporterDebug("DEBUG", ErrorToString() & " in ECLipse2Imex - TransLateEclipseKeyDIMENS", qDefault)
         Resume ExitHandler
 
     End Sub
@@ -350,7 +350,7 @@ ErrorHandler:
 ExitHandler:
         Exit Sub
 ErrorHandler:
-        Call DataImporterDebug("DEBUG", Err.ErrorToString & " in ECLipse2Imex - TransLateEclipseKeysSizes", qDefault)
+        Call DataImporterDebug("DEBUG", ErrorToString() & " in ECLipse2Imex - TransLateEclipseKeysSizes", qDefault)
         Resume ExitHandler
     End Sub
     ''' <summary>
@@ -495,7 +495,7 @@ ErrorHandler:
 ExitHandler:
         Exit Sub
 ErrorHandler:
-        Call DataImporterDebug("DEBUG", Err.ErrorToString & " in ECLipse2Imex - TransLateEclipseKeyFIPNUM", qDefault)
+        Call DataImporterDebug("DEBUG", ErrorToString() & " in ECLipse2Imex - TransLateEclipseKeyFIPNUM", qDefault)
         Resume ExitHandler
     End Sub
     ''' <summary>
@@ -567,7 +567,7 @@ ErrorHandler:
 ExitHandler:
         Exit Sub
 ErrorHandler:
-        Call DataImporterDebug("DEBUG", Err.ErrorToString & " in ECLipse2Imex - TransLateEclipseKeyROCKNUM", qDual)
+        Call DataImporterDebug("DEBUG", ErrorToString() & " in ECLipse2Imex - TransLateEclipseKeyROCKNUM", qDual)
         Resume ExitHandler
     End Sub
     Sub TransLateEclipseKeyMAPAXES(ByRef qComments As Boolean, ByRef iPos As Integer, ByRef nTrans As Integer, ByRef nTransKey As Integer, ByRef qOK As Boolean)
@@ -683,7 +683,7 @@ ErrorHandler:
 ExitHandler:
         Exit Sub
 ErrorHandler:
-        Call DataImporterDebug("DEBUG", Err.ErrorToString & " in TransLateEclipseKeyMAPAXES", qMap)
+        Call DataImporterDebug("DEBUG", ErrorToString() & " in TransLateEclipseKeyMAPAXES", qMap)
         Resume ExitHandler
     End Sub
     ''' <summary>
@@ -746,7 +746,7 @@ ErrorHandler:
 ExitHandler:
         Exit Sub
 ErrorHandler:
-        Call DataImporterDebug("DEBUG", Err.ErrorToString & " in TransLateEclipseKeyMAPUNITS", qMap)
+        Call DataImporterDebug("DEBUG", ErrorToString() & " in TransLateEclipseKeyMAPUNITS", qMap)
         Resume ExitHandler
     End Sub
 

@@ -15,6 +15,7 @@ Imports DataImporter.String_Functions
 Imports DataImporter.ExportImexGlobals
 
 Partial Module ECLipse2Imex
+    Private sMessagetoUser As String, sScreenMessage As String
 
     ''' <summary>
     ''' Translates each MULTREGT row into an *INTER_REGION_TM row. qOK becomes True only when the

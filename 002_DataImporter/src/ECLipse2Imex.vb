@@ -28,6 +28,7 @@ Partial Module ECLipse2Imex
     Public qIncludes_G As Boolean
     Public qWellNames_G As Boolean
     Public qIncFaults_G As Boolean
+    Public qDebug_G As Boolean
 
     Public iGridOffset_G As Integer
     Public qObsFile_G As Boolean

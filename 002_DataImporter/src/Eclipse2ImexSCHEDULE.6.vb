@@ -1228,7 +1228,7 @@ ErrorHandler:
         Dim ztemp As String
         Dim iPhase As Integer
         Dim zFilename As String
-        Dim NameToWell As WellInfo
+        Dim NameToWell As WLISTINFOR
         Dim zLine1 As String
         Dim VREP_gor_wat_Gr As String
         Dim zMult_Gr As String

@@ -333,13 +333,12 @@ Partial Module EclipseDictionary
         iAlpha_AG(5, 1) = NumKeyWords_G
 
         ' Exit Sub keeps the normal path from falling into ErrorHandler, which would otherwise
-        ' call UnexpectedErrorMessage_S even though nothing failed.
+        ' report an error even though nothing failed.
         qOK = True : Exit Sub
 ErrorHandler:
-        ' Reports the error using s16_ThisProcedureCode and the error's number and text. Control
-        ' then reaches End Sub and returns with qOK still False, and no entry after the failing
-        ' one is added.
-        Call UnexpectedErrorMessage_S(s16_ThisProcedureCode, Err.Number, Err.Description)
+        ' Reports the error to the debug file. Control then reaches End Sub and returns with qOK
+        ' still False, and no entry after the failing one is added.
+        Call DataImporterDebug("DEBUG", ErrorToString() & " in EclipseDictionary - addEclipseKeywords_F", False)
     End Sub
 
 End Module

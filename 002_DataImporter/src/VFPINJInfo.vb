@@ -38,7 +38,7 @@ Public Class VFPINJInfo
 SafeExit:
             Return
 CatchAll:
-            DataImporterDebug("DEBUG", Err.ErrorToString & " in VFPINJInfo - New", False)
+            DataImporterDebug("DEBUG", ErrorToString() & " in VFPINJInfo - New", False)
             Resume SafeExit
         End Sub
         Public Sub SetBasicTokens(eclBasicTokens() As String, ByRef qOK As Boolean)
@@ -58,7 +58,7 @@ CatchAll:
 SafeExit:
             Return
 CatchAll:
-            DataImporterDebug("DEBUG", Err.ErrorToString & " in VFPINJInfo - SetBasicTokens", False)
+            DataImporterDebug("DEBUG", ErrorToString() & " in VFPINJInfo - SetBasicTokens", False)
             Resume SafeExit
         End Sub
         Private Sub SetMapping(ByRef qOK As Boolean)
@@ -71,7 +71,7 @@ CatchAll:
 SafeExit:
             Return
 CatchAll:
-            DataImporterDebug("DEBUG", Err.ErrorToString & " in VFPINJInfo - SetMapping", False)
+            DataImporterDebug("DEBUG", ErrorToString() & " in VFPINJInfo - SetMapping", False)
             Resume SafeExit
         End Sub
         Public Sub SetEclRec(nRecord As Integer, zEclRecord As String, zEclTokens() As String, nEclTokens As Integer, ByRef qOK As Boolean)
@@ -101,7 +101,7 @@ CatchAll:
 SafeExit:
             Return
 CatchAll:
-            DataImporterDebug("DEBUG", Err.ErrorToString & " in VFPINJInfo - SetEclRec", False)
+            DataImporterDebug("DEBUG", ErrorToString() & " in VFPINJInfo - SetEclRec", False)
             Resume SafeExit
         End Sub
         Private Sub AddEclBhpRow(zEclTokens() As String, ByRef qOK As Boolean)
@@ -133,7 +133,7 @@ CatchAll:
 SafeExit:
             Return
 CatchAll:
-            DataImporterDebug("DEBUG", Err.ErrorToString & " in VFPINJInfo - AddEclBhpRow", False)
+            DataImporterDebug("DEBUG", ErrorToString() & " in VFPINJInfo - AddEclBhpRow", False)
             Resume SafeExit
         End Sub
         Private Sub SetupBHPArray(ByRef qOK As Boolean)
@@ -144,7 +144,7 @@ CatchAll:
 SafeExit:
             Return
 CatchAll:
-            DataImporterDebug("DEBUG", Err.ErrorToString & " in VFPINJInfo - SetupBHPArray", False)
+            DataImporterDebug("DEBUG", ErrorToString() & " in VFPINJInfo - SetupBHPArray", False)
             Resume SafeExit
         End Sub
 
@@ -169,7 +169,7 @@ CatchAll:
             qOK = True
             Return String.Join(" ",tuVals)
 CatchAll:
-            DataImporterDebug("DEBUG", Err.ErrorToString & " in VFPINJInfo - ConvertValArrStr", False)
+            DataImporterDebug("DEBUG", ErrorToString() & " in VFPINJInfo - ConvertValArrStr", False)
             ' On failure qOK stays False and Nothing is returned; callers check qOK.
             Return Nothing
         End Function
@@ -256,7 +256,7 @@ CatchAll:
             Return _zImexOut
 
 CatchAll:
-            DataImporterDebug("DEBUG", Err.ErrorToString & " in VFPINJInfo - GetImexOutput", False)
+            DataImporterDebug("DEBUG", ErrorToString() & " in VFPINJInfo - GetImexOutput", False)
             Resume EH
 EH:
             Return Nothing

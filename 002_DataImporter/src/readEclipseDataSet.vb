@@ -73,7 +73,7 @@ Module readEclipseDataSet
 pssExit:
 		Exit Sub
 pssError:
-		DataImporterDebug("DEBUG", Err.ErrorToString & " in readEclipseDataSet - parseSPECGRID", qFound)
+		DataImporterDebug("DEBUG", ErrorToString() & " in readEclipseDataSet - parseSPECGRID", qFound)
 		Resume pssExit
 	End Sub
 
@@ -150,7 +150,7 @@ rdkNext:
 rdkExit:
 		Exit Sub
 rdkError:
-		DataImporterDebug("DEBUG", Err.ErrorToString & " in readEclipseDataSet - readKeyWordArguments", qFound)
+		DataImporterDebug("DEBUG", ErrorToString() & " in readEclipseDataSet - readKeyWordArguments", qFound)
 		Resume rdkExit
 	End Sub
 
@@ -200,7 +200,7 @@ rdkError:
 pssExit:
 		Exit Function
 pssError:
-		DataImporterDebug("DEBUG", Err.ErrorToString & " in readEclipseDataSet - processSlashes", qFound)
+		DataImporterDebug("DEBUG", ErrorToString() & " in readEclipseDataSet - processSlashes", qFound)
 		Resume pssExit
 	End Function
 
@@ -271,7 +271,7 @@ pssError:
 adlExit:
 		Exit Sub
 adlError:
-		DataImporterDebug("DEBUG", Err.ErrorToString & " in readEclipseDataSet - addEclipseLine", qFound)
+		DataImporterDebug("DEBUG", ErrorToString() & " in readEclipseDataSet - addEclipseLine", qFound)
 		Resume adlExit
 	End Sub
 
@@ -445,7 +445,7 @@ finishedLoad:
 		Exit Sub
 ' Any runtime error is logged and the file is still closed; qOK stays False.
 lakError:
-		DataImporterDebug("DEBUG", Err.ErrorToString & " in readEclipseDataSet - LoadEclipseData", qFound)
+		DataImporterDebug("DEBUG", ErrorToString() & " in readEclipseDataSet - LoadEclipseData", qFound)
 		Resume finishedLoad
 	End Sub
 
@@ -500,7 +500,7 @@ lakError:
 pebExit:
 		Exit Sub
 pebError:
-		DataImporterDebug("DEBUG", Err.ErrorToString & " in readEclipseDataSet - pareBOX", qFound)
+		DataImporterDebug("DEBUG", ErrorToString() & " in readEclipseDataSet - pareBOX", qFound)
 		Resume pebExit
 	End Sub
 
@@ -559,7 +559,7 @@ pebError:
 pdimExit:
 		Exit Sub
 pdimError:
-		DataImporterDebug("DEBUG", Err.ErrorToString & " in readEclipseDataSet - parseDIMENS", qFound)
+		DataImporterDebug("DEBUG", ErrorToString() & " in readEclipseDataSet - parseDIMENS", qFound)
 		Resume pdimExit
 	End Sub
 
@@ -585,7 +585,7 @@ pdimError:
 pduExit:
 		Exit Sub
 pduError:
-		DataImporterDebug("DEBUG", Err.ErrorToString & " in readEclipseDataSet - parseDUALPORO", qFound)
+		DataImporterDebug("DEBUG", ErrorToString() & " in readEclipseDataSet - parseDUALPORO", qFound)
 		Resume pduExit
 	End Sub
 
@@ -604,7 +604,7 @@ pduError:
 papiExit:
 		Exit Sub
 papiError:
-		DataImporterDebug("DEBUG", Err.ErrorToString & " in readEclipseDataSet - parseAPITRACKING", qFound)
+		DataImporterDebug("DEBUG", ErrorToString() & " in readEclipseDataSet - parseAPITRACKING", qFound)
 		Resume papiExit
 	End Sub
 
@@ -623,7 +623,7 @@ papiError:
 papiExit:
 		Exit Sub
 papiError:
-		DataImporterDebug("DEBUG", Err.ErrorToString & " in readEclipseDataSet - parseAPITRACKING", qFound)
+		DataImporterDebug("DEBUG", ErrorToString() & " in readEclipseDataSet - parseAPITRACKING", qFound)
 		Resume papiExit
 	End Sub
 
@@ -654,7 +654,7 @@ papiError:
 pebExit:
 		Exit Sub
 pebError:
-		DataImporterDebug("DEBUG", Err.ErrorToString & " in readEclipseDataSet - parseENDBOX", qFound)
+		DataImporterDebug("DEBUG", ErrorToString() & " in readEclipseDataSet - parseENDBOX", qFound)
 		Resume pebExit
 	End Sub
 
@@ -692,7 +692,7 @@ pebError:
 pnmExit:
 		Exit Sub
 pnmError:
-		DataImporterDebug("DEBUG", Err.ErrorToString & " in readEclipseDataSet - parseNMATRIX", qFound)
+		DataImporterDebug("DEBUG", ErrorToString() & " in readEclipseDataSet - parseNMATRIX", qFound)
 		Resume pnmExit
 	End Sub
 
@@ -805,7 +805,7 @@ pnmError:
 pprkExit:
 		Exit Sub
 pprkError:
-		DataImporterDebug("DEBUG", Err.ErrorToString & " in readEclipseDataSet - preparseKeywords", qFound)
+		DataImporterDebug("DEBUG", ErrorToString() & " in readEclipseDataSet - preparseKeywords", qFound)
 		Resume pprkExit
 	End Sub
 
@@ -877,7 +877,7 @@ pprkError:
 vfpExit:
 		Exit Sub
 vfpError:
-		DataImporterDebug("DEBUG", Err.ErrorToString & " in readEclipseDataSet - parseVFP", qFound)
+		DataImporterDebug("DEBUG", ErrorToString() & " in readEclipseDataSet - parseVFP", qFound)
 		Resume vfpExit
 	End Sub
 
@@ -906,7 +906,7 @@ vfpError:
 pefExit:
 		Exit Sub
 pefError:
-		DataImporterDebug("DEBUG", Err.ErrorToString & " in readEclipseDataSet - parseENDFIN", qFound)
+		DataImporterDebug("DEBUG", ErrorToString() & " in readEclipseDataSet - parseENDFIN", qFound)
 		Resume pefExit
 	End Sub
 
@@ -1035,7 +1035,7 @@ pefError:
 pwsExit:
 		Exit Sub
 pwsError:
-		DataImporterDebug("DEBUG", Err.ErrorToString & " in readEclipseDataSet - parseWELSPECS", qFound)
+		DataImporterDebug("DEBUG", ErrorToString() & " in readEclipseDataSet - parseWELSPECS", qFound)
 		Resume pwsExit
 	End Sub
 
@@ -1091,7 +1091,7 @@ pwsError:
 pwsExit:
 		Exit Sub
 pwsError:
-		DataImporterDebug("DEBUG", Err.ErrorToString & " in readEclipseDataSet - parseWSCTAB", qFound)
+		DataImporterDebug("DEBUG", ErrorToString() & " in readEclipseDataSet - parseWSCTAB", qFound)
 		Resume pwsExit
 	End Sub
 
@@ -1131,7 +1131,7 @@ pwsError:
 pafExit:
 		Exit Sub
 pafError:
-		DataImporterDebug("DEBUG", Err.ErrorToString & " in readEclipseDataSet - parseAQUFLUX", qFound)
+		DataImporterDebug("DEBUG", ErrorToString() & " in readEclipseDataSet - parseAQUFLUX", qFound)
 		Resume pafExit
 	End Sub
 
@@ -1186,7 +1186,7 @@ pafError:
 pcoExit:
 		Exit Sub
 pcoError:
-		DataImporterDebug("DEBUG", Err.ErrorToString & " in readEclipseDataSet - parseCOMPORD", qFound)
+		DataImporterDebug("DEBUG", ErrorToString() & " in readEclipseDataSet - parseCOMPORD", qFound)
 		Resume pcoExit
 	End Sub
 
@@ -1232,7 +1232,7 @@ pcoError:
 pdaExit:
 		Exit Sub
 pdaError:
-		DataImporterDebug("DEBUG", Err.ErrorToString & " in readEclipseDataSet - parseDATE", qFound)
+		DataImporterDebug("DEBUG", ErrorToString() & " in readEclipseDataSet - parseDATE", qFound)
 		Resume pdaExit
 	End Sub
 
@@ -1286,7 +1286,7 @@ pdaError:
 pwdExit:
 		Exit Sub
 pwdError:
-		DataImporterDebug("DEBUG", Err.ErrorToString & " in readEclipseDataSet - parseWDFAC", qFound)
+		DataImporterDebug("DEBUG", ErrorToString() & " in readEclipseDataSet - parseWDFAC", qFound)
 		Resume pwdExit
 	End Sub
 
@@ -1330,7 +1330,7 @@ pwdError:
 psdExit:
 		Exit Sub
 psdError:
-		DataImporterDebug("DEBUG", Err.ErrorToString & " in readEclipseDataSet - parseSCDPDIMS", qFound)
+		DataImporterDebug("DEBUG", ErrorToString() & " in readEclipseDataSet - parseSCDPDIMS", qFound)
 		Resume psdExit
 	End Sub
 
@@ -1391,7 +1391,7 @@ psdError:
 pdrExit:
 		Exit Sub
 pdrError:
-		DataImporterDebug("DEBUG", Err.ErrorToString & " in readEclipseDataSet - parseDRSDT", qFound)
+		DataImporterDebug("DEBUG", ErrorToString() & " in readEclipseDataSet - parseDRSDT", qFound)
 		Resume pdrExit
 	End Sub
 
@@ -1433,7 +1433,7 @@ pdrError:
 vnmExit:
 		Exit Sub
 vnmError:
-		DataImporterDebug("DEBUG", Err.ErrorToString & " in readEclipseDataSet - pareRESVNUM", qFound)
+		DataImporterDebug("DEBUG", ErrorToString() & " in readEclipseDataSet - pareRESVNUM", qFound)
 		Resume vnmExit
 	End Sub
 
@@ -1482,7 +1482,7 @@ vnmError:
 pcoExit:
 		Exit Sub
 pcoError:
-		DataImporterDebug("DEBUG", Err.ErrorToString & " in readEclipseDataSet - parseCOARSEN", qFound)
+		DataImporterDebug("DEBUG", ErrorToString() & " in readEclipseDataSet - parseCOARSEN", qFound)
 		Resume pcoExit
 	End Sub
 
@@ -1569,7 +1569,7 @@ pcoError:
 plgExit:
 		Exit Sub
 plgError:
-		DataImporterDebug("DEBUG", Err.ErrorToString & " in readEclipseDataSet - parseLGR", qFound)
+		DataImporterDebug("DEBUG", ErrorToString() & " in readEclipseDataSet - parseLGR", qFound)
 		Resume plgExit
 	End Sub
 
@@ -1604,7 +1604,7 @@ plgError:
 uelExit:
 		Exit Sub
 uelError:
-		DataImporterDebug("DEBUG", Err.ErrorToString & " in readEclipseDataSet - updateEclipseLine", qFound)
+		DataImporterDebug("DEBUG", ErrorToString() & " in readEclipseDataSet - updateEclipseLine", qFound)
 		Resume uelExit
 	End Sub
 
@@ -1642,7 +1642,7 @@ uelError:
 eekExit:
 		Return zKey
 eekError:
-		DataImporterDebug("DEBUG", Err.ErrorToString & " in readEclipseDataSet - ExtractKeyword", qFound)
+		DataImporterDebug("DEBUG", ErrorToString() & " in readEclipseDataSet - ExtractKeyword", qFound)
 		Resume eekExit
 	End Function
 
@@ -1712,7 +1712,7 @@ eekError:
 plExit:
 		Return zLine
 plError:
-		DataImporterDebug("DEBUG", Err.ErrorToString & " in readEclipseDataSet - processLine", qFound)
+		DataImporterDebug("DEBUG", ErrorToString() & " in readEclipseDataSet - processLine", qFound)
 		Resume plExit
 	End Function
 
@@ -1779,7 +1779,7 @@ plError:
 refExit:
 		Exit Sub
 refError:
-		DataImporterDebug("DEBUG", Err.ErrorToString & " in readEclipseDataSet - parseREFINE", qFound)
+		DataImporterDebug("DEBUG", ErrorToString() & " in readEclipseDataSet - parseREFINE", qFound)
 		Resume refExit
 	End Sub
 
@@ -1910,7 +1910,7 @@ refError:
 akeExit:
 		Exit Sub
 akeError:
-		DataImporterDebug("DEBUG", Err.ErrorToString & " in readEclipseDataSet - addEclipseKeyword", qFound)
+		DataImporterDebug("DEBUG", ErrorToString() & " in readEclipseDataSet - addEclipseKeyword", qFound)
 		Resume akeExit
 	End Sub
 
@@ -1958,7 +1958,7 @@ akeError:
 l0Exit:
 		Exit Sub
 l0:
-		DataImporterDebug("DEBUG", Err.ErrorToString & " in Propsrecording - LoadEclipseDataSet", qFound)
+		DataImporterDebug("DEBUG", ErrorToString() & " in Propsrecording - LoadEclipseDataSet", qFound)
 		Resume l0Exit
 	End Sub
 
@@ -2027,7 +2027,7 @@ l0:
 lakExit:
 		Exit Sub
 lakError:
-		DataImporterDebug("DEBUG", Err.ErrorToString & " in Propsrecording - LoadInternalEclipseData", qFound)
+		DataImporterDebug("DEBUG", ErrorToString() & " in Propsrecording - LoadInternalEclipseData", qFound)
 		Resume lakExit
 	End Sub
 
@@ -2060,7 +2060,7 @@ lakError:
 rprExit:
 		Exit Sub
 rprError:
-		DataImporterDebug("DEBUG", Err.ErrorToString & " in readEclipseDataSet - resetPreParse", qFound)
+		DataImporterDebug("DEBUG", ErrorToString() & " in readEclipseDataSet - resetPreParse", qFound)
 		Resume rprExit
 	End Sub
 
@@ -2097,7 +2097,7 @@ rprError:
 pmlExit:
 		Exit Sub
 pmlError:
-		DataImporterDebug("DEBUG", Err.ErrorToString & " in readEclipseDataSet - processMultipleLineArgs", qComment)
+		DataImporterDebug("DEBUG", ErrorToString() & " in readEclipseDataSet - processMultipleLineArgs", qComment)
 		Resume pmlExit
 	End Sub
 
@@ -2212,7 +2212,7 @@ pmlError:
 cmlExit:
 		Exit Function
 cmlError:
-		DataImporterDebug("DEBUG", Err.ErrorToString & " in readEclipseDataSet - checkForMultipleLineArgs", qFound)
+		DataImporterDebug("DEBUG", ErrorToString() & " in readEclipseDataSet - checkForMultipleLineArgs", qFound)
 		Resume cmlExit
 	End Function
 
@@ -2268,7 +2268,7 @@ cmlError:
 celExit:
 		Exit Sub
 celError:
-		DataImporterDebug("DEBUG", Err.ErrorToString & " in readEclipseDataSet - compressEclipseArgLine", qFound)
+		DataImporterDebug("DEBUG", ErrorToString() & " in readEclipseDataSet - compressEclipseArgLine", qFound)
 		Resume celExit
 	End Sub
 
@@ -2308,7 +2308,7 @@ celError:
 cseExit:
 		Exit Sub
 cseError:
-		DataImporterDebug("DEBUG", Err.ErrorToString & " in readEclipseDataSet - checkSpecialEclipseKey", qFound)
+		DataImporterDebug("DEBUG", ErrorToString() & " in readEclipseDataSet - checkSpecialEclipseKey", qFound)
 		Resume cseExit
 	End Sub
 
@@ -2347,7 +2347,7 @@ cseError:
 csExit:
 		Exit Function
 csError:
-		DataImporterDebug("DEBUG", Err.ErrorToString & " in readEclipseDataSet - EclipseSection", qFound)
+		DataImporterDebug("DEBUG", ErrorToString() & " in readEclipseDataSet - EclipseSection", qFound)
 		Resume csExit
 	End Function
 

@@ -31,7 +31,7 @@ Module recordEclipseKeys
 Err_Exit:
         Exit Sub
 Err_Renamed:
-        Call DataImporterDebug("DEBUG", Err.ErrorToString & " in allocateNewGrid", qError)
+        Call DataImporterDebug("DEBUG", ErrorToString() & " in allocateNewGrid", qError)
         Resume Err_Exit
 
     End Sub
@@ -52,7 +52,7 @@ Err_Renamed:
 Err_Exit:
         Exit Sub
 Err_Renamed:
-        Call DataImporterDebug("DEBUG", Err.ErrorToString & " in setBoxLimits", qerr)
+        Call DataImporterDebug("DEBUG", ErrorToString() & " in setBoxLimits", qerr)
         Resume Err_Exit
     End Sub
 
@@ -85,7 +85,7 @@ Err_Renamed:
 Err_Exit:
         Exit Sub
 Err_Renamed:
-        Call DataImporterDebug("DEBUG", Err.ErrorToString & " in getGridDimensions", qerr)
+        Call DataImporterDebug("DEBUG", ErrorToString() & " in getGridDimensions", qerr)
         Resume Err_Exit
 
     End Sub
@@ -151,7 +151,7 @@ Err_Renamed:
 Err_Exit:
         Exit Sub
 Err_Renamed:
-        Call DataImporterDebug("DEBUG", Err.ErrorToString & " in setGridDimensions", qerr)
+        Call DataImporterDebug("DEBUG", ErrorToString() & " in setGridDimensions", qerr)
         Resume Err_Exit
 
 
@@ -184,7 +184,7 @@ Err_Renamed:
 Err_Exit:
         Exit Sub
 Err_Renamed:
-        Call DataImporterDebug("DEBUG", Err.ErrorToString & " in setGridParentData", qerr)
+        Call DataImporterDebug("DEBUG", ErrorToString() & " in setGridParentData", qerr)
         Resume Err_Exit
 
     End Sub
@@ -229,7 +229,7 @@ Err_Renamed:
 Err_Exit:
         Exit Sub
 Err_Renamed:
-        Call DataImporterDebug("DEBUG", Err.ErrorToString & " in recordEclipseKeys - recordEclipseKeysAQUIFERS", qerror)
+        Call DataImporterDebug("DEBUG", ErrorToString() & " in recordEclipseKeys - recordEclipseKeysAQUIFERS", qerror)
         Resume Err_Exit
 
     End Sub
@@ -255,7 +255,7 @@ Err_Renamed:
 Err_Exit:
         Exit Sub
 Err_Renamed:
-        Call DataImporterDebug("DEBUG", Err.ErrorToString & " in recordEclipseKeys - UpdatekeywordCount", qerror)
+        Call DataImporterDebug("DEBUG", ErrorToString() & " in recordEclipseKeys - UpdatekeywordCount", qerror)
         Resume Err_Exit
     End Sub
 
@@ -285,7 +285,7 @@ Err_Renamed:
 Err_Exit:
         Exit Sub
 Err_Renamed:
-        Call DataImporterDebug("DEBUG", Err.ErrorToString & " in recordEclipseKeys - UpdateTableCount", qerror)
+        Call DataImporterDebug("DEBUG", ErrorToString() & " in recordEclipseKeys - UpdateTableCount", qerror)
         Resume Err_Exit
     End Sub
 
@@ -307,7 +307,7 @@ Err_Renamed:
 Err_Exit:
         Exit Sub
 Err_Renamed:
-        Call DataImporterDebug("DEBUG", Err.ErrorToString & " in recordEclipseKeys - recordEclipseKeysRUNSPEC", qerror)
+        Call DataImporterDebug("DEBUG", ErrorToString() & " in recordEclipseKeys - recordEclipseKeysRUNSPEC", qerror)
         Resume Err_Exit
 
     End Sub
@@ -358,7 +358,7 @@ Err_Renamed:
 Err_Exit:
         Exit Sub
 Err_Renamed:
-        Call DataImporterDebug("DEBUG", Err.ErrorToString & " in setCurrentBoxSize", qerr)
+        Call DataImporterDebug("DEBUG", ErrorToString() & " in setCurrentBoxSize", qerr)
         Resume Err_Exit
 
     End Sub
@@ -407,7 +407,7 @@ Err_Renamed:
 Err_Exit:
         Exit Sub
 Err_Renamed:
-        Call DataImporterDebug("DEBUG", Err.ErrorToString & " in getCurrentBoxSize", qerr)
+        Call DataImporterDebug("DEBUG", ErrorToString() & " in getCurrentBoxSize", qerr)
         Resume Err_Exit
     End Sub
 
@@ -431,7 +431,7 @@ Err_Renamed:
 Err_Exit:
         Exit Function
 Err_Renamed:
-        Call DataImporterDebug("DEBUG", Err.ErrorToString & " recordEclipseKeys - checkBoxLimits", qerr)
+        Call DataImporterDebug("DEBUG", ErrorToString() & " recordEclipseKeys - checkBoxLimits", qerr)
         Resume Err_Exit
 
     End Function
@@ -454,7 +454,7 @@ Err_Renamed:
 Err_Exit:
         Exit Sub
 Err_Renamed:
-        Call DataImporterDebug("DEBUG", Err.ErrorToString & " in resetEclipseBoxLimits", qerr)
+        Call DataImporterDebug("DEBUG", ErrorToString() & " in resetEclipseBoxLimits", qerr)
         Resume Err_Exit
 
     End Sub
@@ -474,7 +474,7 @@ Err_Renamed:
 Err_Exit:
         Exit Sub
 Err_Renamed:
-        Call DataImporterDebug("DEBUG", Err.ErrorToString & " in setOperationBox", qerr)
+        Call DataImporterDebug("DEBUG", ErrorToString() & " in setOperationBox", qerr)
         Resume Err_Exit
     End Sub
 
@@ -496,7 +496,7 @@ Err_Renamed:
 Err_Exit:
         Exit Sub
 Err_Renamed:
-        Call DataImporterDebug("DEBUG", Err.ErrorToString & " in upDateGridData", qerr)
+        Call DataImporterDebug("DEBUG", ErrorToString() & " in upDateGridData", qerr)
         Resume Err_Exit
 
     End Sub
@@ -528,7 +528,7 @@ Err_Renamed:
 Err_Exit:
         Exit Sub
 Err_Renamed:
-        Call DataImporterDebug("DEBUG", Err.ErrorToString & " in setGridProperty", qerr)
+        Call DataImporterDebug("DEBUG", ErrorToString() & " in setGridProperty", qerr)
         Resume Err_Exit
 
 
@@ -655,7 +655,7 @@ Err_Renamed:
 Err_Exit:
         Exit Sub
 Err_Renamed:
-        Call DataImporterDebug("DEBUG", Err.ErrorToString & " in getBoxLimits", qerr)
+        Call DataImporterDebug("DEBUG", ErrorToString() & " in getBoxLimits", qerr)
         Resume Err_Exit
 
     End Sub
@@ -696,7 +696,7 @@ Err_Renamed:
 Err_Exit:
         Exit Sub
 Err_Renamed:
-        Call DataImporterDebug("DEBUG", Err.ErrorToString & " in recordEclipseKeys - TransLateRealGlobalKeyword", qtrans)
+        Call DataImporterDebug("DEBUG", ErrorToString() & " in recordEclipseKeys - TransLateRealGlobalKeyword", qtrans)
         Resume Err_Exit
 
     End Sub

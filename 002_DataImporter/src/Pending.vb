@@ -1,0 +1,43 @@
+' Placeholders for open issues: each member below has the signature its callers need and an
+' empty body, so that the program builds. Each issue moves its member into the module its
+' callers and siblings name and deletes the placeholder here; this file goes with the last one.
+Module Pending
+    Public Sub InitialiseImexDictionary(ByRef qOK As Boolean)
+    End Sub
+    Public Sub getWarningLimits(ByRef iWarnType As Integer, ByRef nBeg As Integer, ByRef nEnd As Integer, ByRef nWarn As Integer, ByRef qOK As Boolean)
+    End Sub
+    Public Function checkifPROPSArray(ByRef zKey As String) As Boolean
+    End Function
+    Public Function checkifPROPSSpecialArray(ByRef zKey As String) As Boolean
+    End Function
+    Public Function checkIfEraseablePROPSArray(ByRef zKey As String) As Boolean
+    End Function
+    Public Function checkifDualPoroPROPSArray(ByRef zKey As String) As Boolean
+    End Function
+    Public Sub postprocessProps(ByRef qComments As Boolean, ByRef nTrans As Integer, ByRef nTransKey As Integer, ByRef qOK As Boolean)
+    End Sub
+    Public Sub processEclipseKeysDENSITY(ByRef qComments As Boolean, ByRef nTrans As Integer, ByRef nTransKey As Integer, ByRef qOK As Boolean)
+    End Sub
+    Public Sub processEclipseKeysROCK(ByRef qComments As Boolean, ByRef nTrans As Integer, ByRef nTransKey As Integer, ByRef qOK As Boolean)
+    End Sub
+    Public Sub processEclipseKeysPVT(ByRef qComments As Boolean, ByRef nTrans As Integer, ByRef nTransKey As Integer, ByRef qOK As Boolean)
+    End Sub
+    Public Sub processExtendedEclipseTable(ByRef zExt(,) As String, ByRef zSat(,) As String, ByRef zOther(,) As String, ByRef qOK As Boolean)
+    End Sub
+    Public Sub processEclipseKeysRELPERM(ByRef qComments As Boolean, ByRef nTrans As Integer, ByRef nTransKey As Integer, ByRef qOK As Boolean)
+    End Sub
+    Public Sub processEclipsePLYVISCTable(ByRef nRegn As Integer, ByRef qOK As Boolean)
+    End Sub
+    Public Sub processEclipsePLYROCKTable(ByRef nRegn As Integer, ByRef qOK As Boolean)
+    End Sub
+    Public Sub processEclipsePLYADSTable(ByRef nRegn As Integer, ByRef qOK As Boolean)
+    End Sub
+    Public Sub TransLateEclipseKeyWELSPECS(ByRef qComments As Boolean, ByRef zKey As String, ByRef iPos As Integer, ByRef nTrans As Integer, ByRef nTransKey As Integer, ByRef qOK As Boolean)
+    End Sub
+    Public Sub TransLateEclipseKeyNEWCOMPDAT(ByRef qComments As Boolean, ByRef zKey As String, ByRef iPos As Integer, ByRef nTrans As Integer, ByRef nTransKey As Integer, ByRef qOK As Boolean)
+    End Sub
+    Public Sub TransLateEclipseKeyWCUTBACK(ByRef qComments As Boolean, ByRef iPos As Integer, ByRef nTrans As Integer, ByRef nTransKey As Integer, ByRef qOK As Boolean)
+    End Sub
+    Public Sub OutputOperateList(ByRef qOK As Boolean)
+    End Sub
+End Module
