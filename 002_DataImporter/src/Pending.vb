@@ -2,10 +2,6 @@
 ' empty body, so that the program builds. Each issue moves its member into the module its
 ' callers and siblings name and deletes the placeholder here; this file goes with the last one.
 Module Pending
-    Public Sub InitialiseImexDictionary(ByRef qOK As Boolean)
-    End Sub
-    Public Sub getWarningLimits(ByRef iWarnType As Integer, ByRef nBeg As Integer, ByRef nEnd As Integer, ByRef nWarn As Integer, ByRef qOK As Boolean)
-    End Sub
     Public Function checkifPROPSArray(ByRef zKey As String) As Boolean
     End Function
     Public Function checkifPROPSSpecialArray(ByRef zKey As String) As Boolean

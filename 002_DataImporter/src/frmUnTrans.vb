@@ -50,9 +50,9 @@ Friend Class frmUnTrans
         Sendbacktxt = zFile
         Sendbackfolder = zFile.Replace(".txt", "_SYVOLIA")
 
-        ' The count must match the upper bounds MakeList gave zList.
+        ' The count is the number of entries MakeList gave zList, its upper bound plus one.
         If nModelInfo_G > 0 Then
-            For i = 1 To nUnTransKeyWords_G + nModelInfo_G + Number_KeyWords_G + 6
+            For i = 1 To nUnTransKeyWords_G + nModelInfo_G + Number_KeyWords_G + 7
                 PrintLine(iFile, zList(i - 1))
             Next i
         Else
@@ -337,7 +337,7 @@ Friend Class frmUnTrans
                 n = 32768
             Else
                 If nModelInfo_G > 0 Then
-                    n = nUnTransKeyWords_G + nModelInfo_G + Number_KeyWords_G + 6
+                    n = nUnTransKeyWords_G + nModelInfo_G + Number_KeyWords_G + 7
                 Else
                     n = nUnTransKeyWords_G + 2
                 End If

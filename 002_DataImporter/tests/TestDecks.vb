@@ -1,0 +1,45 @@
+Imports System.IO
+
+''' <summary>
+''' Runs what frmECL_Load runs after the licence check, then the translation of a deck, on the
+''' program's own modules.
+''' </summary>
+Friend Module TestDecks
+    Private ReadOnly Gate As New Object()
+
+    Public Function DeckPath(name As String) As String
+        Return Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "decks", name)
+    End Function
+
+    ''' <summary>Translates text as a deck; returns the written IMEX deck.</summary>
+    Public Function TranslateText(deckText As String, Optional qNulls As Boolean = True) As String
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "di-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(dir)
+        Dim zIn As String = Path.Combine(dir, "CASE.DATA")
+        File.WriteAllText(zIn, deckText)
+        Return File.ReadAllText(TranslateFile(zIn, Path.Combine(dir, "CASE_imex.dat"), qNulls))
+    End Function
+
+    Public Function TranslateFile(zIn As String, zOut As String, Optional qNulls As Boolean = True) As String
+        SyncLock Gate
+            Dim q As Boolean
+            StartBehindLicence()
+            qSilent_G = True
+            DataImporterDebug("OPEN", zOut, q)
+            TransLate(zIn, zOut, qNulls, True, q)
+            DataImporterDebug("PRINT", "", q)
+            DataImporterDebug("CLOSE", "", q)
+            Return zOut
+        End SyncLock
+    End Function
+
+    Public Sub StartBehindLicence()
+        Dim q As Boolean
+        InitClasses(q)
+        InitGlobals(q)
+        InitialiseDictionary(q)
+        InitialiseImexDictionary(q)
+        setDataImporterDefaults(q)
+        setEclipseDefaults(q)
+    End Sub
+End Module

@@ -1,0 +1,62 @@
+Imports System.IO
+Imports System.Reflection
+Imports Xunit
+
+Public Class TranslationTests
+    ''' <summary>
+    ''' The IMEX dictionary puts the sections in IMEX order with the grid arrays, and the list of
+    ''' keywords not translated tells an unknown keyword from a null one.
+    ''' </summary>
+    <Fact>
+    Public Sub DeckTranslatesInImexSectionOrder()
+        Dim dat As String = TranslateText(File.ReadAllText(DeckPath("BASIC.DATA")))
+        Dim order As String() = {"RESULTS SIMULATOR IMEX", "*INUNIT *SI", vbLf & "*GRID *VARI 3 2 2", "*DI *IVAR", "*POR *ALL", "*PERMK *ALL",
+                                 vbLf & "*MODEL *BLACKOIL", vbLf & "*INITIAL", "*REFPRES 20000", vbLf & "*NUMERICAL", vbLf & "*RUN", "*DATE 2020 1 1", "*TIME 30", "*STOP"}
+        Dim at As Integer = 0
+        For Each token As String In order
+            Dim found As Integer = dat.Replace(vbCr, "").Replace("*GRID  *VARI", "*GRID *VARI").IndexOf(token, at, StringComparison.Ordinal)
+            Assert.True(found >= 0, token & " missing or out of order")
+            at = found
+        Next
+        Assert.Equal("UNKNOWN", UnTranslatedReason("NUPCOL"))
+        Assert.Equal("NULL", UnTranslatedReason("NOECHO"))
+        Assert.Null(UnTranslatedReason("OIL"))
+    End Sub
+
+    ''' <summary>
+    ''' The command line's silent path (-IN, -OUT, -SILENT): DoTranslation writes the deck, the
+    ''' debug log and the list, and no window opens.
+    ''' </summary>
+    <Fact>
+    Public Sub SilentCommandLineWritesDeckLogAndList()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "di-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(dir)
+        Dim zIn As String = Path.Combine(dir, "CASE.DATA")
+        File.Copy(DeckPath("BASIC.DATA"), zIn)
+        StartBehindLicence()
+        qSilent_G = True : qSendback_G = False
+        Using form As New frmECL()
+            Dim flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+            GetType(frmECL).GetField("zInFile", flags).SetValue(form, zIn)
+            GetType(frmECL).GetField("zOutFile", flags).SetValue(form, Path.Combine(dir, "CASE_imex.dat"))
+            GetType(frmECL).GetField("qNulls", flags).SetValue(form, True)
+            GetType(frmECL).GetField("qComments", flags).SetValue(form, True)
+            GetType(frmECL).GetMethod("DoTranslation", flags).Invoke(form, Nothing)
+            Assert.False(form.Visible)
+        End Using
+        Assert.Empty(System.Windows.Forms.Application.OpenForms)
+        Assert.Contains("*RUN", File.ReadAllText(Path.Combine(dir, "CASE_imex.dat")))
+        Assert.True(File.Exists(Path.Combine(dir, "CASE_imex.dbg")))
+        Dim list As String = File.ReadAllText(Path.Combine(dir, "CASE_imex.txt"))
+        Assert.Matches("NUPCOL\s+RUNSPEC\s+UNKNOWN", list)
+        ' The list ends with every processed keyword, the last one included.
+        Assert.EndsWith("END", list.TrimEnd())
+    End Sub
+
+    Private Function UnTranslatedReason(zKey As String) As String
+        For i As Integer = 1 To nUnTransKeyWords_G
+            If zUnTransKeyWords_AG(0, i - 1) = zKey Then Return zUnTransKeyWords_AG(2, i - 1)
+        Next
+        Return Nothing
+    End Function
+End Class
