@@ -2,20 +2,6 @@
 ' empty body, so that the program builds. Each issue moves its member into the module its
 ' callers and siblings name and deletes the placeholder here; this file goes with the last one.
 Module Pending
-    Public Function checkifPROPSArray(ByRef zKey As String) As Boolean
-    End Function
-    Public Function checkifPROPSSpecialArray(ByRef zKey As String) As Boolean
-    End Function
-    Public Function checkIfEraseablePROPSArray(ByRef zKey As String) As Boolean
-    End Function
-    Public Function checkifDualPoroPROPSArray(ByRef zKey As String) As Boolean
-    End Function
-    Public Sub postprocessProps(ByRef qComments As Boolean, ByRef nTrans As Integer, ByRef nTransKey As Integer, ByRef qOK As Boolean)
-    End Sub
-    Public Sub processEclipseKeysDENSITY(ByRef qComments As Boolean, ByRef nTrans As Integer, ByRef nTransKey As Integer, ByRef qOK As Boolean)
-    End Sub
-    Public Sub processEclipseKeysROCK(ByRef qComments As Boolean, ByRef nTrans As Integer, ByRef nTransKey As Integer, ByRef qOK As Boolean)
-    End Sub
     Public Sub processEclipseKeysPVT(ByRef qComments As Boolean, ByRef nTrans As Integer, ByRef nTransKey As Integer, ByRef qOK As Boolean)
     End Sub
     Public Sub processExtendedEclipseTable(ByRef zExt(,) As String, ByRef zSat(,) As String, ByRef zOther(,) As String, ByRef qOK As Boolean)

@@ -70,12 +70,38 @@ Err_:
         ' RELPERM
         TransLateEclipseKeysRELPERM(qComments, nTrans, nTransKey, qOKF)
 
+        ' PROPS arrays (scaled end points) follow the rel-perm tables
+        TransLatePROPSArrays(qOKF)
+
         qOK = True
 
 Exit_Err_:  ' Error Handling
         Exit Sub
 Err_:
         DataImporterDebug("DEBUG", ErrorToString() & " in regionsProcessor - processEclipseKeysREGIONS", qOKF)
+        Resume Exit_Err_
+
+    End Sub
+
+    ''' <summary>
+    ''' Translates ROCK, then the ROCKTAB, ROCKTABH and OVERBURD tables, then the ROCKNUM array.
+    ''' </summary>
+    Public Sub processEclipseKeysROCK(ByRef qComments As Boolean, ByRef nTrans As Integer, ByRef nTransKey As Integer, ByRef qOK As Boolean)
+        qOK = False
+        On Error GoTo Err_
+
+        Dim qOKF As Boolean
+
+        If qROCK_G Then TransLateEclipseKeyROCK(qComments, nTrans, nTransKey, qOKF)
+        If qROCKTAB_G Or qROCKTABH_G Or qOVERBURD_G Then TransLateEclipseKeysROCK(qComments, nTrans, nTransKey, qOKF)
+        TransLateEclipseKeyROCKNUM(qComments, nTrans, nTransKey, qOKF)
+
+        qOK = True
+
+Exit_Err_:  ' Error Handling
+        Exit Sub
+Err_:
+        DataImporterDebug("DEBUG", ErrorToString() & " in regionsProcessor - processEclipseKeysROCK", qOKF)
         Resume Exit_Err_
 
     End Sub

@@ -1125,6 +1125,36 @@ ErrorHandler:
         Resume ExitPoint
     End Sub
 
+    ''' <summary>
+    ''' Translates a recorded DENSITY or GRAVITY; with API tracking through the API path, which fills
+    ''' what the later API tables read.
+    ''' </summary>
+    Public Sub processEclipseKeysDENSITY(ByRef qComments As Boolean, ByRef nTrans As Integer, ByRef nTransKey As Integer, ByRef qOK As Boolean)
+        qOK = False
+        On Error GoTo ErrorHandler
+        Dim q As Boolean
+        Dim zKey As String = ""
+        Dim iPos As Integer
+        If qDENSITY_G Then
+            zKey = "DENSITY" : iPos = iDENSITYKey_G
+        ElseIf qGRAVITY_G Then
+            zKey = "GRAVITY" : iPos = iGRAVITYKey_G
+        End If
+        If zKey <> "" Then
+            If QAPITRACK_G Then
+                Call TransLateEclipseKeysAPIDENSITY(qComments, zKey, iPos, nTrans, nTransKey, q)
+            Else
+                Call TransLateEclipseKeysDENSITY(qComments, zKey, iPos, nTrans, nTransKey, q)
+            End If
+        End If
+        qOK = True
+ExitPoint:
+        Exit Sub
+ErrorHandler:
+        DataImporterDebug("DEBUG", ErrorToString() & " in SolutionProcessor - processEclipseKeysDENSITY", q)
+        Resume ExitPoint
+    End Sub
+
     Public Function checkIfDualPoroSOLUTIONArray(ByRef zKey As String) As Boolean
         On Error GoTo ErrorHandler
         Dim q As Boolean = False

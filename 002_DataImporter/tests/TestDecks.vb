@@ -11,6 +11,17 @@ Friend Module TestDecks
         Return Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "decks", name)
     End Function
 
+    ''' <summary>
+    ''' BASIC.DATA with text added after the named keyword lines; pairs of keyword, text.
+    ''' </summary>
+    Public Function Deck(ParamArray inserts As String()) As String
+        Dim lines As New List(Of String)(File.ReadAllLines(DeckPath("BASIC.DATA")))
+        For i As Integer = 0 To inserts.Length - 1 Step 2
+            lines.Insert(lines.IndexOf(inserts(i)) + 1, inserts(i + 1))
+        Next
+        Return String.Join(vbLf, lines) & vbLf
+    End Function
+
     ''' <summary>Translates text as a deck; returns the written IMEX deck.</summary>
     Public Function TranslateText(deckText As String, Optional qNulls As Boolean = True) As String
         Dim dir As String = Path.Combine(Path.GetTempPath(), "di-" & Guid.NewGuid().ToString("N"))
