@@ -8,12 +8,6 @@ Module Pending
     End Sub
     Public Sub processEclipseKeysRELPERM(ByRef qComments As Boolean, ByRef nTrans As Integer, ByRef nTransKey As Integer, ByRef qOK As Boolean)
     End Sub
-    Public Sub processEclipsePLYVISCTable(ByRef nRegn As Integer, ByRef qOK As Boolean)
-    End Sub
-    Public Sub processEclipsePLYROCKTable(ByRef nRegn As Integer, ByRef qOK As Boolean)
-    End Sub
-    Public Sub processEclipsePLYADSTable(ByRef nRegn As Integer, ByRef qOK As Boolean)
-    End Sub
     Public Sub TransLateEclipseKeyWELSPECS(ByRef qComments As Boolean, ByRef zKey As String, ByRef iPos As Integer, ByRef nTrans As Integer, ByRef nTransKey As Integer, ByRef qOK As Boolean)
     End Sub
     Public Sub TransLateEclipseKeyNEWCOMPDAT(ByRef qComments As Boolean, ByRef zKey As String, ByRef iPos As Integer, ByRef nTrans As Integer, ByRef nTransKey As Integer, ByRef qOK As Boolean)

@@ -1126,6 +1126,114 @@ ErrorHandler:
     End Sub
 
     ''' <summary>
+    ''' Writes the PLYVISC table of region nRegn (polymer concentration, water viscosity multiplier)
+    ''' as the IMEX mixing table. Only region 1 is translated, as the caller tells the user.
+    ''' </summary>
+    Public Sub processEclipsePLYVISCTable(ByRef nRegn As Integer, ByRef qOK As Boolean)
+        qOK = False
+        On Error GoTo ErrorHandler
+        Dim zPLY(,) As String = New String(0, 0) {}
+        Dim qDone As Boolean
+        If nRegn = 1 Then
+            If getPolymerTable(iPLYVISCKey_G, nRegn, iPLYVISC_AG, zPLY) Then
+                writePolymerTable("PMIX *TABLE", zPLY)
+            End If
+        End If
+        qOK = True
+ExitPoint:
+        Exit Sub
+ErrorHandler:
+        DataImporterDebug("DEBUG", ErrorToString() & " in SolutionProcessor - processEclipsePLYVISCTable", qDone)
+        Resume ExitPoint
+    End Sub
+
+    ''' <summary>
+    ''' Writes the PLYROCK record of region nRegn as one row of the IMEX polymer rock table:
+    ''' permeability 1 (one row applies to all), accessible pore volume (1 - dead pore space),
+    ''' residual resistance factor, maximum adsorption and residual adsorption (the maximum when
+    ''' the adsorption index is 2, no desorption; else 0). Adsorption is per mass of rock, turned
+    ''' into per volume with the rock density, which is kept in Rock_Density for PLYADS. Only
+    ''' region 1 is translated, as the caller tells the user; a region past the recorded tables
+    ''' writes nothing.
+    ''' </summary>
+    Public Sub processEclipsePLYROCKTable(ByRef nRegn As Integer, ByRef qOK As Boolean)
+        qOK = False
+        On Error GoTo ErrorHandler
+        Dim zPLY(,) As String = New String(0, 0) {}
+        Dim qDone As Boolean
+        Dim dMaxAds As Double
+        If nRegn = 1 Then
+            If getPolymerTable(iPLYROCKKey_G, nRegn, iPLYROCK_AG, zPLY) Then
+                Rock_Density = Val(zPLY(2, 0))
+                dMaxAds = Val(zPLY(4, 0)) * Rock_Density
+                Dim zRow(4, 0) As String
+                zRow(0, 0) = "1"
+                zRow(1, 0) = (1 - Val(zPLY(0, 0))).ToString()
+                zRow(2, 0) = zPLY(1, 0)
+                zRow(3, 0) = dMaxAds.ToString()
+                zRow(4, 0) = If(Val(zPLY(3, 0)) = 2, dMaxAds, 0).ToString()
+                writePolymerTable("PPERM", zRow)
+            End If
+        End If
+        qOK = True
+ExitPoint:
+        Exit Sub
+ErrorHandler:
+        DataImporterDebug("DEBUG", ErrorToString() & " in SolutionProcessor - processEclipsePLYROCKTable", qDone)
+        Resume ExitPoint
+    End Sub
+
+    ''' <summary>
+    ''' Writes the PLYADS table of region nRegn (polymer concentration, adsorbed polymer per mass of
+    ''' rock) as the IMEX adsorption table, adsorption per volume through the rock density that
+    ''' PLYROCK set. Only region 1 is translated, as the caller tells the user.
+    ''' </summary>
+    Public Sub processEclipsePLYADSTable(ByRef nRegn As Integer, ByRef qOK As Boolean)
+        qOK = False
+        On Error GoTo ErrorHandler
+        Dim zPLY(,) As String = New String(0, 0) {}
+        Dim dAds() As Double = New Double(0) {}
+        Dim qDone As Boolean
+        If nRegn = 1 Then
+            If getPolymerTable(iPLYADSKey_G, nRegn, iPLYADS_AG, zPLY) Then
+                getTableColumnValues(zPLY, 2, dAds, qDone)
+                For i As Integer = 0 To dAds.Length - 1
+                    dAds(i) = dAds(i) * Rock_Density
+                Next i
+                putTableColumnValues(dAds, 2, zPLY, qDone)
+                writePolymerTable("PADSORP", zPLY)
+            End If
+        End If
+        qOK = True
+ExitPoint:
+        Exit Sub
+ErrorHandler:
+        DataImporterDebug("DEBUG", ErrorToString() & " in SolutionProcessor - processEclipsePLYADSTable", qDone)
+        Resume ExitPoint
+    End Sub
+
+    ''' <summary>
+    ''' Reads table nRegn of a recorded polymer keyword; False when the deck holds no such table.
+    ''' </summary>
+    Private Function getPolymerTable(ByVal iKey As Integer, ByVal nRegn As Integer, ByRef iTab(,) As Integer, ByRef zPLY(,) As String) As Boolean
+        Dim ncolumn, ncolumn_gor, ncolumn_Num, INUM, ipos As Integer
+        Dim qkeyword As Boolean = False
+        Dim qDone As Boolean
+        getEclipseTable(iKey, nRegn, 1, True, iTab, zEclipse_AG, INUM, ipos, zPLY, ncolumn, ncolumn_gor, ncolumn_Num, qkeyword, qDone)
+        getPolymerTable = qDone
+    End Function
+
+    ''' <summary>
+    ''' Writes the IMEX table name, then the table, in the section the name belongs to.
+    ''' </summary>
+    Private Sub writePolymerTable(ByVal zName As String, ByRef zTable(,) As String)
+        Dim IMEXSect As Integer
+        Dim qDone As Boolean
+        TransLateTableName(zName, IMEXSect, qDone)
+        TransLateTable(zTable, UBound(zTable, 2) + 1, UBound(zTable, 1) + 1, IMEXSect, qDone)
+    End Sub
+
+    ''' <summary>
     ''' Translates a recorded DENSITY or GRAVITY; with API tracking through the API path, which fills
     ''' what the later API tables read.
     ''' </summary>
