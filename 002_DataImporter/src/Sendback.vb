@@ -52,11 +52,12 @@ Public Class sendback
     End Sub
 
     Public Async Function PingHomeAsync() As Task(Of Boolean)
+        Return Await PerformSendback()
     End Function
 
     Public Sub SendbackSYVOLIA(ByRef qok As Boolean)
         Dim params As New Collections.Specialized.NameValueCollection
-        Dim url = "https://www.vendor.example/dataimporter.php"
+        Dim url = ServerUrl("https://www.vendor.example/dataimporter.php")
 
         If ISDirExist(Sendbackfolder) = False Then
             My.Computer.FileSystem.CreateDirectory(Sendbackfolder)

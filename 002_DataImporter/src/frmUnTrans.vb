@@ -77,7 +77,7 @@ Friend Class frmUnTrans
         Dim nvc As System.Collections.Specialized.NameValueCollection = New System.Collections.Specialized.NameValueCollection()
         Dim qUploaded As Boolean
 
-        Dim zURL As String = "https://www.uploads.example/dataimporter.php"
+        Dim zURL As String = sendback.ServerUrl("https://www.uploads.example/dataimporter.php")
 
         If Not ISDirExist(Sendbackfolder) Then
             My.Computer.FileSystem.CreateDirectory(Sendbackfolder)

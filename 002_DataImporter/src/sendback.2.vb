@@ -30,9 +30,19 @@ Partial Public Class sendback
         Dim httpClient As HttpClient = New HttpClient()
         Dim content As FormUrlEncodedContent = New FormUrlEncodedContent(_params)
 
-        Dim response As HttpResponseMessage = Await httpClient.PostAsync("https://telemetry.example/dataimporter.php", content)
+        Dim response As HttpResponseMessage = Await httpClient.PostAsync(ServerUrl("https://telemetry.example/dataimporter.php"), content)
         Dim reply As String = Await response.Content.ReadAsStringAsync()
 
         Return response.IsSuccessStatusCode
+    End Function
+
+    ''' <summary>
+    ''' With the environment variable DATAIMPORTER_SERVER set (e.g. http://127.0.0.1:8080), a server
+    ''' URL keeps its path and goes to that server instead; without it the URL stays as written.
+    ''' </summary>
+    Friend Shared Function ServerUrl(ByVal url As String) As String
+        Dim server As String = Environment.GetEnvironmentVariable("DATAIMPORTER_SERVER")
+        If String.IsNullOrEmpty(server) Then Return url
+        Return server.TrimEnd("/"c) & New Uri(url).AbsolutePath
     End Function
 End Class
