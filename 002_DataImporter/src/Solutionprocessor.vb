@@ -1135,7 +1135,7 @@ ErrorHandler:
         Dim zPLY(,) As String = New String(0, 0) {}
         Dim qDone As Boolean
         If nRegn = 1 Then
-            If getPolymerTable(iPLYVISCKey_G, nRegn, iPLYVISC_AG, zPLY) Then
+            If readTable(iPLYVISCKey_G, nRegn, iPLYVISC_AG, zPLY) Then
                 writePolymerTable("PMIX *TABLE", zPLY)
             End If
         End If
@@ -1163,7 +1163,7 @@ ErrorHandler:
         Dim qDone As Boolean
         Dim dMaxAds As Double
         If nRegn = 1 Then
-            If getPolymerTable(iPLYROCKKey_G, nRegn, iPLYROCK_AG, zPLY) Then
+            If readTable(iPLYROCKKey_G, nRegn, iPLYROCK_AG, zPLY) Then
                 Rock_Density = Val(zPLY(2, 0))
                 dMaxAds = Val(zPLY(4, 0)) * Rock_Density
                 Dim zRow(4, 0) As String
@@ -1195,7 +1195,7 @@ ErrorHandler:
         Dim dAds() As Double = New Double(0) {}
         Dim qDone As Boolean
         If nRegn = 1 Then
-            If getPolymerTable(iPLYADSKey_G, nRegn, iPLYADS_AG, zPLY) Then
+            If readTable(iPLYADSKey_G, nRegn, iPLYADS_AG, zPLY) Then
                 getTableColumnValues(zPLY, 2, dAds, qDone)
                 For i As Integer = 0 To dAds.Length - 1
                     dAds(i) = dAds(i) * Rock_Density
@@ -1211,17 +1211,6 @@ ErrorHandler:
         DataImporterDebug("DEBUG", ErrorToString() & " in SolutionProcessor - processEclipsePLYADSTable", qDone)
         Resume ExitPoint
     End Sub
-
-    ''' <summary>
-    ''' Reads table nRegn of a recorded polymer keyword; False when the deck holds no such table.
-    ''' </summary>
-    Private Function getPolymerTable(ByVal iKey As Integer, ByVal nRegn As Integer, ByRef iTab(,) As Integer, ByRef zPLY(,) As String) As Boolean
-        Dim ncolumn, ncolumn_gor, ncolumn_Num, INUM, ipos As Integer
-        Dim qkeyword As Boolean = False
-        Dim qDone As Boolean
-        getEclipseTable(iKey, nRegn, 1, True, iTab, zEclipse_AG, INUM, ipos, zPLY, ncolumn, ncolumn_gor, ncolumn_Num, qkeyword, qDone)
-        getPolymerTable = qDone
-    End Function
 
     ''' <summary>
     ''' Writes the IMEX table name, then the table, in the section the name belongs to.

@@ -361,6 +361,7 @@ errorhandler:
             If qdef Then putTableColumn(zCol, i, zTable, qX)
         Next i
 
+        qOK = True
 finish:
         Exit Sub
 errorhandler:

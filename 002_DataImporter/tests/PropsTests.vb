@@ -2,7 +2,7 @@ Imports Xunit
 
 Public Class PropsTests
     ''' <summary>
-    ''' ROCK, DENSITY and a PROPS array reach the IMEX deck, the array after the rel-perm tables.
+    ''' ROCK, DENSITY and a PROPS array reach the IMEX deck, the array after the rel-perm tables (*SWT).
     ''' </summary>
     <Fact>
     Public Sub RockDensityAndArrayAreTranslated()
@@ -15,7 +15,7 @@ Public Class PropsTests
         Assert.Matches("\*DENSITY \*GAS 0\.9", dat)
         Assert.Matches("\*DENSITY \*WATER 1000", dat)
         Assert.Matches("\*BSWCON \*ALL\s+12\*0\.2", dat)
-        Assert.True(dat.IndexOf("*BSWCON") > dat.IndexOf("*ROCKFLUID"))
+        Assert.True(dat.IndexOf("*BSWCON") > dat.IndexOf("*SWT"))
     End Sub
 
     ''' <summary>
