@@ -6,7 +6,8 @@ Partial Module Eclipse2ImexSCHEDULE
     ''' </summary>
     ''' <param name="zKey">Eclipse keyword</param>
     ''' <param name="nTransKey">no. translated keywords in section</param>
-    Sub TransLateEclipseKeyCOMPDAT(ByRef qComments As Boolean, ByRef zKey As String, ByRef iPos As Integer, ByRef nTrans As Integer, ByRef nTransKey As Integer, ByRef qOK As Boolean)
+    ''' <param name="qNewStore">store each layer through UpdateNEWPerfList (TransLateEclipseKeyNEWCOMPDAT)</param>
+    Sub TransLateEclipseKeyCOMPDAT(ByRef qComments As Boolean, ByRef zKey As String, ByRef iPos As Integer, ByRef nTrans As Integer, ByRef nTransKey As Integer, ByRef qOK As Boolean, Optional ByVal qNewStore As Boolean = False)
 
         ' qOK becomes True only when every record has been processed without an error.
         qOK = False
@@ -427,14 +428,22 @@ Partial Module Eclipse2ImexSCHEDULE
                                     Select Case zKey
 
                                         Case "COMPDAT"
-                                            Call UpdatePerfList(zWell, zD_S, zD_Layer, zRow, aEDat(5 + JTW), aEDat(7 + JTW), aEDat(6 + JTW), aEDat(9 + JTW), zComment, zOptions, zGeometry, zPerf, zRes, zLayer, "", "", "")
+                                            If qNewStore Then
+                                                Call UpdateNEWPerfList(zWell, zD_S, zD_Layer, zRow, aEDat(5 + JTW), aEDat(7 + JTW), aEDat(6 + JTW), aEDat(9 + JTW), zComment, zOptions, zGeometry, zPerf, zRes, zD_Diam, aEDat(10 + JTW), "", zLayer, "", "", "")
+                                            Else
+                                                Call UpdatePerfList(zWell, zD_S, zD_Layer, zRow, aEDat(5 + JTW), aEDat(7 + JTW), aEDat(6 + JTW), aEDat(9 + JTW), zComment, zOptions, zGeometry, zPerf, zRes, zLayer, "", "", "")
+                                            End If
 
                                         Case "COMPDATL"
                                             ' For LGR cells, the values in LGR_To_Global are
                                             ' passed as the cell, and the local I, J and K go in
                                             ' the trailing arguments. COMPDAT passes empty strings
                                             ' there.
-                                            Call UpdatePerfList(zWell, LGR_To_Global(0), LGR_To_Global(1), LGR_To_Global(2), aEDat(5 + JTW), aEDat(7 + JTW), aEDat(6 + JTW), aEDat(9 + JTW), zComment, zOptions, zGeometry, zPerf, zRes, zLayer, zD_S, zD_Layer, zRow)
+                                            If qNewStore Then
+                                                Call UpdateNEWPerfList(zWell, LGR_To_Global(0), LGR_To_Global(1), LGR_To_Global(2), aEDat(5 + JTW), aEDat(7 + JTW), aEDat(6 + JTW), aEDat(9 + JTW), zComment, zOptions, zGeometry, zPerf, zRes, zD_Diam, aEDat(10 + JTW), "", zLayer, zD_S, zD_Layer, zRow)
+                                            Else
+                                                Call UpdatePerfList(zWell, LGR_To_Global(0), LGR_To_Global(1), LGR_To_Global(2), aEDat(5 + JTW), aEDat(7 + JTW), aEDat(6 + JTW), aEDat(9 + JTW), zComment, zOptions, zGeometry, zPerf, zRes, zLayer, zD_S, zD_Layer, zRow)
+                                            End If
 
                                     End Select
 

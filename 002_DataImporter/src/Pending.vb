@@ -6,12 +6,4 @@ Module Pending
     End Sub
     Public Sub processExtendedEclipseTable(ByRef zExt(,) As String, ByRef zSat(,) As String, ByRef zOther(,) As String, ByRef qOK As Boolean)
     End Sub
-    Public Sub TransLateEclipseKeyWELSPECS(ByRef qComments As Boolean, ByRef zKey As String, ByRef iPos As Integer, ByRef nTrans As Integer, ByRef nTransKey As Integer, ByRef qOK As Boolean)
-    End Sub
-    Public Sub TransLateEclipseKeyNEWCOMPDAT(ByRef qComments As Boolean, ByRef zKey As String, ByRef iPos As Integer, ByRef nTrans As Integer, ByRef nTransKey As Integer, ByRef qOK As Boolean)
-    End Sub
-    Public Sub TransLateEclipseKeyWCUTBACK(ByRef qComments As Boolean, ByRef iPos As Integer, ByRef nTrans As Integer, ByRef nTransKey As Integer, ByRef qOK As Boolean)
-    End Sub
-    Public Sub OutputOperateList(ByRef qOK As Boolean)
-    End Sub
 End Module

@@ -44,6 +44,17 @@ Friend Module TestDecks
         End SyncLock
     End Function
 
+    ''' <summary>Asserts that the texts stand in the deck in this order.</summary>
+    Public Sub AssertInOrder(dat As String, ParamArray texts As String())
+        Dim at As Integer = 0
+        dat = dat.Replace(vbCr, "")
+        For Each text As String In texts
+            Dim found As Integer = dat.IndexOf(text, at, StringComparison.Ordinal)
+            Xunit.Assert.True(found >= 0, text & " missing or out of order")
+            at = found
+        Next
+    End Sub
+
     Public Sub StartBehindLicence()
         Dim q As Boolean
         InitClasses(q)

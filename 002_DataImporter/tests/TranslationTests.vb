@@ -10,14 +10,9 @@ Public Class TranslationTests
     <Fact>
     Public Sub DeckTranslatesInImexSectionOrder()
         Dim dat As String = TranslateText(File.ReadAllText(DeckPath("BASIC.DATA")))
-        Dim order As String() = {"RESULTS SIMULATOR IMEX", "*INUNIT *SI", vbLf & "*GRID *VARI 3 2 2", "*DI *IVAR", "*POR *ALL", "*PERMK *ALL",
-                                 vbLf & "*MODEL *BLACKOIL", vbLf & "*INITIAL", "*REFPRES 20000", vbLf & "*NUMERICAL", vbLf & "*RUN", "*DATE 2020 1 1", "*TIME 30", "*STOP"}
-        Dim at As Integer = 0
-        For Each token As String In order
-            Dim found As Integer = dat.Replace(vbCr, "").Replace("*GRID  *VARI", "*GRID *VARI").IndexOf(token, at, StringComparison.Ordinal)
-            Assert.True(found >= 0, token & " missing or out of order")
-            at = found
-        Next
+        AssertInOrder(dat.Replace("*GRID  *VARI", "*GRID *VARI"), "RESULTS SIMULATOR IMEX", "*INUNIT *SI", vbLf & "*GRID *VARI 3 2 2", "*DI *IVAR", "*POR *ALL",
+                      "*PERMK *ALL", vbLf & "*MODEL *BLACKOIL", vbLf & "*INITIAL", "*REFPRES 20000", vbLf & "*NUMERICAL", vbLf & "*RUN",
+                      "*DATE 2020 1 1", "*TIME 30", "*STOP")
         Assert.Equal("UNKNOWN", UnTranslatedReason("NUPCOL"))
         Assert.Equal("NULL", UnTranslatedReason("NOECHO"))
         Assert.Null(UnTranslatedReason("OIL"))

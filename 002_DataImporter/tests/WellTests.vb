@@ -1,0 +1,47 @@
+Imports Xunit
+
+Public Class WellTests
+    ''' <summary>
+    ''' Two producers (completed through a name pattern with defaulted I and J) and an injector:
+    ''' each *WELL, its *OPERATE and *MONITOR lines and *PERF rows with the deck's cells before
+    ''' the next time card, then the shut-in and the later time cards in order.
+    ''' </summary>
+    <Fact>
+    Public Sub WellsReachTheRunSection()
+        Dim dat As String = TranslateText(Deck("SCHEDULE",
+            "WELSPECS" & vbLf & " 'PROD1' 'G1' 1 1 2000 'OIL' /" & vbLf & " 'PROD2' 'G1' 3 2 1* 'OIL' /" & vbLf & " 'INJ1' 'G2' 2 1 2000 'WATER' /" & vbLf & "/" & vbLf &
+            "COMPDAT" & vbLf & " 'PROD*' 2* 1 2 'OPEN' 1* 1* 0.2 /" & vbLf & " 'INJ1' 2 1 1 2 'OPEN' 1* 1* 0.2 /" & vbLf & "/" & vbLf &
+            "WCONPROD" & vbLf & " 'PROD1' 'OPEN' 'ORAT' 1000 4* 100 /" & vbLf & " 'PROD2' 'OPEN' 'ORAT' 800 4* 100 /" & vbLf & "/" & vbLf &
+            "WCONINJE" & vbLf & " 'INJ1' 'WATER' 'OPEN' 'RATE' 1500 1* 400 /" & vbLf & "/" & vbLf &
+            "WCUTBACK" & vbLf & " 'PROD1' 0.8 /" & vbLf & "/" & vbLf &
+            "DATES" & vbLf & " 1 MAR 2020 /" & vbLf & "/" & vbLf &
+            "WELOPEN" & vbLf & " 'PROD2' 'SHUT' /" & vbLf & "/"))
+        AssertInOrder(dat, "*WELL 'PROD1' *ATTACHTO 'G1'", "*BHPDEPTH 'PROD1' 2000.0", "*WELL 'PROD2' *ATTACHTO 'G1'", "*WELL 'INJ1' *ATTACHTO 'G2'",
+                      "*PRODUCER 'PROD1'", "*OPERATE *MAX *STO 1000", "*OPERATE *MIN *BHP 10000", "*MONITOR *MAX *WCUT 0.8 *SHUTIN",
+                      "*PERF *GEOA  'PROD1'", " 1 1 1 1.0", " 1 1 2 1.0", "*OPEN 'PROD1'",
+                      "*PRODUCER 'PROD2'", " 3 2 1 1.0", " 3 2 2 1.0", "*INJECTOR *MOBWEIGHT 'INJ1'", "*INCOMP *WATER", "*OPERATE *MAX *STW 1500",
+                      " 2 1 1 1.0", " 2 1 2 1.0", "*OPEN 'INJ1'", "*DATE 2020 3 1", "*SHUTIN 'PROD2'", "*TIME 70", "*TIME 90", "*STOP")
+    End Sub
+
+    ''' <summary>WELSPECL and COMPDATL in a CARFIN give refined-cell *PERF rows.</summary>
+    <Fact>
+    Public Sub LocalGridWellIsPerforatedInRefinedCells()
+        Dim dat As String = TranslateText(Deck("DISGAS", "LGR" & vbLf & " 1 100 /",
+                                               "NOECHO", "CARFIN" & vbLf & " 'LGR1' 1 2 1 1 1 2 4 2 4 /" & vbLf & "ENDFIN",
+                                               "SCHEDULE", "WELSPECL" & vbLf & " 'P1' 'G1' 'LGR1' 2 1 2000 'OIL' /" & vbLf & "/" & vbLf &
+                                                           "COMPDATL" & vbLf & " 'P1' 'LGR1' 2 1 1 2 'OPEN' /" & vbLf & "/" & vbLf &
+                                                           "WCONPROD" & vbLf & " 'P1' 'OPEN' 'ORAT' 1000 4* 100 /" & vbLf & "/"))
+        AssertInOrder(dat, "*WELL 'P1' *ATTACHTO 'G1'", "*PERF *GEOA  'P1'", " 1 1 1 / 2 1 1 1.0", " 1 1 1 / 2 1 2 1.0", "*OPEN 'P1'")
+    End Sub
+
+    ''' <summary>In dual porosity, COMPDAT layers of the lower half are fracture cells.</summary>
+    <Fact>
+    Public Sub DualPorosityPerforationsAreFractureCells()
+        Dim dat As String = TranslateText(Deck("DISGAS", "DUALPORO", "NOECHO", "SIGMAV" & vbLf & " 24*0.1 /",
+                                               "SCHEDULE", "WELSPECS" & vbLf & " 'P1' 'G1' 1 1 2000 'OIL' /" & vbLf & "/" & vbLf &
+                                                           "COMPDAT" & vbLf & " 'P1' 2* 3 4 'OPEN' /" & vbLf & "/" & vbLf &
+                                                           "WCONPROD" & vbLf & " 'P1' 'OPEN' 'ORAT' 1000 4* 100 /" & vbLf & "/").
+                                          Replace(" 3 2 2 /", " 3 2 4 /").Replace("12*", "24*").Replace("6*10 6*20", "12*10 12*20"))
+        AssertInOrder(dat, "*DUALPOR", "*PERF *GEOA  'P1'", " 1 1 1 FR 1.0", " 1 1 2 FR 1.0", "*OPEN 'P1'")
+    End Sub
+End Class
