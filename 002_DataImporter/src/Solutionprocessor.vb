@@ -1289,4 +1289,270 @@ ErrorHandler:
         DataImporterDebug("DEBUG", ErrorToString() & " in Solutionprocessor - checkifSOLUTIONSpecialArray", q)
         Resume ExitPoint
     End Function
+    ''' <summary>
+    ''' Splits an extended PVTO or PVTG table, as getEclipseTable type 2 returns it (each record's
+    ''' first row full, its undersaturated rows following with column 1 empty), into the saturated
+    ''' table (one row per record, columns in input order) and the undersaturated rows with column 1
+    ''' filled down from their record. Only locals are used: it runs on worker threads.
+    ''' </summary>
+    Public Sub processExtendedEclipseTable(ByRef zExt(,) As String, ByRef zSat(,) As String, ByRef zOther(,) As String, ByRef qOK As Boolean)
+        qOK = False
+        On Error GoTo ErrorHandler
+        Dim nCols As Integer = UBound(zExt, 1) + 1
+        Dim nRows As Integer = UBound(zExt, 2) + 1
+        Dim nSat As Integer = 0
+        Dim r, c, iSat, iUnder As Integer
+        Dim zLead As String = ""
+        Dim qDone As Boolean
+        For r = 0 To nRows - 1
+            If Not String.IsNullOrEmpty(zExt(0, r)) Then nSat = nSat + 1
+        Next r
+        Dim zS(nCols - 1, nSat - 1) As String
+        Dim zU(nCols - 1, nRows - nSat - 1) As String
+        For r = 0 To nRows - 1
+            If Not String.IsNullOrEmpty(zExt(0, r)) Then
+                zLead = zExt(0, r)
+                For c = 0 To nCols - 1
+                    zS(c, iSat) = zExt(c, r)
+                Next c
+                iSat = iSat + 1
+            Else
+                For c = 0 To nCols - 1
+                    zU(c, iUnder) = zExt(c, r)
+                Next c
+                zU(0, iUnder) = zLead
+                iUnder = iUnder + 1
+            End If
+        Next r
+        zSat = zS
+        zOther = zU
+        qOK = True
+ExitPoint:
+        Exit Sub
+ErrorHandler:
+        DataImporterDebug("DEBUG", ErrorToString() & " in SolutionProcessor - processExtendedEclipseTable", qDone)
+        Resume ExitPoint
+    End Sub
+
+    ''' <summary>
+    ''' Builds the IMEX fluid tables of every PVT region and writes them. Oil comes from PVTO, PVCO,
+    ''' PVDO or PVCDO, gas from PVDG, PVZG or PVTG; both are resampled onto one pressure column and
+    ''' mapped with getTableRules into *PVTVO (PVTO with PVTG), *PVTG (gas and water only) or *PVT,
+    ''' then converted with validateTable. The undersaturated branches of PVTO and PVTG give the
+    ''' *BOT/*VOT and *BGUST/*VGUST tables, and PVCO's compressibility the *COT table. With API
+    ''' tracking the oil tables are also kept in zPVO_G, in PVCO order, and the tables are written by
+    ''' TransLateAPITABLES.
+    ''' </summary>
+    Public Sub processEclipseKeysPVT(ByRef qComments As Boolean, ByRef nTrans As Integer, ByRef nTransKey As Integer, ByRef qOK As Boolean)
+        qOK = False
+        On Error GoTo ErrorHandler
+        Dim q As Boolean
+        Dim iHead As Integer
+        Dim zTables() As String = New String(0) {}
+        Dim zGasTables() As String = New String(0) {}
+        Dim zSaltTables() As String = New String(0) {}
+        Dim iPVT(,) As Integer = New Integer(6, 0) {}
+        Dim iGas(,) As Integer = New Integer(6, 0) {}
+        Dim iCOT(,) As Integer = New Integer(6, 0) {}
+        Dim iBOT(,) As Integer = New Integer(6, 0) {}
+        Dim iVOT(,) As Integer = New Integer(6, 0) {}
+        Dim iBGUST(,) As Integer = New Integer(6, 0) {}
+        Dim iVGUST(,) As Integer = New Integer(6, 0) {}
+        Dim iPVTWSALT(,) As Integer = New Integer(6, 0) {}
+        Dim zOil(,) As String = New String(0, 0) {}
+        Dim zOilUnder(,) As String = New String(0, 0) {}
+        Dim zGas(,) As String = New String(0, 0) {}
+        Dim zGasUnder(,) As String = New String(0, 0) {}
+        Dim zOilKey As String = If(qPVTO_G, "PVTO", If(qPVCO_G, "PVCO", If(qPVDO_G, "PVDO", If(qPVCDO_G, "PVCDO", ""))))
+        Dim zGasKey As String = If(qPVDG_G, "PVDG", If(qPVZG_G, "PVZG", If(qPVTG_G, "PVTG", "")))
+        Dim zName As String = "PVT"
+        If qPVTO_G And qPVTG_G Then
+            zName = "PVTVO"
+        ElseIf Not QPHASE_AG(0) And (qPVDG_G Or qPVZG_G) Then
+            zName = "PVTG"
+        End If
+        nCOT_G = 0 : nBOT_G = 0 : nVOT_G = 0 : nBGUST_G = 0 : nVGUST_G = 0
+        If QAPITRACK_G Then
+            ReDim zPVO_G(0)
+            ReDim iPVO_G(6, 0)
+        End If
+
+        For n As Integer = 1 To NTPVT_G
+            Dim qHaveOil As Boolean = zOilKey <> "" And zName <> "PVTG"
+            Dim qHaveGas As Boolean = zGasKey <> ""
+            If qHaveOil Then qHaveOil = readFluidTable(zOilKey, n, zOil, zOilUnder)
+            If qHaveGas Then qHaveGas = readFluidTable(zGasKey, n, zGas, zGasUnder)
+            ' A PVTO or PVTG record needs all four columns; a short first row narrows the table.
+            For Each zKey As String In New String() {"PVTO", "PVTG"}
+                If (qHaveOil And zOilKey = zKey AndAlso UBound(zOil, 1) < 3) Or (qHaveGas And zGasKey = zKey AndAlso UBound(zGas, 1) < 3) Then
+                    DataImporterDebug("DEBUG", "ERROR: " & zKey & " table " & n & " has a record with fewer than four columns, so PVT region " & n & " is not translated.", q)
+                    qHaveOil = False : qHaveGas = False
+                End If
+            Next
+
+            ' One pressure column: every oil and gas pressure, ascending.
+            Dim pressures As New SortedSet(Of Double)
+            If qHaveOil Then addColumn(pressures, zOil, If(zOilKey = "PVTO", 2, 1))
+            If qHaveGas Then addColumn(pressures, zGas, 1)
+            If pressures.Count = 0 Then Continue For
+            Dim dP() As Double = pressures.ToArray()
+            Dim nCols As Integer = If(zName = "PVTG", 3, If(zName = "PVTVO" Or zOilKey = "PVCO" Or zOilKey = "PVCDO", 7, 6))
+            Dim zOut(nCols - 1, dP.Length - 1) As String
+            putTableColumnValues(dP, 1, zOut, q)
+            If qHaveOil Then mapFluidTable(zOilKey, zName, If(zOilKey = "PVTO", 2, 1), dP, zOil, zOut)
+            If qHaveGas Then mapFluidTable(zGasKey, zName, 1, dP, zGas, zOut)
+
+            If QAPITRACK_G And qHaveOil Then
+                ' The oil table in PVCO column order (P, Rs, Bo, viscosity), as the API readers take
+                ' it, and converted for the *APIGRAD table.
+                Dim zPVCO(3, UBound(zOil, 2)) As String
+                Dim zAPIGRAD(3, UBound(zOil, 2)) As String
+                For r As Integer = 0 To UBound(zOil, 2)
+                    For c As Integer = 0 To 3
+                        zPVCO(c, r) = zOil(If(zOilKey = "PVTO" And c < 2, 1 - c, c), r)
+                        zAPIGRAD(c, r) = zPVCO(c, r)
+                    Next c
+                    zAPIGRAD(0, r) = convertValue("PRES", "", zUnits_G, Val(zPVCO(0, r))).ToString()
+                    zAPIGRAD(1, r) = convertValue("GOR", "", zUnits_G, Val(zPVCO(1, r))).ToString()
+                Next r
+                storeTableData("PVCO", zPVCO, n, n, iHead, iPVO_G, zPVO_G, q)
+                storeTableData("APIGRAD", zAPIGRAD, n, n, iHead, iPVT, zTables, q)
+            End If
+            validateTable(zName, zOut, q)
+            If QAPITRACK_G Then
+                storeTableData(zName, zOut, n, n, iHead, iGas, zGasTables, q)
+            ElseIf qHaveOil Or qHaveGas Then
+                storeTableData(zName, zOut, n, n, iHead, iPVT, zTables, q)
+            End If
+
+            ' Undersaturated branches: one table per saturated record that has one.
+            If qHaveOil And zOilKey = "PVTO" Then
+                storeUndersaturated("BOT", zOil, zOilUnder, 2, True, 3, n, nBOT_G, iBOT, zTables)
+                storeUndersaturated("VOT", zOil, zOilUnder, 2, True, 4, n, nVOT_G, iVOT, zTables)
+            ElseIf qHaveOil And zOilKey = "PVCO" Then
+                Dim zCOT(1, UBound(zOil, 2)) As String
+                For r As Integer = 0 To UBound(zOil, 2)
+                    zCOT(0, r) = convertValue("PRES", "", zUnits_G, Val(zOil(0, r))).ToString()
+                    zCOT(1, r) = (Val(zOil(4, r)) / convertValue("PRES", "", zUnits_G, 1.0)).ToString()
+                Next r
+                nCOT_G = nCOT_G + 1
+                storeTableData("COT", zCOT, nCOT_G, n, iHead, iCOT, zTables, q)
+            End If
+            If qHaveGas And zGasKey = "PVTG" Then
+                storeUndersaturated("BGUST", zGas, zGasUnder, 2, False, 3, n, nBGUST_G, iBGUST, zTables)
+                storeUndersaturated("VGUST", zGas, zGasUnder, 2, False, 4, n, nVGUST_G, iVGUST, zTables)
+            End If
+        Next n
+
+        If qPVTWSALT_G Then
+            If QAPITRACK_G Then
+                extractTableData(iPVTWSALTKey_G, 1, True, iPVTWSALT_AG, iHead, iPVTWSALT, zSaltTables, q)
+                ' The first record of each table: reference pressure and salt concentration. IMEX
+                ' takes the pressure as *REFPW; the concentration is kept as a comment.
+                ReDim zRefPressue(NTPVT_G - 1)
+                ReDim zRefConcentration(NTPVT_G - 1)
+                For n As Integer = 1 To NTPVT_G
+                    Dim zSalt(,) As String = New String(0, 0) {}
+                    If readTable(iPVTWSALTKey_G, n, iPVTWSALT_AG, zSalt) Then
+                        zRefPressue(n - 1) = "*REFPW " & convertValue("PRES", "", zUnits_G, Val(zSalt(0, 0))).ToString()
+                        zRefConcentration(n - 1) = "** reference salt concentration " & zSalt(1, 0)
+                    End If
+                Next n
+            Else
+                extractTableData(iPVTWSALTKey_G, 1, True, iPVTWSALT_AG, iHead, iPVTWSALT, zTables, q)
+            End If
+        End If
+
+        If QAPITRACK_G Then
+            Call TransLateAPITABLES(qComments, iPVT, iGas, qPVTW_G, iPVTWKey_G, qPVTWSALT_G, iPVTWSALT, zTables, zTables,
+                                    nBOT_G > 0, iBOT, nVOT_G > 0, iVOT, zGasTables, zSaltTables, nTrans, nTransKey, q)
+        Else
+            Call TransLatePVTTABLES(qComments, zName = "PVTVO", iPVT, zName = "PVTG", iPVT, zName = "PVT", iPVT,
+                                    nCOT_G > 0, iCOT, nBOT_G > 0, iBOT, nVOT_G > 0, iVOT, nBGUST_G > 0, iBGUST, nVGUST_G > 0, iVGUST,
+                                    qPVTW_G, iPVTWKey_G, qPVTWSALT_G, iPVTWSALT, zTables, nTrans, nTransKey, q)
+        End If
+
+        qOK = q
+ExitPoint:
+        Exit Sub
+ErrorHandler:
+        DataImporterDebug("DEBUG", ErrorToString() & " in SolutionProcessor - processEclipseKeysPVT", q)
+        Resume ExitPoint
+    End Sub
+
+    ''' <summary>
+    ''' Table n of a fluid keyword; PVTO and PVTG are split into their saturated table and their
+    ''' undersaturated rows. False when the deck holds no such table.
+    ''' </summary>
+    Private Function readFluidTable(ByVal zKey As String, ByVal n As Integer, ByRef zSat(,) As String, ByRef zUnder(,) As String) As Boolean
+        Dim zExt(,) As String = New String(0, 0) {}
+        Dim ncolumn, ncolumn_gor, ncolumn_Num, INUM, ipos As Integer
+        Dim qkeyword As Boolean = False
+        Dim q As Boolean
+        Select Case zKey
+            Case "PVTO"
+                getEclipseTable(iPVTOKey_G, n, 2, True, iPVTO_AG, zEclipse_AG, INUM, ipos, zExt, ncolumn, ncolumn_gor, ncolumn_Num, qkeyword, q)
+                If q Then processExtendedEclipseTable(zExt, zSat, zUnder, q)
+                Return q
+            Case "PVTG"
+                getEclipseTable(iPVTGKey_G, n, 2, True, iPVTG_AG, zEclipse_AG, INUM, ipos, zExt, ncolumn, ncolumn_gor, ncolumn_Num, qkeyword, q)
+                If q Then processExtendedEclipseTable(zExt, zSat, zUnder, q)
+                Return q
+            Case "PVCO" : Return readTable(iPVCOKey_G, n, iPVCO_AG, zSat)
+            Case "PVDO" : Return readTable(iPVDOKey_G, n, iPVDO_AG, zSat)
+            Case "PVCDO" : Return readTable(iPVCDOKey_G, n, iPVCDO_AG, zSat)
+            Case "PVDG" : Return readTable(iPVDGKey_G, n, iPVDG_AG, zSat)
+            Case "PVZG" : Return readTable(iPVZGKey_G, n, iPVZG_AG, zSat)
+        End Select
+        Return False
+    End Function
+
+    Private Sub addColumn(ByVal values As SortedSet(Of Double), ByRef zTable(,) As String, ByVal iCol As Integer)
+        For r As Integer = 0 To UBound(zTable, 2)
+            values.Add(Val(zTable(iCol - 1, r)))
+        Next r
+    End Sub
+
+    ''' <summary>
+    ''' Resamples a fluid table onto the pressure column dP and moves its columns into zOut by the
+    ''' getTableRules map of that keyword into the IMEX table zName.
+    ''' </summary>
+    Private Sub mapFluidTable(ByVal zKey As String, ByVal zName As String, ByVal iPresCol As Integer, ByRef dP() As Double, ByRef zTable(,) As String, ByRef zOut(,) As String)
+        Dim iColIn() As Integer = New Integer(0) {}
+        Dim iColOut() As Integer = New Integer(0) {}
+        Dim nRule As Integer
+        Dim q As Boolean
+        Dim zCopy(,) As String = CType(zTable.Clone(), String(,))
+        reSampleTable(dP, iPresCol, zCopy, zKey, q)
+        getTableRules(zKey, If(zName = "PVT", "", "*" & zName), iColIn, iColOut, nRule, q)
+        upDateTableColumns(iColIn, zCopy, iColOut, zOut, q)
+    End Sub
+
+    ''' <summary>
+    ''' Stores, for each saturated record with undersaturated rows, a table of column iXCol (a
+    ''' pressure, converted, when qPres) and the value of column iValCol: the saturated point first, then the
+    ''' undersaturated rows of that record.
+    ''' </summary>
+    Private Sub storeUndersaturated(ByVal zName As String, ByRef zSat(,) As String, ByRef zUnder(,) As String, ByVal iXCol As Integer, ByVal qPres As Boolean, ByVal iValCol As Integer,
+                                    ByVal nRegion As Integer, ByRef nTables As Integer, ByRef iTab(,) As Integer, ByRef zTables() As String)
+        Dim q As Boolean
+        Dim iHead As Integer
+        For s As Integer = 0 To UBound(zSat, 2)
+            Dim rows As New List(Of Integer)
+            For u As Integer = 0 To UBound(zUnder, 2)
+                If zUnder(0, u) = zSat(0, s) Then rows.Add(u)
+            Next u
+            If rows.Count = 0 Then Continue For
+            Dim zT(1, rows.Count) As String
+            zT(0, 0) = If(qPres, convertValue("PRES", "", zUnits_G, Val(zSat(iXCol - 1, s))).ToString(), zSat(iXCol - 1, s))
+            zT(1, 0) = zSat(iValCol - 1, s)
+            For k As Integer = 1 To rows.Count
+                zT(0, k) = If(qPres, convertValue("PRES", "", zUnits_G, Val(zUnder(iXCol - 1, rows(k - 1)))).ToString(), zUnder(iXCol - 1, rows(k - 1)))
+                zT(1, k) = zUnder(iValCol - 1, rows(k - 1))
+            Next k
+            nTables = nTables + 1
+            storeTableData(zName, zT, nTables, nRegion, iHead, iTab, zTables, q)
+        Next s
+    End Sub
+
 End Module
