@@ -5,7 +5,8 @@ Imports Xunit
 Public Class TranslationTests
     ''' <summary>
     ''' The IMEX dictionary puts the sections in IMEX order with the grid arrays, and the list of
-    ''' keywords not translated tells an unknown keyword from a null one.
+    ''' keywords not translated tells an unknown keyword from a null one, each echoed in its warning
+    ''' bracket.
     ''' </summary>
     <Fact>
     Public Sub DeckTranslatesInImexSectionOrder()
@@ -13,6 +14,9 @@ Public Class TranslationTests
         AssertInOrder(dat.Replace("*GRID  *VARI", "*GRID *VARI"), "RESULTS SIMULATOR IMEX", "*INUNIT *SI", vbLf & "*GRID *VARI 3 2 2", "*DI *IVAR", "*POR *ALL",
                       "*PERMK *ALL", vbLf & "*MODEL *BLACKOIL", vbLf & "*INITIAL", "*REFPRES 20000", vbLf & "*NUMERICAL", vbLf & "*RUN",
                       "*DATE 2020 1 1", "*TIME 30", "*STOP")
+        ' Each is echoed as comments inside the bracket of its warning type.
+        AssertInOrder(dat, "** WARNING: keyword not translated to IMEX", "** NUPCOL", "** END OF KEYWORD NOT TRANSLATED",
+                      "** NOTE: keyword has no effect in IMEX", "** NOECHO", "** END OF KEYWORD WITH NO EFFECT")
         Assert.Equal("UNKNOWN", UnTranslatedReason("NUPCOL"))
         Assert.Equal("NULL", UnTranslatedReason("NOECHO"))
         Assert.Null(UnTranslatedReason("OIL"))
