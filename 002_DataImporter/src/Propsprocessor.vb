@@ -111,7 +111,8 @@ ErrorHandler:
     ''' relative permeability model. SWOF, SGOF and SLGOF are taken as they stand; the family-2
     ''' keywords (SWFN, SGFN, SOF2, SOF3, SGWFN) are turned into SWOF- and SGOF-shaped tables
     ''' through getTableRules. With hysteresis the imbibition tables follow: one for each IMBNUM
-    ''' region (each saturation region without IMBNUM), the SWOF-shaped table of that number.
+    ''' region (each saturation region without IMBNUM), the SWOF-shaped table of that number in the
+    ''' *SWTI layout.
     ''' </summary>
     Public Sub processEclipseKeysRELPERM(ByRef qComments As Boolean, ByRef nTrans As Integer, ByRef nTransKey As Integer, ByRef qOK As Boolean)
         qOK = False
@@ -151,8 +152,19 @@ ErrorHandler:
         If QHYSTR_G Then
             Dim nImb As Integer = NTSFUN_G
             If qIMBNUM_G Then nImb = getRegionCount("IMBNUM")
+            Dim iColIn() As Integer = New Integer(0) {}
+            Dim iColOut() As Integer = New Integer(0) {}
+            Dim nRule As Integer
             For n As Integer = 1 To nImb
-                If getSaturationTable("SWOF", n, zSWOF) Then storeTableData("SWOFIMB", zSWOF, n, 0, iHead, iSWOFIMB, zTables, q)
+                If getSaturationTable("SWOF", n, zSWOF) Then
+                    ' The *SWTI layout: Sw, krow, krw, and Pcow in column 5.
+                    Dim zImb(4, UBound(zSWOF, 2)) As String
+                    getTableRules("SWOFIMBSWTI", "", iColIn, iColOut, nRule, q)
+                    upDateTableColumns(iColIn, zSWOF, iColOut, zImb, q)
+                    getTableRules("SWOFIMB", "", iColIn, iColOut, nRule, q)
+                    upDateTableColumns(iColIn, zSWOF, iColOut, zImb, q)
+                    storeTableData("SWOFIMB", zImb, n, 0, iHead, iSWOFIMB, zTables, q)
+                End If
             Next n
         End If
 

@@ -37,6 +37,13 @@ Public Class RelPermTests
         Assert.Matches("\*SWT(\s+\S+)*?\s+1\.0\s+1\s+0\s+0\s", dat)
     End Sub
 
+    ''' <summary>With hysteresis, each region also gets its imbibition table, *SWTI (Sw, krow, krw).</summary>
+    <Fact>
+    Public Sub HysteresisAddsImbibitionTables()
+        Dim dat As String = TranslateText(Deck(" 1 1 10 10 /", "SATOPTS" & vbLf & " HYSTER /", "PROPS", SWOF & vbLf & "REGIONS" & vbLf & "IMBNUM" & vbLf & " 12*1 /"))
+        AssertInOrder(dat, "*RPT 1", "*SWT", "*SWTI" & vbLf & "0.2  1.0  0.0", "0.6  0.2  0.3", "1.0  0.0  1.0")
+    End Sub
+
     Private Function Tables(dat As String) As String
         Dim m As Match = Regex.Match(dat, "\*RPT 1\s+(\*SGT[\s\S]*?)\s*\*\*\*\*")
         Return Regex.Replace(m.Groups(1).Value, "\s+", " ").Replace(".0 ", " ")
