@@ -156,7 +156,7 @@ ErrorHandler:
             Dim iColOut() As Integer = New Integer(0) {}
             Dim nRule As Integer
             For n As Integer = 1 To nImb
-                If getSaturationTable("SWOF", n, zSWOF) Then
+                If getSaturationTable(n, zSWOF) Then
                     ' The *SWTI layout: Sw, krow, krw, and Pcow in column 5.
                     Dim zImb(4, UBound(zSWOF, 2)) As String
                     getTableRules("SWOFIMBSWTI", "", iColIn, iColOut, nRule, q)
@@ -183,9 +183,9 @@ ErrorHandler:
     ''' Table n of a SWOF-shaped (Sw, krw, krow, Pcow) set: the deck's own SWOF when it has one,
     ''' else one built from the family-2 keywords.
     ''' </summary>
-    Private Function getSaturationTable(ByVal zShape As String, ByVal n As Integer, ByRef zOut(,) As String) As Boolean
+    Private Function getSaturationTable(ByVal n As Integer, ByRef zOut(,) As String) As Boolean
         If qSWOF_G Then Return readTable(iSWOFKey_G, n, iSWOF_AG, zOut)
-        Return buildFamilyTwoTable(zShape, n, zOut)
+        Return buildFamilyTwoTable("SWOF", n, zOut)
     End Function
 
     ''' <summary>

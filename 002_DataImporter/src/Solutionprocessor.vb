@@ -1365,6 +1365,7 @@ ErrorHandler:
         Dim zGasUnder(,) As String = New String(0, 0) {}
         Dim zOilKey As String = If(qPVTO_G, "PVTO", If(qPVCO_G, "PVCO", If(qPVDO_G, "PVDO", If(qPVCDO_G, "PVCDO", ""))))
         Dim zGasKey As String = If(qPVDG_G, "PVDG", If(qPVZG_G, "PVZG", If(qPVTG_G, "PVTG", "")))
+        Dim iOilPres As Integer = If(zOilKey = "PVTO", 2, 1)
         Dim zName As String = "PVT"
         If qPVTO_G And qPVTG_G Then
             zName = "PVTVO"
@@ -1392,14 +1393,14 @@ ErrorHandler:
 
             ' One pressure column: every oil and gas pressure, ascending.
             Dim pressures As New SortedSet(Of Double)
-            If qHaveOil Then addColumn(pressures, zOil, If(zOilKey = "PVTO", 2, 1))
+            If qHaveOil Then addColumn(pressures, zOil, iOilPres)
             If qHaveGas Then addColumn(pressures, zGas, 1)
             If pressures.Count = 0 Then Continue For
             Dim dP() As Double = pressures.ToArray()
             Dim nCols As Integer = If(zName = "PVTG", 3, If(zName = "PVTVO" Or zOilKey = "PVCO" Or zOilKey = "PVCDO", 7, 6))
             Dim zOut(nCols - 1, dP.Length - 1) As String
             putTableColumnValues(dP, 1, zOut, q)
-            If qHaveOil Then mapFluidTable(zOilKey, zName, If(zOilKey = "PVTO", 2, 1), dP, zOil, zOut)
+            If qHaveOil Then mapFluidTable(zOilKey, zName, iOilPres, dP, zOil, zOut)
             If qHaveGas Then mapFluidTable(zGasKey, zName, 1, dP, zGas, zOut)
 
             If QAPITRACK_G And qHaveOil Then
@@ -1421,7 +1422,7 @@ ErrorHandler:
             validateTable(zName, zOut, q)
             If QAPITRACK_G Then
                 storeTableData(zName, zOut, n, n, iHead, iGas, zGasTables, q)
-            ElseIf qHaveOil Or qHaveGas Then
+            Else
                 storeTableData(zName, zOut, n, n, iHead, iPVT, zTables, q)
             End If
 
