@@ -66,7 +66,7 @@ Err_Renamed:
                 TransLateUnknownToImex(iKey, iKeyPos, zImexRun_AG, nImexRun_G, mImexRun_G, nLine, qDebug)
         End Select
 
-        If nUnTransKeyWords_G > 1 Then
+        If nUnTransKeyWords_G > 0 Then
             For i As Integer = 1 To nUnTransKeyWords_G
                 ' The report holds one entry per keyword and section pair, so a repeated unknown
                 ' keyword is listed once.
@@ -243,7 +243,7 @@ Err_Renamed:
             End Select
 
             If qNulls Then
-                If nUnTransKeyWords_G > 1 Then
+                If nUnTransKeyWords_G > 0 Then
                     For i As Integer = 1 To nUnTransKeyWords_G
                         If zKey = zUnTransKeyWords_AG(0, i - 1) And zSect = zUnTransKeyWords_AG(1, i - 1) Then
                             qFound = True

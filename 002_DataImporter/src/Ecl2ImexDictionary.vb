@@ -33,7 +33,9 @@ Module Ecl2ImexDictionary
         NumEcl2Imex_G = 0
         MaxEcl2Imex_G = 100
         ReDim zECL2Imex_AG(nECL2Imex_CG - 1, MaxEcl2Imex_G - 1)
-        ' DISGAS, GAS, OIL, VAPOIL and WATER: the phases, written as *MODEL by TransLateEclipseKeysOIL.
+        ' API, DISGAS, GAS, OIL, POLYMER, VAPOIL and WATER: the phases and options, written as *MODEL
+        ' by TransLateEclipseKeysOIL.
+        addEcl2Imex("API", "", "0", "RUNSPEC", "*", "", "0", "*", qAdd)
         addEcl2Imex("DISGAS", "", "0", "RUNSPEC", "*", "", "0", "*", qAdd)
         ' END: the end of the input data in SCHEDULE, *STOP.
         addEcl2Imex("END", "", "0", "SCHEDULE", "*STOP", "", "0", zImexSections_AG(6), qAdd)
@@ -45,6 +47,7 @@ Module Ecl2ImexDictionary
         ' METRIC: metric units, *INUNIT *SI.
         addEcl2Imex("METRIC", "", "0", "RUNSPEC", "*INUNIT", "*SI", "1", zImexSections_AG(0), qAdd)
         addEcl2Imex("OIL", "", "0", "RUNSPEC", "*", "", "0", "*", qAdd)
+        addEcl2Imex("POLYMER", "", "0", "RUNSPEC", "*", "", "0", "*", qAdd)
         addEcl2Imex("VAPOIL", "", "0", "RUNSPEC", "*", "", "0", "*", qAdd)
         addEcl2Imex("WATER", "", "0", "RUNSPEC", "*", "", "0", "*", qAdd)
 

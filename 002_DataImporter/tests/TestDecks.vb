@@ -55,6 +55,14 @@ Friend Module TestDecks
         Next
     End Sub
 
+    ''' <summary>The reason the list of keywords not translated gives for a keyword, or Nothing.</summary>
+    Public Function UnTranslatedReason(zKey As String) As String
+        For i As Integer = 1 To nUnTransKeyWords_G
+            If zUnTransKeyWords_AG(0, i - 1) = zKey Then Return zUnTransKeyWords_AG(2, i - 1)
+        Next
+        Return Nothing
+    End Function
+
     Public Sub StartBehindLicence()
         Dim q As Boolean
         InitClasses(q)

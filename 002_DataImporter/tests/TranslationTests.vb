@@ -1,5 +1,6 @@
 Imports System.IO
 Imports System.Reflection
+Imports System.Text.RegularExpressions
 Imports Xunit
 
 Public Class TranslationTests
@@ -23,22 +24,23 @@ Public Class TranslationTests
     End Sub
 
     ''' <summary>
-    ''' The command line's silent path (-IN, -OUT, -SILENT): DoTranslation writes the deck, the
-    ''' debug log and the list, and no window opens.
+    ''' The command line's silent path (-IN, -OUT, -SILENT, -NONULLS): DoTranslation writes the
+    ''' deck, the debug log and the list, and no window opens. A keyword repeated in a section is
+    ''' listed once, even as the list's first entry.
     ''' </summary>
     <Fact>
     Public Sub SilentCommandLineWritesDeckLogAndList()
         Dim dir As String = Path.Combine(Path.GetTempPath(), "di-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(dir)
         Dim zIn As String = Path.Combine(dir, "CASE.DATA")
-        File.Copy(DeckPath("BASIC.DATA"), zIn)
+        File.WriteAllText(zIn, Deck("NUPCOL", " 4 /" & vbLf & "NUPCOL"))
         StartBehindLicence()
         qSilent_G = True : qSendback_G = False
         Using form As New frmECL()
             Dim flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
             GetType(frmECL).GetField("zInFile", flags).SetValue(form, zIn)
             GetType(frmECL).GetField("zOutFile", flags).SetValue(form, Path.Combine(dir, "CASE_imex.dat"))
-            GetType(frmECL).GetField("qNulls", flags).SetValue(form, True)
+            GetType(frmECL).GetField("qNulls", flags).SetValue(form, False)
             GetType(frmECL).GetField("qComments", flags).SetValue(form, True)
             GetType(frmECL).GetMethod("DoTranslation", flags).Invoke(form, Nothing)
             Assert.False(form.Visible)
@@ -47,15 +49,8 @@ Public Class TranslationTests
         Assert.Contains("*RUN", File.ReadAllText(Path.Combine(dir, "CASE_imex.dat")))
         Assert.True(File.Exists(Path.Combine(dir, "CASE_imex.dbg")))
         Dim list As String = File.ReadAllText(Path.Combine(dir, "CASE_imex.txt"))
-        Assert.Matches("NUPCOL\s+RUNSPEC\s+UNKNOWN", list)
+        Assert.Single(Regex.Matches(list, "NUPCOL\s+RUNSPEC\s+UNKNOWN"))
         ' The list ends with every processed keyword, the last one included.
         Assert.EndsWith("END", list.TrimEnd())
     End Sub
-
-    Private Function UnTranslatedReason(zKey As String) As String
-        For i As Integer = 1 To nUnTransKeyWords_G
-            If zUnTransKeyWords_AG(0, i - 1) = zKey Then Return zUnTransKeyWords_AG(2, i - 1)
-        Next
-        Return Nothing
-    End Function
 End Class
