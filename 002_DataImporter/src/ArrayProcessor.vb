@@ -212,8 +212,7 @@ Err_:
                             ' check.
                             If (zEclipse = "DX") Or (zEclipse = "DY") Or (zEclipse = "DZ") Then
                                 Call SetUpArrayFromZMODIFY(iKWord, sREGNUM_AG, sOutArr3d, qSpecial)
-                            End If
-                            If ProcessModify(iKWord, iSearchPos) And qAccumulate Then
+                            ElseIf ProcessModify(iKWord, iSearchPos) And qAccumulate Then
                                 Call SetUpArrayFromZMODIFY(iKWord, sREGNUM_AG, sOutArr3d, qSpecial)
                             End If
                         ElseIf vModify_AG(2, iKWord - 1) = "MAXVALUE" Or vModify_AG(2, iKWord - 1) = "MINVALUE" Then
@@ -465,8 +464,8 @@ Err_:
         Else
             If qDoMods Then
                 isType = False ' zKey is not a region regridded array
-                Call allocate3DSingleArray(ia1k, iaDir, iaDiff, False, 1, sArr3d, qSpecial1)
-                zStarModExpanded = CreateArrayStarModLines(zKey, zGrid, iLastCopyPos, sArr3d, qSpecial1)
+                Call allocate3DSingleArray(ia1k, iaDir, iaDiff, False, 1, sArrTmp, qSpecial1)
+                zStarModExpanded = CreateArrayStarModLines(zKey, zGrid, iLastCopyPos, sArrTmp, qSpecial1)
             End If
         End If
         ' Runs after the modifier lines are built, so they are checked together with the values.
