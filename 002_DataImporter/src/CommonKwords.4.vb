@@ -89,12 +89,11 @@ Partial Module CommonKwords
 
             'TRANSLATE CARTESIAN (X and Y) TO RADIAL AND THETA? OBS XMF and YMF ALSO?
         ElseIf zKey = "SIGMAV" Then
-            ' SIGMAV passes zGrid as the second argument, but SIGMAGDV below passes zEmpty there
-            ' instead. The caller's grid name therefore does not reach setArrayKeyWordValues for
-            ' SIGMAGDV.
+            ' SIGMAV and SIGMAGDV below both pass zGrid as the second argument, so the caller's
+            ' grid name reaches setArrayKeyWordValues for each of them.
             Call setArrayKeyWordValues(iPos, zGrid, qSIGMAV_G, iSIGMAVKey_G, zEmpty, qPrevSet, qDebug) 'DEBUG
         ElseIf zKey = "SIGMAGDV" Then
-            Call setArrayKeyWordValues(iPos, zEmpty, qSIGMAGDV_G, iSIGMAGDVKey_G, zEmpty, qPrevSet, qDebug) 'DEBUG
+            Call setArrayKeyWordValues(iPos, zGrid, qSIGMAGDV_G, iSIGMAGDVKey_G, zEmpty, qPrevSet, qDebug) 'DEBUG
 
         ElseIf zKey = "DIFFMMF" Then
             Call setArrayKeyWordValues(iPos, zGrid, qDIFFMMF_G, iDIFFMMFKey_G, zEmpty, qPrevSet, qDebug) 'DEBUG
