@@ -419,6 +419,7 @@ L1:
 
 
                     If qHaveGrid Then
+                        qDiffMult = False
 
                         For ij = 1 To nx
                             For j = 1 To ny
@@ -800,7 +801,9 @@ L1:
                     If qCreated Or iLastCopyPos > 0 Then
                         zLine = zLine & Create1ModLine(i)
 
-                    Else : qCreated = True
+                    Else
+                        Call SetUpArrayFromZMODIFY(i, sREGNUM_AG, sArr3d, qChangeSgu)
+                        qCreated = True
                     End If
 
                 End If
