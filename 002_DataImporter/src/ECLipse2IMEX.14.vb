@@ -199,35 +199,37 @@ ErrorHandler:
         On Error GoTo ErrorHandler
 
         Dim qAxis As Boolean
+        Dim qDone As Boolean = True
+        Dim qTooBig As Boolean = False
         ' IMEXSect 1 to 7 selects the output section. Any other value writes nothing, yet qOK is
-        ' still set True. The callee's own success flag is received in the local qAxis, so qOK
-        ' here only means no error reached this routine.
+        ' still set True. The callee's own success flag is received in the local qDone, and a
+        ' section flagged as too big also makes qOK False.
         If IMEXSect = 1 Then
             'IO section
-            TransLateDoubleArrayToIMEX(dArr, nArr, zImexIO_AG, nImexIO_G, mImexIO_G, qAxis)
+            TransLateDoubleArrayToIMEX(dArr, nArr, zImexIO_AG, nImexIO_G, mImexIO_G, qDone, qTooBig)
         ElseIf IMEXSect = 2 Then
             'Grid section
-            TransLateDoubleArrayToIMEX(dArr, nArr, zImexGrid_AG, nImexGrid_G, mImexGrid_G, qAxis)
+            TransLateDoubleArrayToIMEX(dArr, nArr, zImexGrid_AG, nImexGrid_G, mImexGrid_G, qDone, qTooBig)
 
         ElseIf IMEXSect = 3 Then
             'Model
-            TransLateDoubleArrayToIMEX(dArr, nArr, zImexModel_AG, nImexModel_G, mImexModel_G, qAxis)
+            TransLateDoubleArrayToIMEX(dArr, nArr, zImexModel_AG, nImexModel_G, mImexModel_G, qDone, qTooBig)
         ElseIf IMEXSect = 4 Then
             'Rock Fluid
-            TransLateDoubleArrayToIMEX(dArr, nArr, zImexRockFluid_AG, nImexRockFluid_G, mImexRockFluid_G, qAxis)
+            TransLateDoubleArrayToIMEX(dArr, nArr, zImexRockFluid_AG, nImexRockFluid_G, mImexRockFluid_G, qDone, qTooBig)
         ElseIf IMEXSect = 5 Then
             'Initial
-            TransLateDoubleArrayToIMEX(dArr, nArr, zImexInitial_AG, nImexInitial_G, mImexInitial_G, qAxis)
+            TransLateDoubleArrayToIMEX(dArr, nArr, zImexInitial_AG, nImexInitial_G, mImexInitial_G, qDone, qTooBig)
         ElseIf IMEXSect = 6 Then
             'Numerical
-            TransLateDoubleArrayToIMEX(dArr, nArr, zImexNumerical_AG, nImexNumerical_G, mImexNumerical_G, qAxis)
+            TransLateDoubleArrayToIMEX(dArr, nArr, zImexNumerical_AG, nImexNumerical_G, mImexNumerical_G, qDone, qTooBig)
         ElseIf IMEXSect = 7 Then
             'Run
-            TransLateDoubleArrayToIMEX(dArr, nArr, zImexRun_AG, nImexRun_G, mImexRun_G, qAxis)
+            TransLateDoubleArrayToIMEX(dArr, nArr, zImexRun_AG, nImexRun_G, mImexRun_G, qDone, qTooBig)
         End If
 
         'Finish up
-        qOK = True
+        qOK = qDone And Not qTooBig
 
 ExitHere:
         Exit Sub
@@ -251,32 +253,34 @@ ErrorHandler:
         ' count, leaves the caller's value alone.
         Dim nArr As Integer = nSize
         Dim qAxis As Boolean
+        Dim qDone As Boolean = True
+        Dim qTooBig As Boolean = False
         If IMEXSect = 1 Then
             'IO section
-            TransLateArrayToIMEX(sarr, nArr, zImexIO_AG, nImexIO_G, mImexIO_G, qAxis)
+            TransLateArrayToIMEX(sarr, nArr, zImexIO_AG, nImexIO_G, mImexIO_G, qDone, qTooBig)
         ElseIf IMEXSect = 2 Then
             'Grid section
-            TransLateArrayToIMEX(sarr, nArr, zImexGrid_AG, nImexGrid_G, mImexGrid_G, qAxis)
+            TransLateArrayToIMEX(sarr, nArr, zImexGrid_AG, nImexGrid_G, mImexGrid_G, qDone, qTooBig)
 
         ElseIf IMEXSect = 3 Then
             'Model
-            TransLateArrayToIMEX(sarr, nArr, zImexModel_AG, nImexModel_G, mImexModel_G, qAxis)
+            TransLateArrayToIMEX(sarr, nArr, zImexModel_AG, nImexModel_G, mImexModel_G, qDone, qTooBig)
         ElseIf IMEXSect = 4 Then
             'Rock Fluid
-            TransLateArrayToIMEX(sarr, nArr, zImexRockFluid_AG, nImexRockFluid_G, mImexRockFluid_G, qAxis)
+            TransLateArrayToIMEX(sarr, nArr, zImexRockFluid_AG, nImexRockFluid_G, mImexRockFluid_G, qDone, qTooBig)
         ElseIf IMEXSect = 5 Then
             'Initial
-            TransLateArrayToIMEX(sarr, nArr, zImexInitial_AG, nImexInitial_G, mImexInitial_G, qAxis)
+            TransLateArrayToIMEX(sarr, nArr, zImexInitial_AG, nImexInitial_G, mImexInitial_G, qDone, qTooBig)
         ElseIf IMEXSect = 6 Then
             'Numerical
-            TransLateArrayToIMEX(sarr, nArr, zImexNumerical_AG, nImexNumerical_G, mImexNumerical_G, qAxis)
+            TransLateArrayToIMEX(sarr, nArr, zImexNumerical_AG, nImexNumerical_G, mImexNumerical_G, qDone, qTooBig)
         ElseIf IMEXSect = 7 Then
             'Run
-            TransLateArrayToIMEX(sarr, nArr, zImexRun_AG, nImexRun_G, mImexRun_G, qAxis)
+            TransLateArrayToIMEX(sarr, nArr, zImexRun_AG, nImexRun_G, mImexRun_G, qDone, qTooBig)
         End If
 
         'Finish up
-        qOK = True
+        qOK = qDone And Not qTooBig
 
 ExitHere:
         Exit Sub
@@ -297,31 +301,32 @@ ErrorHandler:
         On Error GoTo ErrorHandler
 
         Dim qAxis As Boolean
+        Dim qDone As Boolean = True
         If IMEXSect = 1 Then
             'IO section
-            TransLateLinesToImex(zArr, iStart, iEnd, zImexIO_AG, nImexIO_G, mImexIO_G, qAxis)
+            TransLateLinesToImex(zArr, iStart, iEnd, zImexIO_AG, nImexIO_G, mImexIO_G, qDone)
         ElseIf IMEXSect = 2 Then
             'Grid section
-            TransLateLinesToImex(zArr, iStart, iEnd, zImexGrid_AG, nImexGrid_G, mImexGrid_G, qAxis)
+            TransLateLinesToImex(zArr, iStart, iEnd, zImexGrid_AG, nImexGrid_G, mImexGrid_G, qDone)
         ElseIf IMEXSect = 3 Then
             'Model
-            TransLateLinesToImex(zArr, iStart, iEnd, zImexModel_AG, nImexModel_G, mImexModel_G, qAxis)
+            TransLateLinesToImex(zArr, iStart, iEnd, zImexModel_AG, nImexModel_G, mImexModel_G, qDone)
         ElseIf IMEXSect = 4 Then
             'Rock Fluid
-            TransLateLinesToImex(zArr, iStart, iEnd, zImexRockFluid_AG, nImexRockFluid_G, mImexRockFluid_G, qAxis)
+            TransLateLinesToImex(zArr, iStart, iEnd, zImexRockFluid_AG, nImexRockFluid_G, mImexRockFluid_G, qDone)
         ElseIf IMEXSect = 5 Then
             'Initial
-            TransLateLinesToImex(zArr, iStart, iEnd, zImexInitial_AG, nImexInitial_G, mImexInitial_G, qAxis)
+            TransLateLinesToImex(zArr, iStart, iEnd, zImexInitial_AG, nImexInitial_G, mImexInitial_G, qDone)
         ElseIf IMEXSect = 6 Then
             'Numerical
-            TransLateLinesToImex(zArr, iStart, iEnd, zImexNumerical_AG, nImexNumerical_G, mImexNumerical_G, qAxis)
+            TransLateLinesToImex(zArr, iStart, iEnd, zImexNumerical_AG, nImexNumerical_G, mImexNumerical_G, qDone)
         ElseIf IMEXSect = 7 Then
             'Run
-            TransLateLinesToImex(zArr, iStart, iEnd, zImexRun_AG, nImexRun_G, mImexRun_G, qAxis)
+            TransLateLinesToImex(zArr, iStart, iEnd, zImexRun_AG, nImexRun_G, mImexRun_G, qDone)
         End If
 
         'Finish up
-        qOK = True
+        qOK = qDone
 
 ExitHere:
         Exit Sub
@@ -353,6 +358,7 @@ ErrorHandler:
         Dim nMax As Integer
         Dim m As Integer
         Dim qUseC As Boolean
+        Dim nSect0 As Integer = nSect
 
         nMax = 13 'Maximumm number of columns - fix to general
         maxColVal = 2 * nMax    'Maximum value when columns may be doubled due to too many items on one line
@@ -371,7 +377,7 @@ ErrorHandler:
 
         'If no data is in ArrFromC use arraysize from sarr bounds
         If nArr = 0 Then
-            nArr = UBound(sarr)
+            nArr = UBound(sarr) + 1
             qUseC = True
         End If
 
@@ -506,13 +512,13 @@ ExitHere:
         Exit Sub
 
 ErrorHandler:
-        ' Error 14 is out of string space and 7 is out of memory. In that case zSect is replaced
-        ' by a single empty slot and qOK is still True, so callers must check qTooBig to tell this
+        ' Error 14 is out of string space and 7 is out of memory. In that case nSect is put back
+        ' to its starting count and qOK is still True, so callers must check qTooBig to tell this
         ' apart from success.
         If Err.Number = 14 Or Err.Number = 7 Then
             'String space too long or out of memory
-            'Return an empty array, flagged as benig too large
-            ReDim zSect(0)
+            'Add nothing to the section, flagged as benig too large
+            nSect = nSect0
             qTooBig = True
             qOK = True
         Else
@@ -545,6 +551,7 @@ ErrorHandler:
         Dim nMax As Integer
         Dim m As Integer
         Dim qUseC As Boolean
+        Dim nSect0 As Integer = nSect
 
 
         ' This routine mirrors TransLateArrayToIMEX line for line, so any change to column widths
@@ -566,7 +573,7 @@ ErrorHandler:
 
         'If no data is in ArrFromC use arraysize from dArr bounds
         If nArr = 0 Then
-            nArr = UBound(dArr)
+            nArr = UBound(dArr) + 1
             qUseC = True
         End If
 
@@ -687,12 +694,12 @@ ExitHere:
         Exit Sub
 
 ErrorHandler:
-        ' Out of string space (14) or memory (7) returns an empty one-slot zSect with qTooBig set
-        ' and qOK True.
+        ' Out of string space (14) or memory (7) puts nSect back to its starting count with qTooBig
+        ' set and qOK True.
         If Err.Number = 14 Or Err.Number = 7 Then
             'String space too long or out of memory
-            'Return an empty array, flagged as benig too large
-            ReDim zSect(0)
+            'Add nothing to the section, flagged as benig too large
+            nSect = nSect0
             qTooBig = True
             qOK = True
         Else
