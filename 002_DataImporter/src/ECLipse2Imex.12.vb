@@ -25,8 +25,8 @@ Partial Module ECLipse2Imex
         Dim zLine As String = ""
         Dim zArgs(0) As String
 
-        ' When nTotalLines is 0, no line is read and checkEclipseKeyGlobals is not called, but
-        ' flagging still happens below if qTrans was already True on entry.
+        ' When nTotalLines is 0, no line is read, but checkEclipseKeyGlobals is still called and
+        ' flagging still happens below if qTrans is then True.
         getEclipseKeywordLimits(iPos, m, n, j, nTotalLines, iProblem)
         If nTotalLines > 0 Then
             'Go Thru all lines
@@ -310,7 +310,7 @@ Partial Module ECLipse2Imex
                                         ' so they may appear in any order. Unrecognised words are
                                         ' ignored.
                                         Select Case zArgs(k - 1)
-                                            Case "QUISEC"
+                                            Case "QUIESC"
                                                 QUIESC_G = True
                                             Case "THPRES"
                                                 QTHPRS_G = True
@@ -729,10 +729,10 @@ Partial Module ECLipse2Imex
                 End If
             Next i
 
-            '* ADDITIONAL CHECK BY KEYWORDS NOT DEPENDANT ON LINES
-            Call checkEclipseKeyGlobals(zKey, qTrans, iProblem)
-
         End If
+
+        '* ADDITIONAL CHECK BY KEYWORDS NOT DEPENDANT ON LINES
+        Call checkEclipseKeyGlobals(zKey, qTrans, iProblem)
 
         ' The keyword and its line range n to j are marked translated only when qTrans is True,
         ' whether that came from the caller or from checkEclipseKeyGlobals.
