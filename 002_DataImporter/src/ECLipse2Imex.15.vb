@@ -38,7 +38,7 @@ Partial Module ECLipse2Imex
             ' Run section
             TransLateTableToImex(zTable, nRows, nCols, zImexRun_AG, nImexRun_G, mImexRun_G, qDebug)
         End If
-        qOK = True
+        qOK = qDebug Or IMEXSect < 1 Or IMEXSect > 7
 Exit Sub
         '
 Err_Section:
@@ -146,9 +146,9 @@ Exit_Section:
                 ' the first 480 go out alone.
                 If nStr + jColWid(jCols - 1) > 500 Then
                     nSect = nSect + 1
+                    checkLoadStringArray(zSect, nSect, 100, mSect, qDebug)
                     zSect(nSect - 1) = zStr
                     zStr = ""
-                    checkLoadStringArray(zSect, nSect, 100, mSect, qDebug)
                 End If
                 '
                 upDateTableRow(zValue, zColfmt(jCols - 1), zStr, qDebug)
@@ -348,7 +348,7 @@ Exit_Section:
             '
             qC = checkIfCommentLine(zLine)
             If qC Then
-                Call TransLateCommentsToImex(qComments, jStart, jStart + 1, zImexGrid_AG, nImexGrid_G, mImexGrid_G, nTrans, qFound)
+                Call TransLateCommentsToImex(qComments, j, j, zImexGrid_AG, nImexGrid_G, mImexGrid_G, nTrans, qFound)
 
                 GoTo nextSearch
             End If
@@ -619,6 +619,7 @@ Exit_Section:
                 '
 
                 Call FlagKeywordAsTransLated(iPos, jStart, nTrans, nTransKey, qFound)
+                Call FlagLineAsTransLated(j, nTrans, qFound)
                 '
                 zIMEX_Arg = "*AQMETHOD *FETKOVICH"
                 zValue = ""
