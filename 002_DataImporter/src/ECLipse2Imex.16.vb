@@ -237,10 +237,9 @@ Partial Module ECLipse2Imex
                         zKey = zKey & " " & K1.ToString & ":" & K2.ToString
                     End If
 
-                    ' The direction is read from the 13th field, so every record needs at least 13
-                    ' fields or the index error ends translation. Only the first letter counts,
-                    ' and the match is case-sensitive.
-                    zDir = zData(12).Substring(0, 1)
+                    ' The direction is read from the 13th field and defaults to J when the record
+                    ' omits it. Only the first letter counts, and the match is case-sensitive.
+                    If nArgs >= 13 Then zDir = zData(12).Substring(0, 1) Else zDir = "J"
 
                     If (zDir = "I" Or zDir = "X") Then
                         zKey = zKey & " *IDIR"
@@ -293,7 +292,7 @@ Partial Module ECLipse2Imex
 
                     If (zData(1) <> "*") Then
                         ' This key is emitted only when field 2 holds a value. Values are printed
-                        ' with ToString, so the current culture decides the decimal separator.
+                        ' with ToString, and InitGlobals makes the decimal separator a period.
                         zKey = "*AQPINIT " & AquPinit.ToString & " " & AquRefP.ToString
 
                         zWork = ""
