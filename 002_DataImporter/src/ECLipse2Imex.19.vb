@@ -441,9 +441,9 @@ L1:
 					If (ncount > 0) Then
 						wrk = zarray(0)
 
-						If (ncount > 1) Then
+						If (ncount > 1) AndAlso (zarray(1) <> "*") Then
 							' The threshold pressure is converted into the target unit system. A
-							' missing value leaves zval2 empty, so only the fault name is written.
+							' missing or "*" value leaves zval2 empty, so only the fault name is written.
 							value = CDbl(zarray(1))
 							value = convertValue("PRES", "", zUnits_G, value)
 							zval2 = value.ToString()
