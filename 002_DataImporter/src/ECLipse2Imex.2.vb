@@ -144,8 +144,8 @@ Partial Module ECLipse2Imex
             ElseIf checkIfCommentLine(zKeyTmp) Then
 
                 ' Comment lines can appear before the record without using up qSkip. They go to
-                ' the grid output arrays, while trigger lines go to the run arrays.
-                Call TransLateCommentsToImex(qComments, k, k + 1, zImexGrid_AG, nImexGrid_G, mImexGrid_G, nTrans, qDefault)
+                ' the run output arrays, like the trigger lines.
+                Call TransLateCommentsToImex(qComments, k, k + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qDefault)
             Else
                 If qSkip Then
 
@@ -176,9 +176,8 @@ Partial Module ECLipse2Imex
                                     chkWord = "STO"
                                     zUnits = ""
                                     q = convertValue(chkWord, zUnits, zUnits_G, q)
-                                    ' Double.ToString formats with the current culture, so the
-                                    ' decimal separator in the trigger follows the machine's
-                                    ' regional settings.
+                                    ' Double.ToString formats with the current culture, which
+                                    ' InitGlobals sets so that the decimal separator is a period.
                                     zQ = q.ToString
                                 Case "WOPT"
                                     zToken = "STO_CP"
@@ -332,16 +331,17 @@ Partial Module ECLipse2Imex
                                     qACTION = True
                                 Case "WCNMR"
                                     qACTION = True
+                                Case Else
+                                    qACTION = True
                             End Select
 
                             If qACTION = False Then
-                                ' The line break comes before the optional clauses, so
-                                ' *APPLY_TIMES and *INCREMENT land on a following line that starts
-                                ' with a space. For example, name NON, well P1, WOPR, ">" and a
-                                ' converted value reading 5000 with 2 times give "*TRIGGER 'NON'
-                                ' *ON_WELL 'P1' STO_RP > 5000", then " *APPLY_TIMES 2" on the next
-                                ' line.
-                                zKeyTmp = "*TRIGGER '" & zName & "' *ON_WELL '" & zMIS & "' " & zToken & " " & zID & " " & zQ & Environment.NewLine
+                                ' The line break comes after the optional clauses, so
+                                ' *APPLY_TIMES and *INCREMENT stay on the trigger line. For
+                                ' example, name NON, well P1, WOPR, ">" and a converted value
+                                ' reading 5000 with 2 times give "*TRIGGER 'NON' *ON_WELL 'P1'
+                                ' STO_RP > 5000 *APPLY_TIMES 2".
+                                zKeyTmp = "*TRIGGER '" & zName & "' *ON_WELL '" & zMIS & "' " & zToken & " " & zID & " " & zQ
                                 ' zNum and zINC go through CDbl. Non-numeric text here raises an
                                 ' error that is handled by the error handler, and no trigger is
                                 ' written.
@@ -351,6 +351,7 @@ Partial Module ECLipse2Imex
                                 If CDbl(zINC) <> 0.0 Then
                                     zKeyTmp = zKeyTmp & " *INCREMENT " & zINC
                                 End If
+                                zKeyTmp = zKeyTmp & Environment.NewLine
                                 Call TransLateTokenToImex(0, 0, 0, zKeyTmp, zComments, iToken, zFileName, zImexRunKeys_AG, nImexRunKeys_G, mImexRunKeys_G, zImexRun_AG, nImexRun_G, mImexRun_G, iTime, iIteration, qDefault)
                                 ' This warning is issued even when the trigger converts, because
                                 ' the actions inside the block are only commented out below.
@@ -537,6 +538,8 @@ Partial Module ECLipse2Imex
                                     qACTION = True
                                 Case "GCNMR"
                                     qACTION = True
+                                Case Else
+                                    qACTION = True
                             End Select
 
                             If qACTION = False Then
@@ -544,13 +547,14 @@ Partial Module ECLipse2Imex
                                 ' the header, GRUP11 GOPR > 5000.0, gives "*TRIGGER 'NON'
                                 ' *ON_GROUP 'GRUP11' STO_RP > 5000" when the converted value reads
                                 ' 5000.
-                                zKeyTmp = "*TRIGGER '" & zName & "' *ON_GROUP '" & zGrp & "' " & zToken1 & " " & zDataType & " " & zQ & Environment.NewLine
+                                zKeyTmp = "*TRIGGER '" & zName & "' *ON_GROUP '" & zGrp & "' " & zToken1 & " " & zDataType & " " & zQ
                                 If CDbl(zNum) <> 1.0 Then
                                     zKeyTmp = zKeyTmp & " *APPLY_TIMES " & zNum
                                 End If
                                 If CDbl(zINC) <> 0.0 Then
                                     zKeyTmp = zKeyTmp & " *INCREMENT " & zINC
                                 End If
+                                zKeyTmp = zKeyTmp & Environment.NewLine
                                 Call TransLateTokenToImex(0, 0, 0, zKeyTmp, zComments, iToken, zFileName, zImexRunKeys_AG, nImexRunKeys_G, mImexRunKeys_G, zImexRun_AG, nImexRun_G, mImexRun_G, iTime, iIteration, qDefault)
                                 ' As for ACTIONW, the body of the block is only commented out, so
                                 ' the user is always told when a group trigger is converted.
