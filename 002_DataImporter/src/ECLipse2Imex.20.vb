@@ -120,7 +120,7 @@ Partial Module ECLipse2Imex
 
                         If checkIfCommentLine(zTemp) Then
 
-                            TransLateCommentsToImex(qComments, iL, iL + 1, zImexInitial_AG, nImexInitial_G, mImexInitial_G, nTrans, qKeyTranslated)
+                            TransLateCommentsToImex(qComments, i, i + 1, zImexInitial_AG, nImexInitial_G, mImexInitial_G, nTrans, qKeyTranslated)
 
                         Else
 
@@ -659,7 +659,7 @@ l_Error:
                 zline = zEclipse_AG(i - 1)
 
                 If checkIfCommentLine(zline) Then
-                    TransLateCommentsToImex(qComments, iL, iL + 1, zImexModel_AG, nImexModel_G, mImexModel_G, nTrans, qKeyTranslated)
+                    TransLateCommentsToImex(qComments, i, i + 1, zImexModel_AG, nImexModel_G, mImexModel_G, nTrans, qKeyTranslated)
                 Else
                     ' A lone "/" record copies the previous table. As the first record it leaves
                     ' table 1 at zero from ReDim.
