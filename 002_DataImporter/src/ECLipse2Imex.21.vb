@@ -58,11 +58,11 @@ Partial Module ECLipse2Imex
                     Call processEclipseArgumentLine(zLine, zArgc, nArgc, qTrans)
 
                     ' A lone "/" copies the latest oil, water and gas strings into the next slot.
-                    ' This happens only after at least two records have been stored and while
+                    ' This happens only after at least one record has been stored and while
                     ' slots remain, and the copy uses up a slot.
                     If zLine = "/" Then
                         '     Look for Duplicates
-                        If iLine > 1 Then
+                        If iLine > 0 Then
                             If iLine < iCount Then
                                 iLine = iLine + 1
                                 If zOil <> "" Then
