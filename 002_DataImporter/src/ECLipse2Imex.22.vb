@@ -88,7 +88,7 @@ Partial Module ECLipse2Imex
                         If vModify_AG(2, i - 1) = "MULTIPLY" Then
                             Call SetUpArrayFromZMODIFY(i, sREGNUM_AG, sMULTREGParr, qFirst)
                             qFound = True
-                        ElseIf vModify_AG(2, i - 1) = "GET" Or vModify_AG(2, i - 1) = "EQUAL" Then
+                        ElseIf vModify_AG(2, i - 1) = "GET" Or vModify_AG(2, i - 1) = "EQUAL" Or vModify_AG(2, i - 1) = "EQUALS" Then
                             x1 = CInt(vModify_AG(3, i - 1))
                             x2 = CInt(vModify_AG(4, i - 1))
                             y1 = CInt(vModify_AG(5, i - 1))
@@ -231,7 +231,7 @@ L1:
                                     sArr(x - 1) = CSng(sArr(x - 1) * 5.614583)
                                 Next x
                             End If
-                            ' nPORV_G is shared and only ever grows, so each GET or EQUALS record
+                            ' nPORV_G is shared and only ever grows, so each block group
                             ' gets its own 'PORV1', 'PORV2', ... name across calls.
                             nPORV_G += 1
                             If QDPORO_G Then
@@ -267,12 +267,11 @@ L1:
                                     Call TranslateToken(0, 0, 0, zCommand, "", 0, "", 2, nGridPlusFrac, nTemp, qTemp)
                                     Call TranslateArray(sArr, UBound(sArr) + 1, 2, qTemp)
                                 Else ' This means has both matrix and fracture
-                                    ' A box spanning both halves is split by count: with nGrid =
-                                    ' 10, z1 = 3 and z2 = 17, ny2 = 7 and nz = 5, so the first
-                                    ' nx*ny*5 values go to the matrix and the next nx*ny*5 to the
-                                    ' fracture.
+                                    ' A box spanning both halves is split by layer: with nGrid =
+                                    ' 10, z1 = 3 and z2 = 17, the first nx*ny*8 values go to matrix
+                                    ' layers 3..10 and the next nx*ny*7 to fracture layers 1..7.
                                     ny2 = z2 - nGrid
-                                    nz = ny2 - z1 + 1
+                                    nz = nGrid - z1 + 1
                                     nx1 = nx * ny * nz
                                     ReDim sArrTemp(nx1 - 1)
                                     For j = 1 To nx1
@@ -283,24 +282,30 @@ L1:
                                     zcommand = "*SBLOCKGROUP " & zPORV & " " & nx.ToString & " " & ny.ToString & _
                                      " " & nz.ToString & System.Environment.NewLine & _
                                         "     " & x1.ToString & ":" & x2.ToString & " " & y1.ToString & ":" & y2.ToString & _
-                                        " " & z1.ToString & ":" & ny2.ToString & System.Environment.NewLine & _
+                                        " " & z1.ToString & ":" & nGrid.ToString & System.Environment.NewLine & _
                                         "*END_SBLOCKGROUP"
 
                                     zcommand = zcommand & System.Environment.NewLine & "*PORVOL *MATRIX *SBG " & zPORV & " *ALL"
                                     Call TranslateToken(0, 0, 0, zCommand, "", 0, "", 2, nGridPlusFrac, nTemp, qTemp)
                                     Call TranslateArray(sArrTemp, UBound(sArrTemp) + 1, 2, qTemp)
 
-                                    ReDim sArrTemp(nx1 - 1)
-                                    For j = 1 To nx1
-                                        ' The fracture values start right after the matrix ones,
-                                        ' so sArr must hold at least 2 * nx1 values.
+                                    ny1 = nx * ny * ny2
+                                    ReDim sArrTemp(ny1 - 1)
+                                    For j = 1 To ny1
+                                        ' The fracture values start right after the matrix ones.
                                         sArrTemp(j - 1) = sArr(j + nx1 - 1)
                                     Next j
 
-                                    ' No new block group is written here; the fracture PORVOL
-                                    ' reuses the 'PORVn' name defined just above for the matrix
-                                    ' part.
-                                    zcommand = "*PORVOL *FRACTURE *SBG " & zPORV & " *ALL"
+                                    ' The fracture part gets its own block group over fracture
+                                    ' layers 1..ny2.
+                                    nPORV_G += 1
+                                    zPORV = "'PORV" & nPORV_G.ToString & "'"
+                                    zcommand = "*SBLOCKGROUP " & zPORV & " " & nx.ToString & " " & ny.ToString & _
+                                     " " & ny2.ToString & System.Environment.NewLine & _
+                                        "     " & x1.ToString & ":" & x2.ToString & " " & y1.ToString & ":" & y2.ToString & _
+                                        " 1:" & ny2.ToString & System.Environment.NewLine & _
+                                        "*END_SBLOCKGROUP"
+                                    zcommand = zcommand & System.Environment.NewLine & "*PORVOL *FRACTURE *SBG " & zPORV & " *ALL"
                                     Call TranslateToken(0, 0, 0, zCommand, "", 0, "", 2, nGridPlusFrac, nTemp, qTemp)
                                     Call TranslateArray(sArrTemp, UBound(sArrTemp) + 1, 2, qTemp)
                                 End If
