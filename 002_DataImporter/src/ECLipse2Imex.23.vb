@@ -145,8 +145,8 @@ Partial Module ECLipse2Imex
             ' Column 0 holds the keyword and column 12 the grid name; entries missing either are
             ' ignored.
             If Not String.IsNullOrEmpty(vModify_AG(0, iBlock - 1)) And Not String.IsNullOrEmpty(vModify_AG(12, iBlock - 1)) Then
-                If vModify_AG(0, iBlock - 1).ToUpper = "TRANX" Or vModify_AG(0, iBlock - 1).ToUpper = "TRANY" Or vModify_AG(0, iBlock - 1).ToUpper = "TRANZ" Or vModify_AG(0, iBlock - 1).ToUpper = "TRANR" Or
-       vModify_AG(0, iBlock - 1).ToUpper = "TRANTHT" And vModify_AG(12, iBlock - 1).ToUpper = zGrid Then
+                If (vModify_AG(0, iBlock - 1).ToUpper = "TRANX" Or vModify_AG(0, iBlock - 1).ToUpper = "TRANY" Or vModify_AG(0, iBlock - 1).ToUpper = "TRANZ" Or vModify_AG(0, iBlock - 1).ToUpper = "TRANR" Or
+       vModify_AG(0, iBlock - 1).ToUpper = "TRANTHT") And vModify_AG(12, iBlock - 1).ToUpper = zGrid Then
 
                     qSkip = True
 
@@ -257,7 +257,7 @@ Partial Module ECLipse2Imex
 
                                 Else
 
-                                    nK2a = nK2 - nMiddle
+                                    nK2a = nMiddle
                                     nk = nK2a - nK1 + 1
 
                                     nValuesSG = ni * nj * nk
@@ -281,18 +281,20 @@ Partial Module ECLipse2Imex
                                     Call TransLateArray(band2, nValues, 2, qOK)
 
 
-                                    ' The first nValuesSG values went to the matrix and the next
-                                    ' nValuesSG go to the fracture. band1 must therefore hold at
-                                    ' least 2*nValuesSG values.
-                                    ReDim band2(nValuesSG - 1)
+                                    ' The first nValuesSG values went to the matrix layers and the
+                                    ' rest go to fracture layers 1 to nK2 - nMiddle, in a group of
+                                    ' their own.
+                                    nK2a = nK2 - nMiddle
+                                    ReDim band2(ni * nj * nK2a - 1)
 
-                                    For n = 1 To nValuesSG
+                                    For n = 1 To ni * nj * nK2a
                                         band2(n - 1) = band1(n + nValuesSG - 1)
                                     Next n
 
-                                    ' The fracture values reuse the group just declared instead of
-                                    ' declaring a second one.
-                                    bandC = "*" & bandD & " *FRACTURE *SBG " & band & " *ALL"
+                                    nTRANXYZ_G = nTRANXYZ_G + 1
+                                    band = "'" & bTranX & " " & nTRANXYZ_G.ToString & "'"
+                                    bandC = "*SBLOCKGROUP " & band & " " & ni.ToString & " " & nj.ToString & " " & nK2a.ToString & Environment.NewLine & "     " & nI1.ToString & ":" & nI2.ToString & " " & nJ1.ToString & ":" & nJ2.ToString & " 1:" & nK2a.ToString & Environment.NewLine & "*END_SBLOCKGROUP"
+                                    bandC = bandC & Environment.NewLine & "*" & bandD & " *FRACTURE *SBG " & band & " *ALL"
 
                                     Call TransLateToken(0, 0, 0, bandC, "", 0, "", 2, nj0, nBlankLast, qOK)
 
@@ -370,7 +372,7 @@ Partial Module ECLipse2Imex
                                 ' on any axis.
                                 qSkip = True
 
-                                If vModify_AG(2, n - 1) = "MULTIPLY" And vModify_AG(0, n - 1).ToUpper = bandE Then
+                                If vModify_AG(2, n - 1) = "MULTIPLY" AndAlso Not String.IsNullOrEmpty(vModify_AG(0, n - 1)) AndAlso vModify_AG(0, n - 1).ToUpper = bandE Then
                                     ' String columns are converted to numbers for these
                                     ' comparisons. The ranges are disjoint when one ends before
                                     ' the other starts.
