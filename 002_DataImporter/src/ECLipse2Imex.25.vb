@@ -133,14 +133,14 @@ Partial Module ECLipse2Imex
         If (nbytes <> NTEQUL_G) Then nbytes = NTEQUL_G
         If (qPDVD_G Or qRVVD_G) Then
             For i = 1 To nbytes
-                ' iEQUILA_AG is read zero-based by the loop index, but its value indexes iTabRs
+                ' iEQUILA_AG is read zero-based by the loop index, but its value indexes iTabRv
                 ' one-based, so each entry must be at least 1. A 0 raises an index error and ends
                 ' the sub through the handler with qOK False.
                 eqli = iEQUILA_AG(i - 1)
                 ival1 = 0
-                ' The equilibration region's entry in iTabRs picks the table. An entry of 0 or
+                ' The equilibration region's entry in iTabRv picks the table. An entry of 0 or
                 ' less leaves ival1 at 0, which falls back to table 1 below.
-                If (iTabRs(eqli - 1) > 0) Then ival1 = iTabRs(eqli - 1)
+                If (iTabRv(eqli - 1) > 0) Then ival1 = iTabRv(eqli - 1)
                 If (qPDVD_G Or qRVVD_G) Then
                     If (ival1 = 0) Then
                         ival1 = 1
@@ -425,6 +425,7 @@ ErrorHandler:
             If (qFrac) Then
                 zDum = ""
                 jBlock = 0
+                qFInd = False
                 For j = 1 To iTablen
                     i1 = 0
                     For k = 1 To nDivKzIm
@@ -441,11 +442,12 @@ ErrorHandler:
                     If (i1 < IJKmax) Then
                         zSector = "SECTOR" & j.ToString
 
-                        ' Only the pass for region 1 starts the *SECTORNAMES list, and later names
+                        ' Only the first named region starts the *SECTORNAMES list, and later names
                         ' are continuation lines. Each line holds the name followed by its number,
                         ' e.g. 'SECTOR2'2.
-                        If (j = 1) Then
+                        If (Not qFInd) Then
                             zToken = "*SECTORNAMES '" & zSector & "'" & j.ToString
+                            qFInd = True
                         Else
                             zToken = "             '" & zSector & "'" & j.ToString
                         End If
@@ -476,6 +478,8 @@ ErrorHandler:
                     Call copy3DArrayBox(TabF, 1, nDivIxIm, 1, nDivJyIm, 1, kbase, 1, 1, 1, TabFFrac, qDefault)
                     If (qDualPor) Then
                         zToken = "*ISECTOR *MATRIX *ALL"
+                    Else
+                        zToken = "*ISECTOR  *ALL"
                     End If
                     Call TranslateKwordArray("FIPNUM", "GLOBAL", 5, zToken, 2, TabFFrac, False, False, qDefault, False)
 
