@@ -98,6 +98,7 @@ Partial Module ECLipse2Imex
                 flag = False
                 nAdd = nAdd + 1
                 n1 = Val(zImexRunKeys(1, j - 1))
+                n2 = nImexRun
                 For jj = n1 + 1 To nImexRun
                     line = zImexRun(jj - 1)
                     If Not String.IsNullOrEmpty(line) Then
@@ -186,13 +187,13 @@ Partial Module ECLipse2Imex
                         zImexRun(nn - 1) = line.Trim
                     End If
 
-                    '   check for earliest WELL keyword
-                    If qFirstWELL Then
-                        nn = Val(zImexRunKeys(1, j - 1))
-                        nTID = nn
-                        qFirstWELL = False
-                    End If
+                End If
 
+                '   check for earliest WELL keyword
+                If qFirstWELL Then
+                    nn = Val(zImexRunKeys(1, j - 1))
+                    nTID = nn
+                    qFirstWELL = False
                 End If
             End If
         Next j
@@ -256,7 +257,7 @@ Partial Module ECLipse2Imex
             For j = 1 To nVFPT
                 If jadd(j - 1) = 0 Then
                     jadd(j - 1) = 0 - nBHPTMin
-                    nAdd = nAdd + v(2, nBHPTMin - 1) + 5
+                    nAdd = nAdd + v(2, nBHPTMin - 1) + 3
                 End If
             Next
 
@@ -321,7 +322,7 @@ Partial Module ECLipse2Imex
                     zImexRun(nn + jj - 1) = zNewLines(jj - 1)
                 Next jj
 
-                nn = nn + nAdd - 1
+                nn = nn + nAdd
                 For jj = nFirstTable To nImexRun
                     If zImexCopy(jj - 1) <> "*SSDONE" Then
                         nn = nn + 1
@@ -345,7 +346,7 @@ Partial Module ECLipse2Imex
                     End If
                 Next
 
-                nImexRun = nImexRun + nAdd
+                nImexRun = nn
             End If
         End If
 
