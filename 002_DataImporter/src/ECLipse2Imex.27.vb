@@ -630,6 +630,7 @@ ErrHandler:
                     Next
 
                     For l = 1 To NumberOfBlocks
+                        SigmaCon = CSng(dSIGMA_G)
 
                         If Sigma(l - 1) <> 0 Then
                             If (SigmaCon / 4 > 1 / Sigma(l - 1) ^ 2) Then
