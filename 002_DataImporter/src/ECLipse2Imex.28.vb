@@ -284,7 +284,7 @@ MyErrorHandler:
                                         End If
                                     End If
                                 End If
-                            ElseIf (zValues(1) = "1*" Or Val(zValues(0)) < 0) Then
+                            ElseIf (zValues(1) = "1*" Or Val(zValues(1)) < 0) Then
                                 ' Max Region is 1*
                                 qProcessKeyword = True
                                 If ndif = 1 Then
@@ -366,15 +366,17 @@ MyErrorHandler:
 
                             ' The region-type header must be stored before its data line, because
                             ' zInterRegion is emitted in index order.
-                            If zTemp1 <> "" Then
+                            If zValues(0) <> zValues(1) Then
+                                If zTemp1 <> "" Then
+                                    nInterRegion = nInterRegion + 1
+                                    ReDim Preserve zInterRegion(nInterRegion - 1)
+                                    zInterRegion(nInterRegion - 1) = zTemp1
+                                    zTemp1 = ""
+                                End If
                                 nInterRegion = nInterRegion + 1
                                 ReDim Preserve zInterRegion(nInterRegion - 1)
-                                zInterRegion(nInterRegion - 1) = zTemp1
-                                zTemp1 = ""
+                                zInterRegion(nInterRegion - 1) = zTemp2
                             End If
-                            nInterRegion = nInterRegion + 1
-                            ReDim Preserve zInterRegion(nInterRegion - 1)
-                            zInterRegion(nInterRegion - 1) = zTemp2
 
                             Call FlagLineAsTransLated(i, nTrans, qProcessed)
                             ' Consecutive lines with the same region type share one header; a new
