@@ -230,7 +230,7 @@ Partial Module ECLipse2Imex
                                     ' continuation rows line up under the first.
                                     imexKey = "                 " & keywordData(1) & " *All " & keywordData(2) & " " & keywordData(3)
                                 End If
-                            ElseIf keywordData(1) = "1*" OrElse CDbl(keywordData(0)) < 0 Then
+                            ElseIf keywordData(1) = "1*" OrElse CDbl(keywordData(1)) < 0 Then
                                 qMaybeCube = True
                                 If i_M = 1 Then
                                     imexKey = "*INTER_REGION_TM " & keywordData(0) & " *All " & keywordData(2) & " " & keywordData(3)
