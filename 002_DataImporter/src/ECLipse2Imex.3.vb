@@ -269,8 +269,10 @@ L2:
         If Not qTauught Then Exit Sub
 
         tidyTransLatedFile(qTauught)
+        If Not qTauught Then Exit Sub
 
         OutputFile.WriteTransLatedFile(zOutFile, qTauught)
+        If Not qTauught Then Exit Sub
 
         qOK = True
 L0:
