@@ -46,7 +46,7 @@ Partial Module ECLipse2Imex
         Dim jb As Integer
         Dim ib As Integer
         Dim val As Single
-        Dim valval As Integer
+        Dim valval As Single
         Dim zspaces As String
         Dim zname As String
         Dim zTran6 As String
@@ -129,6 +129,23 @@ Partial Module ECLipse2Imex
         If Not OK Then Exit Sub
         iOffZ = getIntCumTot(nzfin, OK)
         If Not OK Then Exit Sub
+        ' Uniform division rebuilt the lists from the box's first coarse cell; move the starts
+        ' to grid-wide fine indices so they match the box bounds.
+        If xLGRDef_G(zGrid_G).iNxfin(0) = -1 Then
+            For jx = 0 To UBound(iOffX)
+                iOffX(jx) = iOffX(jx) + iboxXL_G - iboxL(0)
+            Next
+        End If
+        If xLGRDef_G(zGrid_G).iNyfin(0) = -1 Then
+            For jy = 0 To UBound(iOffy)
+                iOffy(jy) = iOffy(jy) + iboxYL_G - iboxL(1)
+            Next
+        End If
+        If xLGRDef_G(zGrid_G).iNzfin(0) = -1 Then
+            For jz = 0 To UBound(iOffZ)
+                iOffZ(jz) = iOffZ(jz) + iboxZL_G - iboxL(2)
+            Next
+        End If
 
         Call getEclipseKeywordLimits(iPos, lTrans, lTransKey, BBegin, BEnd, OK)
         Select Case zKey
