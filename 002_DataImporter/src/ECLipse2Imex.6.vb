@@ -457,6 +457,7 @@ eTrap:
 
         ' Column 7 holds the target section. "*" means the keyword is only flagged as translated
         ' and gets section 0, which matches no case below, so nothing is written.
+        If iTrans <= 0 Then Exit Sub
         zSect = zECL2Imex_AG(7, iTrans - 1)
         zCode = ""
         iPos = EclipseDictionaryGlobals.iKeyWords_AG(1, iKey - 1)
