@@ -316,8 +316,9 @@ Err_Section:
                                  ByRef qOK As Boolean
                                  )
 
-        ' qOK is not cleared on entry here, so after a run-time error it keeps the value the
-        ' caller passed.
+        ' qOK is cleared on entry here, so after a run-time error it returns False.
+        qOK = False
+
         On Error GoTo Err_Section
 
         Dim i, iBeg, iEnd, nArg As Integer
