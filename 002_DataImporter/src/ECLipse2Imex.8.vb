@@ -202,7 +202,7 @@ Err1:
 
         nImexRunKeys_G = 1
         zImexRunKeys_AG(0, nImexRunKeys_G - 1) = zImexSections_AG(6)
-        zImexRunKeys_AG(1, nImexRunKeys_G - 1) = "2"
+        zImexRunKeys_AG(1, nImexRunKeys_G - 1) = "1"
         zImexRunKeys_AG(2, nImexRunKeys_G - 1) = zImexSections_AG(6)
 
         qSCONNECT_G = False
@@ -430,7 +430,7 @@ Err1:
     ''' pointing at that argument line. Each "*" becomes iDefault. For example, tokens "3", "*", "5"
     ''' give {3, 1, 5}.
     ''' </summary>
-    Private Function getIntArgArrFromKeyLine(ByRef iLine As Integer, ByVal qOK As Boolean, Optional ByVal iDefault As Integer = 1) As Integer()
+    Private Function getIntArgArrFromKeyLine(ByRef iLine As Integer, ByRef qOK As Boolean, Optional ByVal iDefault As Integer = 1) As Integer()
 
         qOK = False
         On Error GoTo Err1
@@ -477,7 +477,7 @@ Err1:
     ''' Same as getIntArgArrFromKeyLine, but the tokens are kept as text and "*" becomes iDefault
     ''' written as text.
     ''' </summary>
-    Private Function getStringArgArrFromKeyLine(ByRef iLine As Integer, ByVal qOK As Boolean, Optional ByVal iDefault As Integer = 1) As String()
+    Private Function getStringArgArrFromKeyLine(ByRef iLine As Integer, ByRef qOK As Boolean, Optional ByVal iDefault As Integer = 1) As String()
 
         qOK = False
         On Error GoTo Err1
