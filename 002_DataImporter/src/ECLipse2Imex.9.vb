@@ -419,7 +419,7 @@ Partial Module ECLipse2Imex
                                                             Call processEclipseArgumentLine(zVariable, zArg, nSlash, qOK_L)
                                                             zTmpLine = "*HYBRID *RW " & zArg(0)
                                                             Call TransLateToken(0, 0, 0, zTmpLine, "", 0, "", 2, iLevel, iField, qOK_L)
-                                                            Call FlagLineAsTransLated(l, nTrans, qOK_L)
+                                                            Call FlagLineAsTransLated(l2, nTrans, qOK_L)
                                                         End If
                                                     End If
                                                 End If
@@ -467,7 +467,7 @@ Partial Module ECLipse2Imex
         '
         'Determine the number of neighbours for each new block when refining into smaller sectors
         '
-        If qNxFin Or qNyFin Or qNzFin Or qHxFin Or qHyFin Or qHzFin Then
+        If (qNxFin Or qNyFin Or qNzFin Or qHxFin Or qHyFin Or qHzFin) And Not qAgain Then
             If qHxFin Then
                 iHX = getIntCumTot(iNXFIN, qOK_L)
             End If
@@ -482,12 +482,12 @@ Partial Module ECLipse2Imex
             If Not qOK_L Then Exit Sub
 
             ' An axis bound is 0, meaning one statement over the whole "I1:I2" range, when
-            ' that axis lacks the H and N pair and an H keyword is given on another axis.
+            ' that axis has no N keyword and an H keyword is given on another axis.
             ' Otherwise the bound is one statement per parent column. Example: NXFIN only,
             ' over I 3..5, gives bound 2 and emits I = 3, 4 and 5 with their own counts.
-            jEnd = If(Not (qHxFin And qNxFin) And (qHyFin Or qHzFin), 0, UBound(iNXFIN))
-            kEnd = If(Not (qHyFin And qNyFin) And (qHxFin Or qHzFin), 0, UBound(iNYFIN))
-            nEnd = If(Not (qHzFin And qNzFin) And (qHxFin Or qHyFin), 0, UBound(iNZFIN))
+            jEnd = If(Not qNxFin And (qHyFin Or qHzFin), 0, UBound(iNXFIN))
+            kEnd = If(Not qNyFin And (qHxFin Or qHzFin), 0, UBound(iNYFIN))
+            nEnd = If(Not qNzFin And (qHxFin Or qHyFin), 0, UBound(iNZFIN))
             For jK_L = 0 To nEnd
                 For jJ_L = 0 To kEnd
                     For jI_L = 0 To jEnd
