@@ -396,7 +396,7 @@ ErrorHandler:
                                 End If
                             Next i
                             TranslateEclipsekeyACTIONX(qComments, zKey, iPos, nTrans, nTransKey, qTrans, calc)
-                        Else
+                        ElseIf zLineIn <> "ENDACTIO" Then
                             ' Every other line is copied as a "**" comment, so the output keeps
                             ' the whole block for manual translation.
                             zLineOutComment = "** " & zLineIn
@@ -409,6 +409,8 @@ ErrorHandler:
                             zLineOutComment = "** " & zLineIn
                             TransLateTokenToImex(0, 0, 0, zLineOutComment, zLineOut, i2, zComment, zImexRunKeys_AG, nImexRunKeys_G, mImexRunKeys_G, zImexRun_AG, nImexRun_G, mImexRun_G, iOut1, iOut2, calc)
                             zLineOutComment = ""
+                            FlagLineAsTransLated(iELine, nTrans, calc)
+                            qOK = True
                             Return
                         End If
                         ' The line is flagged only after it has been written out.
