@@ -35,6 +35,7 @@ LocalError:
         For iGroup = 1 To nWellGroupList_G
             If zWellGroupList_AG(1, iGroup - 1) = zGroup Then
                 zWell = zWellGroupList_AG(0, iGroup - 1)
+                qChildFound = False
                 Call getWellNamesInGroup(zWell, zGroupWellList, nGroupWellList, qChildFound, qChildOK)
                 If Not qChildFound Then
                     nGroupWellList = nGroupWellList + 1
@@ -217,6 +218,7 @@ LocalError:
         Else
             qDum = True
         End If
+        qOK = True
 LocalExit:
         Exit Sub
 LocalError:
