@@ -120,6 +120,7 @@ ErrorHandler:
 
             If zWellOper = zWell2 Then
 
+                qWellMatch = False
                 For iw2 = 1 To nWellList
 
                     If zNRoot2 = zWellList(0, iw2 - 1) Then
