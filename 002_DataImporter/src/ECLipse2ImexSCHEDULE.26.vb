@@ -72,9 +72,10 @@ Partial Module Eclipse2ImexSCHEDULE
                     zAlterWells = zAlterWells & setWellName(getActiveWellName(nWList)) & "$"
                     zPVTkeyWords = zParam.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
                     mAlterArgs = UBound(zPVTkeyWords) + 1
+                    qActive = True
                     For m = 1 To mAlterArgs
-                        ' Once any value is zero, qActive stays False for the rest of this call,
-                        ' so later matches are not added to zTargetOpen_AG either. A non-numeric
+                        ' Any zero value sets qActive False for this well, so it is not added
+                        ' to zTargetOpen_AG. A non-numeric
                         ' value makes CDbl raise and the routine exit through ErrorHandler.
                         If CDbl(zPVTkeyWords(m - 1)) = 0 Then qActive = False
                     Next
@@ -225,6 +226,7 @@ ErrorHandler:
         Dim zActiveWell As String = ""
         Dim zfield As String = ""
         Dim zLimitRate As String = ""
+        Dim zRate As String = ""
         Dim nMonitor As Integer
         Dim nInc As Integer
         '
@@ -279,31 +281,31 @@ ErrorHandler:
                                 If zActiveWell = "INJO" Then
                                     Rate = CDbl(zArg(1))
                                     Rate = convertValue("STO", "", zUnits_G, Rate)
-                                    zArg(1) = Rate.ToString
+                                    zRate = Rate.ToString
                                     zLimitRate = "*MONITOR *MIN *STO "
                                 ElseIf zActiveWell = "INJW" Then
                                     Rate = CDbl(zArg(1))
                                     ' Water injection rates are converted with the same "STO"
                                     ' category as oil.
                                     Rate = convertValue("STO", "", zUnits_G, Rate)
-                                    zArg(1) = Rate.ToString
+                                    zRate = Rate.ToString
                                     zLimitRate = "*MONITOR *MIN *STW "
                                 ElseIf zActiveWell = "INJG" Then
                                     Rate = CDbl(zArg(1))
                                     Rate = convertValue("GRAT", "", zUnits_G, Rate)
-                                    zArg(1) = Rate.ToString
+                                    zRate = Rate.ToString
                                     zLimitRate = "*MONITOR *MIN *STG "
                                 Else
                                     zLimitRate = ""
                                 End If
                                 If Not String.IsNullOrEmpty(zLimitRate) Then
-                                    If zArg(1) <> "0.0" Then
+                                    If Rate <> 0 Then
                                         zActiveWell = getActiveWellName(nWell)
                                         zKey = "*INJECTOR " & setWellName(zActiveWell)
                                         ' The *INJECTOR line is written to the run output now. The
                                         ' monitor text itself is queued through UpdateMonitorList.
                                         Call TransLateTokenToImex(0, 0, 0, zKey, zComment, nKey, zKeyWord, zImexRunKeys_AG, nImexRunKeys_G, mImexRunKeys_G, zImexRun_AG, nImexRun_G, mImexRun_G, iWell, nMonitor, qOK1)
-                                        zKey = zLimitRate & zArg(1) & " *SHUTIN"
+                                        zKey = zLimitRate & zRate & " *SHUTIN"
                                         Call UpdateMonitorList(zWell, zKey, False, qOK1)
                                     End If
                                 End If
@@ -369,6 +371,7 @@ ErrorHandler:
         Dim nInc As Integer
         Dim zMonitors(4) As String
         Dim zCheckGroup(0) As String
+        Dim zRate As String = ""
 
         zArgLimit(0) = "*"
         zArgLimit(1) = "0.0"
@@ -418,7 +421,7 @@ ErrorHandler:
                         Call checkWellList(zArgs(0), zCheckGroup, nWWnb, qOK)
 
                         For nWWell = 1 To nWWnb
-                            zArgs(0) = zCheckGroup(nWWell - 1)
+                            zArg(0) = zCheckGroup(nWWell - 1)
                             zWell = zArg(0)
                             '
                             If String.IsNullOrEmpty(zArg(7)) Then
@@ -480,17 +483,17 @@ ErrorHandler:
                                 nMonitors = nMonitors + 1
                                 Rate = CDbl(zArg(1))
                                 Rate = convertValue("STO", "", zUnits_G, Rate)
-                                zArg(1) = Rate.ToString
+                                zRate = Rate.ToString
                                 ' Minimum oil and gas rate monitors always shut the well in,
                                 ' whatever workover was given.
-                                zMonitors(nMonitors - 1) = "*MONITOR *MIN *STO " & zArg(1) & " *SHUTIN"
+                                zMonitors(nMonitors - 1) = "*MONITOR *MIN *STO " & zRate & " *SHUTIN"
                             End If
                             If zArg(2) <> "0.0" Then
                                 nMonitors = nMonitors + 1
                                 Rate = CDbl(zArg(2))
                                 Rate = convertValue("GRAT", "", zUnits_G, Rate)
-                                zArg(2) = Rate.ToString
-                                zMonitors(nMonitors - 1) = "*MONITOR *MIN *STG " & zArg(2) & " *SHUTIN"
+                                zRate = Rate.ToString
+                                zMonitors(nMonitors - 1) = "*MONITOR *MIN *STG " & zRate & " *SHUTIN"
                             End If
                             '
                             If Not String.IsNullOrEmpty(zAction) Then
@@ -503,15 +506,15 @@ ErrorHandler:
                                     nMonitors = nMonitors + 1
                                     Rate = CDbl(zArg(4))
                                     Rate = convertValue("GOR", "", zUnits_G, Rate)
-                                    zArg(4) = Rate.ToString
-                                    zMonitors(nMonitors - 1) = "*MONITOR *MAX *GOR " & zArg(4) & " " & zAction
+                                    zRate = Rate.ToString
+                                    zMonitors(nMonitors - 1) = "*MONITOR *MAX *GOR " & zRate & " " & zAction
                                 End If
                                 If zArg(5) <> "1.0E+20" Then
                                     nMonitors = nMonitors + 1
                                     Rate = CDbl(zArg(5))
                                     Rate = convertValue("WGR", "", zUnits_G, Rate)
-                                    zArg(5) = Rate.ToString
-                                    zMonitors(nMonitors - 1) = "*MONITOR *MAX *WGR " & zArg(5) & " " & zAction
+                                    zRate = Rate.ToString
+                                    zMonitors(nMonitors - 1) = "*MONITOR *MAX *WGR " & zRate & " " & zAction
                                 End If
                             End If
 
