@@ -177,13 +177,13 @@ Partial Module Eclipse2ImexSCHEDULE
                                     dumm1 = "STO" : zee = ""
                                     value = convertValue(dumm1, zee, zUnits_G, value)
                                     zImexValue = value.ToString
-                                    ' A non-empty ratio item switches the output keyword from
-                                    ' *GTARGET to *MAX. Only the oil branch clears ratio, so the
-                                    ' other limits give *GTARGET only when their item comes back
-                                    ' empty.
+                                    ' A ratio item that is neither empty nor "*" switches the output
+                                    ' keyword from *GTARGET to *MAX. Only the oil branch clears ratio,
+                                    ' so the other limits give *GTARGET only when their item comes
+                                    ' back empty or defaulted.
                                     ratio = zGroupNames(10)
                                     '
-                                ElseIf InStr(1, zLimit, "G") > 0 Then
+                                ElseIf InStr(1, zLimit, "G") = 1 Then
                                     '   Maximum gas rate 
                                     zConstraint = "*STG "
                                     zImexValue = zGroupNames(4)
@@ -193,7 +193,7 @@ Partial Module Eclipse2ImexSCHEDULE
                                     zImexValue = value.ToString
                                     ratio = zGroupNames(11)
                                     '
-                                ElseIf InStr(1, zLimit, "L") > 0 Then
+                                ElseIf InStr(1, zLimit, "L") = 1 Then
                                     '   Maximum liquid rate 
                                     zConstraint = "*STL "
                                     zImexValue = zGroupNames(5)
@@ -248,7 +248,7 @@ Partial Module Eclipse2ImexSCHEDULE
                                     zLineOut = "*GCONP " & setWellName(zGroupName)
                                     Call recordItem(zLineOut, zImex, nUsed, nBig, qTodo)
                                     '
-                                    If ratio = "" Then
+                                    If ratio = "" Or ratio = "*" Then
                                         zWellOrWellSet = "*GTARGET "
                                     Else
                                         zWellOrWellSet = "*MAX "
@@ -274,8 +274,8 @@ Partial Module Eclipse2ImexSCHEDULE
                                     ' guide rate writes no *GUIDEP line.
                                     If Val(zImexValue) > 0 Then
                                         '
-                                        zLimit = zGroupNames(9).Substring(0, 2).Trim
-                                        zTargetType = zGroupNames(9).Substring(0, 3).Trim
+                                        zLimit = zGroupNames(9).PadRight(3).Substring(0, 2).Trim
+                                        zTargetType = zGroupNames(9).PadRight(3).Substring(0, 3).Trim
                                         '
                                         If InStr(1, zTargetType, "OI") > 0 Then
                                             '   oil guide rate 
@@ -293,7 +293,7 @@ Partial Module Eclipse2ImexSCHEDULE
                                             value = convertValue(dumm1, zee, zUnits_G, value)
                                             zImexValue = value.ToString
                                             '
-                                        ElseIf InStr(1, zLimit, "G") > 0 Then
+                                        ElseIf InStr(1, zLimit, "G") = 1 Then
                                             ' gas guide rate 
                                             zConstraint = "*STG "
                                             value = CDbl(zImexValue)
