@@ -158,7 +158,7 @@ Partial Module Eclipse2ImexSCHEDULE
                                     '   " *MINSTO | *MINSTW | *MINSTG | *MINSTL | *MINBHF
                                     ' c Define primary production response
                                     For ii = 1 To 5  ' GCONPRI
-                                        If zGenArgs(2 * ii) = "PRI" Then
+                                        If zGenArgs(2 * ii) = "PRI" And Not zGenArgs(2 * ii - 1) = "*" Then
                                             sVar = zGroupPattern(ii - 1)
                                             If sVar = "*STO " Then
                                                 sValue = zGenArgs(1)
@@ -306,21 +306,22 @@ Partial Module Eclipse2ImexSCHEDULE
                                     Call recordItem(sLine, zLines, nLines, mLines, qStat)
 
                                     'Handle The WaterMaxRate
-                                    If zGenArgs(4) = "CON" Then
+                                    sType = ""
+                                    If zGenArgs(4) = "CON" And Not zGenArgs(3) = "*" Then
                                         sType = "*MAXSTW "
                                         sShut = " *SHUTMOL"
                                         sValue = zGenArgs(3)
                                         n = sValue
                                         n = convertValue("STW", "", zUnits_G, n)
                                         sValue = n.ToString
-                                    ElseIf zGenArgs(4) = "+CON" Then
+                                    ElseIf zGenArgs(4) = "+CON" And Not zGenArgs(3) = "*" Then
                                         sType = "*MAXSTW "
                                         sShut = " *SHUTMOLDOWN"
                                         sValue = zGenArgs(3)
                                         n = sValue
                                         n = convertValue("STW", "", zUnits_G, n)
                                         sValue = n.ToString
-                                    ElseIf zGenArgs(4) = "WELL" Then
+                                    ElseIf zGenArgs(4) = "WELL" And Not zGenArgs(3) = "*" Then
                                         sType = "*MAXSTW "
                                         sShut = " *SHUTMOW"
                                         sValue = zGenArgs(3)
@@ -328,24 +329,27 @@ Partial Module Eclipse2ImexSCHEDULE
                                         n = convertValue("STW", "", zUnits_G, n)
                                         sValue = n.ToString
                                     End If
-                                    sLine = sType & sValue & sShut
-                                    Call recordItem(sLine, zLines, nLines, mLines, qStat)
+                                    If Not sType = "" Then
+                                        sLine = sType & sValue & sShut
+                                        Call recordItem(sLine, zLines, nLines, mLines, qStat)
+                                    End If
                                     ' Handel GasMaxRate
-                                    If zGenArgs(6) = "CON" Then
+                                    sType = ""
+                                    If zGenArgs(6) = "CON" And Not zGenArgs(5) = "*" Then
                                         sType = "*MAXSTG "
                                         sShut = " *SHUTMOL"
                                         sValue = zGenArgs(5)
                                         n = sValue
                                         n = convertValue("GRAT", "", zUnits_G, n)
                                         sValue = n.ToString
-                                    ElseIf zGenArgs(6) = "+CON" Then
+                                    ElseIf zGenArgs(6) = "+CON" And Not zGenArgs(5) = "*" Then
                                         sType = "*MAXSTG "
                                         sShut = " *SHUTMOLDOWN"
                                         sValue = zGenArgs(5)  'OPERATE ON GAS RATE.
                                         n = sValue
                                         n = convertValue("GRAT", "", zUnits_G, n)
                                         sValue = n.ToString
-                                    ElseIf zGenArgs(6) = "WELL" Then
+                                    ElseIf zGenArgs(6) = "WELL" And Not zGenArgs(5) = "*" Then
                                         sType = "*MAXSTG "
                                         sShut = " *SHUTMOW"
                                         sValue = zGenArgs(5)
@@ -353,8 +357,10 @@ Partial Module Eclipse2ImexSCHEDULE
                                         n = convertValue("GRAT", "", zUnits_G, n)
                                         sValue = n.ToString
                                     End If
-                                    sLine = sType & sValue & sShut
-                                    Call recordItem(sLine, zLines, nLines, mLines, qStat)
+                                    If Not sType = "" Then
+                                        sLine = sType & sValue & sShut
+                                        Call recordItem(sLine, zLines, nLines, mLines, qStat)
+                                    End If
 
                                 End If
                             End If
