@@ -209,14 +209,14 @@ Partial Module Eclipse2ImexSCHEDULE
                                 If CStr(zArray(2)) = "BHP" Then
                                     zWrk_Well2 = ""
                                 Else
-                                    zWrk_Well2 = zWrk3.Substring(0, 4).Trim
+                                    zWrk_Well2 = zWrk3.Substring(0, Math.Min(4, zWrk3.Length)).Trim
                                 End If
                             Else
                                 zWrk1 = zArray(2).Substring(0, 2).Trim
                                 If CStr(zArray(2)) = "BHP" Then
                                     zWrk_Well2 = ""
                                 Else
-                                    zWrk_Well2 = zArray(2).Substring(0, 4).Trim
+                                    zWrk_Well2 = zArray(2).Substring(0, Math.Min(4, zArray(2).Length)).Trim
                                 End If
                             End If
 
@@ -347,7 +347,7 @@ Partial Module Eclipse2ImexSCHEDULE
                             ' shut, replacing the state stored above.
                             If CDbl(zWrk00) = 0.0# And zWrkArray(2) = "*OPEN " Then
                                 checkwellstatus(zWrk_Well, qClose)
-                                If Not qClose Then
+                                If qClose Then
                                     zWrkArray(2) = "*SHUTIN "
                                 Else
                                     zWrkArray(2) = "*MODELSHUT " & setWellName(zWrk_Well) & " *ON" _
@@ -363,16 +363,17 @@ Partial Module Eclipse2ImexSCHEDULE
 
                             '   update VFPPROD table if present
 
+                            iWellin = 0
                             If in_ > 6 Then
                                 If IsNumeric(zArray(6)) Then
                                     zTest = CheckVFPINDEX("VFPPROD", zArray(6))
                                     iWellin = CInt(zTest)
-                                    If iWellin = 0 Then
-                                        zTest = CStr(iWellin)
-                                        RestorePreviousValue(zArray(0), zTest, 23, qSkip)
-                                        iWellin = CInt(zTest)
-                                    End If
                                 End If
+                            End If
+                            If iWellin = 0 Then
+                                zTest = CStr(iWellin)
+                                RestorePreviousValue(zArray(0), zTest, 23, qSkip)
+                                iWellin = CInt(zTest)
                             End If
 
                             ' The record name is reduced to its root and matched against every
@@ -487,7 +488,11 @@ Partial Module Eclipse2ImexSCHEDULE
                                                     If j = iChar Then Continue For
                                                     If iOperateList = 0 And qNewGroup Then qNewGroup = False
                                                     iOperateList = iOperateList + 1
-                                                    zOperateList(iOperateList - 1) = zOPERATE(j - 1) & zArray(j - 1)
+                                                    If j = 10 Then
+                                                        zOperateList(iOperateList - 1) = zOPERATE(8) & v4.ToString
+                                                    Else
+                                                        zOperateList(iOperateList - 1) = zOPERATE(9) & v5.ToString
+                                                    End If
 
                                                 Next j
                                             End If
@@ -532,6 +537,7 @@ Partial Module Eclipse2ImexSCHEDULE
                                         End If
                                         '   update target list
                                         If Not qOpenedWell And qNewWell Then
+                                            qOK1 = False
                                             If qAlter Or query Or qFirstTimeOpen Or qOn Or qQuestion Then
                                                 If nAlter > 0 Then
                                                     For j = 1 To nAlter
