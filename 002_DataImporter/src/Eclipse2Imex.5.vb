@@ -266,7 +266,7 @@ Err_Sub:
         For i = 0 To nIX - 1
             For j = 0 To nJY - 1
                 For k = 0 To nKZ - 1
-                    If sArr3d(i, 0, 0) = sArr3d(i, j, k) Then
+                    If (zKey = "DY" AndAlso sArr3d(0, j, 0) = sArr3d(i, j, k)) OrElse (zKey <> "DY" AndAlso sArr3d(i, 0, 0) = sArr3d(i, j, k)) Then
                     Else
                         qAll = False
                         GoTo FoundAll
@@ -279,8 +279,8 @@ FoundAll:
 
         'This keyword is treated separately from the MULTREGT array
         If qAll = True Then
-            ' For DY the values are read along I = 0, so when qAll is True they all equal the
-            ' first cell. A zKey other than DX or DY leaves dTemp1 as its single initial zero.
+            ' For DY the values are read along J at I = 0, and when qAll is True every column
+            ' matches them. A zKey other than DX or DY leaves dTemp1 as its single initial zero.
             If zKey = "DX" Then
                 zImexKey = zImexKey & " *IVAR"
                 ReDim dTemp1(0 To nIX - 1)
@@ -627,7 +627,7 @@ Err_Sub:
                                 nImx = 0
                                 Call TransLateTokenToImex(0, 0, 0, nOWSTN, zValImx, nImx, zFlagList, zImexRockFLuidKeys_AG, nImexRockFluidKeys_G, mImexRockFluidKeys_G, zImexRockFluid_AG, nImexRockFluid_G, mImexRockFluid_G, nTrans, nTransKey, qDebugOn)
                             ElseIf OptionValue = "GAS" Then
-                                ogstens_G = CDbl(zValList(1))
+                                ogstens_G = CDbl(zValList(2))
                                 nOGSTN = nOGSTN & ogstens_G
                                 zValImx = ""
                                 nImx = 0
