@@ -292,9 +292,9 @@ PROC_ERR:
 
                     If (nHierarchy > 0) Then
                         For jj = 1 To nHierarchy
-                            ' The name comes from getActiveWellName(jj), not from Tokens, so
-                            ' position jj decides which well is queued.
-                            WellInString = getActiveWellName(jj)
+                            ' The name comes from the record's token at position jj, so the
+                            ' wells are queued in the order the record lists them.
+                            WellInString = Tokens(jj - 1)
 
                             KeyWordString = "*DRILLQ " & setWellName(WellInString)
                             ' nLevels receives the hierarchy output so that nHierarchy, the loop
