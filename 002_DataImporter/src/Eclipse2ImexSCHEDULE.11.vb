@@ -176,9 +176,8 @@ Partial Module Eclipse2ImexSCHEDULE
                                 If Not j2 = 5 And nArgs > 4 Then
                                     If IsNumeric(zArgs0(4)) Then
                                         ' A rate limit counts only when given as a positive number
-                                        ' that differs from the 1.0E+20 default. Text beyond the
-                                        ' Integer range makes CInt raise an error.
-                                        If Not zArgs0(4) = zDefault(4) And CInt(zArgs0(4)) > 0 Then qNewArg = True
+                                        ' that differs from the 1.0E+20 default, compared as numbers.
+                                        If Not CDbl(zArgs0(4)) = CDbl(zDefault(4)) And CDbl(zArgs0(4)) > 0 Then qNewArg = True
                                     End If
                                 End If
                             End If
@@ -212,7 +211,7 @@ Partial Module Eclipse2ImexSCHEDULE
                             If k = 2 Then
                                 If Not j2 = 6 And nArgs > 5 Then
                                     If IsNumeric(zArgs0(5)) Then
-                                        If Not zArgs0(5) = zDefault(5) And CInt(zArgs0(5)) > 0 Then qNewArg = True
+                                        If Not CDbl(zArgs0(5)) = CDbl(zDefault(5)) And CDbl(zArgs0(5)) > 0 Then qNewArg = True
                                     End If
                                 End If
                             End If
@@ -269,9 +268,10 @@ Partial Module Eclipse2ImexSCHEDULE
 
                         If zArgs(7) = "FVDG" Then
                             zLine1 = "*GCONI 'FIELD'"
+                            iRec = 0
                             Call recordItem(zLine1, zP0, iRec, nRec, qLimit)
-                            ' For example, 3000 in item 5 and 500 in item 6 give 3500.
-                            Temp = CDbl(zArgs(5)) + CDbl(zArgs(6))
+                            ' The injector's BHP limit is used as the reference pressure.
+                            Temp = CDbl(zArgs(8))
                             zLine1 = "*VREFP " & zConvert & " " & Temp.ToString 'reference pressure should be same as the injection pressure
                             Call recordItem(zLine1, zP0, iRec, nRec, qLimit)
                             Call TransLateLines(zP0, 1, iRec, 7, qLimit)
