@@ -224,7 +224,7 @@ Partial Module Eclipse2ImexSCHEDULE
                                         ' An extra rate limit is added only if the raw field
                                         ' is numeric, differs from the default text and is
                                         ' positive.
-                                        If Argument(4) <> zDefault(4) And CInt(Argument(4)) > 0 Then
+                                        If Argument(4) <> zDefault(4) AndAlso CDbl(Argument(4)) > 0 Then
                                             nRateNeeded = True
                                         End If
                                     End If
@@ -383,9 +383,12 @@ Partial Module Eclipse2ImexSCHEDULE
                         ' Only the controlling value is logged. When rateIndex is 0,
                         ' wellDataIn(2) and wellDataIn(3) keep their values from the previous
                         ' row.
-                        If rateIndex = 5 Or rateIndex = 6 Then
+                        If rateIndex = 5 Then
                             wellDataIn(2) = WellType
                             wellDataIn(3) = zArgument(4)
+                        ElseIf rateIndex = 6 Then
+                            wellDataIn(2) = "*BH" & Mid(WellType, 2, 1)
+                            wellDataIn(3) = zArgument(5)
                         ElseIf rateIndex = 7 Then
                             wellDataIn(2) = "*BHP"
                             wellDataIn(3) = zArgument(6)
@@ -429,7 +432,7 @@ Partial Module Eclipse2ImexSCHEDULE
                                 If WellType = "*WATER" Then
                                     ErrorCheck(2, nEntry - 1) = "*BHW"
                                 ElseIf WellType = "*GAS" Then
-                                    ErrorCheck(2, nEntry - 1) = "*BHS"
+                                    ErrorCheck(2, nEntry - 1) = "*BHG"
                                 End If
                                 ErrorCheck(3, nEntry - 1) = zArgument(5)
                             ElseIf rateIndex = 7 Then
@@ -445,7 +448,7 @@ Partial Module Eclipse2ImexSCHEDULE
                                     If WellType = "*WATER" Then
                                         ErrorCheck(2, nEntry - 1) = "*BHW"
                                     ElseIf WellType = "*GAS" Then
-                                        ErrorCheck(2, nEntry - 1) = "*BHS"
+                                        ErrorCheck(2, nEntry - 1) = "*BHG"
                                     End If
                                     ErrorCheck(3, nEntry - 1) = zArgument(5)
                                 ElseIf CDbl(zArgument(6)) > 0 Then
