@@ -368,7 +368,7 @@ Partial Module Eclipse2ImexSCHEDULE
                                 Else
                                     If iFHF_G > UBound(xFHF_AG) + 1 Then    'Not first entry - check array size and initialize
                                         ReDim Preserve xFHF_AG(iFHF_G + 9)
-                                        For ii = UBound(xFHF_AG) - 9 To UBound(xFHF_AG)
+                                        For ii = UBound(xFHF_AG) - 9 To UBound(xFHF_AG) + 1
                                             xFHF_AG(ii - 1).Initialize()
                                         Next ii
                                     End If
