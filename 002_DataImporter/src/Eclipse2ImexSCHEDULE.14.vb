@@ -32,6 +32,8 @@ Partial Module Eclipse2ImexSCHEDULE
         Dim zwconArgumentsAsterisk() As String
         Dim zwconArgumentsDefault() As String
         Dim zwellList() As String
+        Dim zwconArgumentsRaw() As String
+        Dim zCtrlMode As String = ""
         Dim zArgsArray() As String
         Dim zArguments() As String
         Dim zOperateList() As String
@@ -99,7 +101,9 @@ Partial Module Eclipse2ImexSCHEDULE
                             ' repeats for each of them, with slot 0 overwritten by the current
                             ' name.
                             Call checkWellList(zwconArgumentsIMEX(0), zwellList, jToke, qOK)
+                            zwconArgumentsRaw = CType(zwconArgumentsIMEX.Clone(), String())
                             For j = 1 To jToke
+                                zwconArgumentsRaw.CopyTo(zwconArgumentsIMEX, 0)
                                 zwconArgumentsIMEX(0) = zwellList(j - 1)
                                 qOperate = UpdateWellTypes(zwconArgumentsIMEX(0), "PROD")
                                 If qOperate Then
@@ -167,6 +171,7 @@ Partial Module Eclipse2ImexSCHEDULE
                                     ZPhase = zwconArgumentsIMEX(2).Substring(0, jLength).Trim
                                     zCategory = zwconArgumentsIMEX(2).Substring(0, jLength).Trim
                                 End If
+                                zCtrlMode = ZPhase
 
                                 ' iToke is 1-based. The limit for the mode sits in slot iToke-1
                                 ' and its keyword in zArgsArray(iToke-1). For example, 'ORAT'
@@ -296,7 +301,7 @@ Partial Module Eclipse2ImexSCHEDULE
                                     zwconArgumentsAsterisk(2) = "*SHUTIN "
                                 End If
 
-                                checkwellCtrlMode(zwconArgumentsIMEX(0), ZPhase, qWellWarning)
+                                checkwellCtrlMode(zwconArgumentsIMEX(0), zCtrlMode, qWellWarning)
 
                                 If qWellWarning Then
                                     kToke = kToke + 1
@@ -425,6 +430,7 @@ L1:     DataImporterDebug("DEBUG", ErrorToString() & " in ECLipse2ImexSCHEDULE -
 
         Next n
 
+        qOK = True
 L0:     Exit Sub
 
 L1:     DataImporterDebug("DEBUG", ErrorToString() & " in ECLipse2ImexSCHEDULE - TransLateEclipseKeyWPOLYMER", qStatus)
