@@ -135,6 +135,8 @@ Partial Module Eclipse2ImexSCHEDULE
             End If
         Next tpr
 
+        ' A perf left uncollected ends the sub here, so the well's list is left as it was.
+        If nCount < nPerfs Then Exit Sub
         ' All nPerfs columns are written back, so this pass replaces the well's whole list.
         For tpr = 1 To nPerfs
             For i = 1 To 22
