@@ -355,7 +355,7 @@ LOCAL_ERROR:
                             iFoundChildK = iK
                             iTempChildK = iKPerf
 
-                        ElseIf qChildPerf Then
+                        ElseIf iKPerf = iTempChildK And qChildPerf Then
 
                             If iKLGRPerf < iFoundChild Or iFoundChild = -1 Then
                                 ' at same distance (in heel plane), same depth (in host cell) but shallower in the child gridblock
