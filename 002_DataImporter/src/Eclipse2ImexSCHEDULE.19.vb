@@ -231,9 +231,9 @@ Err_Section:
                         If Not UpdateWellTypes Then UpdateWellTypes = True
                     Else
                         ' Only the first three characters, trimmed, are compared. Types that share
-                        ' a prefix count as the same and trigger nothing. Both type strings need
-                        ' at least three characters, or Substring raises an error.
-                        zTypOld = vWellData_AG(24, n - 1).Substring(0, 3).Trim
+                        ' a prefix count as the same and trigger nothing. zType needs at least
+                        ' three characters, or Substring raises an error.
+                        zTypOld = Left(CStr(vWellData_AG(24, n - 1)), 3).Trim
                         zType_shrt = zType.Substring(0, 3).Trim
                         If zTypOld <> zType_shrt Then
                             '******* changing type - Eclipse default is to renew the well so duplicate
@@ -391,6 +391,7 @@ Err_Section:
                         ' A wellbore table line is written only when at least one VFP table number
                         ' is non-zero.
                         If zVFP_G <> "0.0" Or zVFP_W <> "0.0" Then
+                            zVfpTab = ""
                             If (b = 1 And zVFP_G <> 0.0) Then
                                 zVfpTab = CheckVFPINDEX("VFPINJ", zVFP_G)
                             Else
@@ -405,9 +406,11 @@ Err_Section:
                             If zDepth = "*" Or Val(zDepth) < 0.0 Then
                                 Call getRefDepth(n, zDepth, qOK, qF)
                             End If
-                            i = i + 1
-                            zDEF_data = "*IWELLBORE  *TABLE  "
-                            zD(i - 1) = zDEF_data & zDepth & "  " & zVfpTab
+                            If zVfpTab <> "" Then
+                                i = i + 1
+                                zDEF_data = "*IWELLBORE  *TABLE  "
+                                zD(i - 1) = zDEF_data & zDepth & "  " & zVfpTab
+                            End If
 
                         End If
 
@@ -420,6 +423,7 @@ Err_Section:
                         End If
 
                         '** Get starting cumulative injection
+                        zCmd = ""
                         For k = 1 To nWELLWAGList_G
                             If zWELLWAGList_AG(0, k - 1) = zWell_Frst Then
                                 'for water or gas set *OPERATE constraint assume no limit
@@ -453,22 +457,28 @@ Err_Section:
                                         zCmd = "*OPERATE *MAX *STW " & zWELLWAGList_AG(1, k - 1)
                                     End If
                                 ElseIf zModeNow = "BHP" Then
-                                    dDat = CDbl(zWELLWAGList_AG(3, k - 1))
-                                    dDat = convertValue("PRES", "", zUnits_G, dDat)
-                                    zWELLWAGList_AG(3, k - 1) = dDat.ToString
+                                    If b = 1 Or zMode_G <> "BHP" Then
+                                        dDat = CDbl(zWELLWAGList_AG(3, k - 1))
+                                        dDat = convertValue("PRES", "", zUnits_G, dDat)
+                                        zWELLWAGList_AG(3, k - 1) = dDat.ToString
+                                    End If
 
                                     zCmd = "*OPERATE *MAX *BHP " & zWELLWAGList_AG(3, k - 1) & ""
                                 ElseIf zModeNow = "THP" Then
-                                    dDat = CDbl(zWELLWAGList_AG(4, k - 1))
-                                    dDat = convertValue("PRES", "", zUnits_G, dDat)
-                                    zWELLWAGList_AG(4, k - 1) = dDat.ToString
+                                    If b = 1 Or zMode_G <> "THP" Then
+                                        dDat = CDbl(zWELLWAGList_AG(4, k - 1))
+                                        dDat = convertValue("PRES", "", zUnits_G, dDat)
+                                        zWELLWAGList_AG(4, k - 1) = dDat.ToString
+                                    End If
 
                                     zCmd = "*OPERATE *MAX *WHP " & zWELLWAGList_AG(4, k - 1) & ""
                                 End If
                             End If
                         Next
-                        i = i + 1
-                        zD(i - 1) = zCmd
+                        If zCmd <> "" Then
+                            i = i + 1
+                            zD(i - 1) = zCmd
+                        End If
 
                         ' The original well is shut in only once, in the gas pass.
                         If b = 1 Then
@@ -526,6 +536,7 @@ Err_Section:
         Dim qDef, qF, qWel As Boolean
         Dim zG As String = ""
         Dim zWell_act, zN As String
+        Dim zStateIn As String = zWellState
         zN = "" : zWell_act = ""
 
         nnn = nWellNames_G
@@ -534,6 +545,7 @@ Err_Section:
             For n = 1 To nnn
                 Call getWellNames(n, qDef, m, zG, zN, qF)
                 If zWell_act = zN Then
+                    zWellState = zStateIn
                     If InStr(1, zWellState, "MODELSHUT") > 0 Then
                         qWel = CBool(vWellData_AG(11, n - 1))
                         If Not qWel Then
