@@ -198,7 +198,7 @@ Partial Module Eclipse2ImexSCHEDULE
                                     ElseIf vWellPerfData_AG(10, k - 1, nLine - 1) = "*K " Then
                                         sLine = sLine & "3 "
                                     Else
-                                        sLine = sLine & " -"
+                                        sLine = sLine & " - "
                                     End If
 
                                     'Check for the skin factor and update if necessary
@@ -213,7 +213,7 @@ Partial Module Eclipse2ImexSCHEDULE
 
                                     'Update Skin factor, Geometric factor and rw values if required
                                     If vWellPerfData_AG(4, k - 1, nLine - 1) <> "*" Then
-                                        sLine = sLine & vWellPerfData_AG(4, k - 1, nLine - 1)
+                                        sLine = sLine & " " & vWellPerfData_AG(4, k - 1, nLine - 1)
                                     End If
 
 
@@ -490,6 +490,7 @@ Err_Renamed:
                                 ' yields a zero target rather than an error.
                                 value = CDbl(Val(sArgX(1)))
                                 value = convertValue(sValue, "", zUnits_G, value)
+                                qMatch = False
 
                                 If nTarget > 0 Then
                                     For i = 1 To nTarget
