@@ -164,19 +164,19 @@ Partial Module Eclipse2ImexSCHEDULE
 
                         wTemp(1) = "*INCOMP " & zStr
 
-                        If String.IsNullOrEmpty(zArgDefNew(9)) Then
+                        If IsNumeric(zArgDefNew(9)) Then
                             dValue = CDbl(zArgDefNew(9))
                             dValue = convertValue("PRES", "", zUnits_G, dValue)
-                            zArgList(9) = dValue.ToString
+                            zArgDefNew(9) = dValue.ToString
                         End If
 
-                        If String.IsNullOrEmpty(zArgDefNew(10)) Then
+                        If IsNumeric(zArgDefNew(10)) Then
                             dValue = CDbl(zArgDefNew(10))
                             dValue = convertValue("PRES", "", zUnits_G, dValue)
                             zArgDefNew(10) = dValue.ToString
                         End If
 
-                        If String.IsNullOrEmpty(zArgDefNew(15)) Then
+                        If IsNumeric(zArgDefNew(15)) Then
                             zVFPINJ = CheckVFPINDEX("VFPINJ", zArgDefNew(15))
                             iPerfDef = CInt(zVFPINJ)
                         End If
@@ -184,6 +184,7 @@ Partial Module Eclipse2ImexSCHEDULE
                         Call UpdateWellProperty(zArgDefNew(0), iPerfDef.ToString, 23, qError)
 
                         'Look for fixed values
+                        ReDim wTempValues(2)
                         If IsNumeric(zArgDefNew(20)) Then
                             wTempValues(0) = zArgDefNew(20)
                             qComp = True
@@ -319,6 +320,9 @@ Partial Module Eclipse2ImexSCHEDULE
 
                             If iType = 8 And iArg = 1 Or qNext_L Then
                                 nModified = nModified + 1
+                                dValue = CDbl(zArgDefNew(8))
+                                dValue = convertValue("PRES", "", zUnits_G, dValue)
+                                zArgDefNew(8) = dValue.ToString
                                 zOper(nModified - 1) = "*OPERATE *MAX *WHP " & zArgDefNew(8)
                             End If
                         Next
@@ -534,14 +538,20 @@ Err_:
 
                         ' Rates are looked up by well name and converted here, because WELLINJE
                         ' stored them raw. If several rows match, the last one wins.
+                        zStr1 = ""
+                        zStr = ""
                         For iLine1 = 1 To nWELLWAGList_G
                             If zWELLWAGList_AG(0, iLine1 - 1) = zWell Then
-                                dValue = CDbl(zWELLWAGList_AG(1, iLine1 - 1))
-                                dValue = convertValue("STO", "", zUnits_G, dValue)
-                                zStr1 = dValue.ToString
-                                dValue = CDbl(zWELLWAGList_AG(2, iLine1 - 1))
-                                dValue = convertValue("GRAT", "", zUnits_G, dValue)
-                                zStr = dValue.ToString
+                                If IsNumeric(zWELLWAGList_AG(1, iLine1 - 1)) Then
+                                    dValue = CDbl(zWELLWAGList_AG(1, iLine1 - 1))
+                                    dValue = convertValue("STO", "", zUnits_G, dValue)
+                                    zStr1 = dValue.ToString
+                                End If
+                                If IsNumeric(zWELLWAGList_AG(2, iLine1 - 1)) Then
+                                    dValue = CDbl(zWELLWAGList_AG(2, iLine1 - 1))
+                                    dValue = convertValue("GRAT", "", zUnits_G, dValue)
+                                    zStr = dValue.ToString
+                                End If
                             End If
                         Next
 
@@ -689,8 +699,8 @@ Err_:
                         ' The mode is read from the first two and first three characters of field
                         ' 1. A line with only a well name defaults to OPEN.
                         If nArgs > 1 Then
-                            zShutMode = zArgList(1).Substring(0, 2).Trim
-                            zOpenOrShut = zArgList(1).Substring(0, 3).Trim
+                            zShutMode = Left(zArgList(1), 2).Trim
+                            zOpenOrShut = Left(zArgList(1), 3).Trim
                         Else
                             zShutMode = "OPEN"
                         End If
