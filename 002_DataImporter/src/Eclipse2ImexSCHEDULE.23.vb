@@ -320,6 +320,8 @@ ErrorHandler:
 
         Call getEclipseKeywordLimits(iPos, jPos2, jPos1, nKey, nFields, qLine)
 
+        Call FlagKeywordAsTransLated(iPos, jPos2, nTrans, nTransKey, qLine)
+
         If (nFields > 0) Then
 
             For j = jPos1 To nKey
@@ -351,30 +353,23 @@ ErrorHandler:
                         ECLTargetType = thisList(1).Substring(0, 2).Trim()
                         ECLTargetAbbr = thisList(1).Substring(0, 3).Trim()
                         thisArgKey = ""
+                        thisType = ""
 
                         ' The order of tests matters. An O or W in the first two characters wins
                         ' before the two-letter codes are checked. For example, "GRAT" gives "GR",
                         ' which fails the O and W tests and maps to *STG. Water and liquid use the
                         ' same "STO" conversion as oil.
                         If (InStr(1, ECLTargetType, "O") > 0) Then
-                            CnvrtValue = CDbl(thisList(nKeyWord + 1))
-                            CnvrtValue = convertValue("STO", "", zUnits_G, CnvrtValue)
-                            thisList(nKeyWord + 1) = CnvrtValue.ToString
+                            thisType = "STO"
                             thisArgKey = "*STO"
                         ElseIf (InStr(1, ECLTargetType, "W") > 0) Then
-                            CnvrtValue = CDbl(thisList(nKeyWord + 1))
-                            CnvrtValue = convertValue("STO", "", zUnits_G, CnvrtValue)
-                            thisList(nKeyWord + 1) = CnvrtValue.ToString
+                            thisType = "STO"
                             thisArgKey = "*STW"
                         ElseIf (InStr(1, ECLTargetAbbr, "GR") > 0) Then
-                            CnvrtValue = CDbl(thisList(nKeyWord + 1))
-                            CnvrtValue = convertValue("GRAT", "", zUnits_G, CnvrtValue)
-                            thisList(nKeyWord + 1) = CnvrtValue.ToString
+                            thisType = "GRAT"
                             thisArgKey = "*STG"
                         ElseIf (InStr(1, ECLTargetAbbr, "LR") > 0) Then
-                            CnvrtValue = CDbl(thisList(nKeyWord + 1))
-                            CnvrtValue = convertValue("STO", "", zUnits_G, CnvrtValue)
-                            thisList(nKeyWord + 1) = CnvrtValue.ToString
+                            thisType = "STO"
                             thisArgKey = "*STL"
                         ElseIf (InStr(1, ECLTargetAbbr, "RE") > 0) Then
                             thisArgKey = "*BHF"
@@ -429,6 +424,10 @@ ErrorHandler:
                                                              , zImexRunKeys_AG, nImexRunKeys_G, mImexRunKeys_G, zImexRun_AG, nImexRun_G, mImexRun_G, nTokenFields, jTokenPos, qLine)
 
                                     thisWellTarg = thisList(nKeyWord + 1)
+                                    If (String.IsNullOrEmpty(thisType) = False) Then
+                                        CnvrtValue = convertValue(thisType, "", zUnits_G, CDbl(thisWellTarg))
+                                        thisWellTarg = CnvrtValue.ToString
+                                    End If
 
                                     Call TransLateTokenToImex(0, 0, 0, thisWellTarg, thisComment, nArg, thisField _
                                                              , zImexRunKeys_AG, nImexRunKeys_G, mImexRunKeys_G, zImexRun_AG, nImexRun_G, mImexRun_G, nTokenFields, jTokenPos, qLine)
@@ -662,6 +661,9 @@ ErrorHandler:
 
         Dim CnvString1() As String
 
+        qOK = False
+        On Error GoTo ErrorHandler
+
         perfString = ""
 
         writeList = New String(1) {}
@@ -812,7 +814,7 @@ ErrorHandler:
 
                                             ' The well is recorded and qNewPerf_G is set before
                                             ' the perforation values are rewritten.
-                                            Call UpdateLocalWellList(targetWell, zWellList_AG, iWellList_AG, nWellList_G)
+                                            Call UpdateLocalWellList(getActiveWellName(i), zWellList_AG, iWellList_AG, nWellList_G)
                                             qNewPerf_G = True
 
                                             thisRop = CStr(vWellPerfData_AG(4, iWellPerf - 1, i - 1))
@@ -882,7 +884,7 @@ ErrorHandler:
 
                                                 perfCF = "*K"
 
-                                                Call UpdatePerfList(targetWell, I1, J1, jb1, thisCf, thisKb, thisRop _
+                                                Call UpdatePerfList(getActiveWellName(i), I1, J1, jb1, thisCf, thisKb, thisRop _
                                                                     , thisSkin, thisWp, perfCF, thisDpacc, thisNpn _
                                                                     , thisGeo, thisPin, "", "", "")
 
