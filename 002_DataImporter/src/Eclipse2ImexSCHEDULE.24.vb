@@ -302,9 +302,9 @@ Partial Module Eclipse2ImexSCHEDULE
                                                                 ' Without a lump table the range is read as
                                                                 ' perforation indices of this well: perforation l
                                                                 ' matches when its location equals that of any
-                                                                ' perforation numbered from iWPIMULTLUMP to
-                                                                ' iWPIMULTLUMPEND.
-                                                                For k = iWPIMULTLUMP To iWPIMULTLUMPEND
+                                                                ' perforation numbered from iWPIMULTLUMP (1 when
+                                                                ' defaulted) to iWPIMULTLUMPEND.
+                                                                For k = Math.Max(iWPIMULTLUMP, 1) To iWPIMULTLUMPEND
                                                                     zWPIMULTLUMPED(0) = CType(vWellPerfData_AG(0, k - 1, m - 1), String)
                                                                     zWPIMULTLUMPED(1) = CType(vWellPerfData_AG(1, k - 1, m - 1), String)
                                                                     zWPIMULTLUMPED(2) = CType(vWellPerfData_AG(2, k - 1, m - 1), String)
