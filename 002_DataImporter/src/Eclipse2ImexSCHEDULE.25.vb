@@ -123,11 +123,11 @@ Partial Module Eclipse2ImexSCHEDULE
                                     zGrat = zValue(1).Substring(0, nChar)
                                 End If
 
-                                ' The phase needs at least three characters; a shorter value
-                                ' raises and the handler returns with qOK still False. The quote
+                                ' A phase shorter than three characters gives shorter prefixes,
+                                ' and an empty one gives none. The quote
                                 ' is kept, so "'RESV'" gives WellGrp "'R" and zTarget "'RE".
-                                WellGrp = zValue(3).Substring(0, 2).Trim()
-                                zTarget = zValue(3).Substring(0, 3).Trim()
+                                WellGrp = Strings.Left(zValue(3), 2).Trim()
+                                zTarget = Strings.Left(zValue(3), 3).Trim()
 
                                 ' O, W, G and L are tested before RE, so only a phase whose first
                                 ' letter is none of these becomes *BHF.
@@ -445,6 +445,7 @@ Err_Renamed:
             ' UpdateTargetList writes its result flag into qArg.
             If nWellTargets > 0 Then
                 UpdateTargetList(zWellTargets, nWellTargets, qArg)
+                If Not qArg Then GoTo Exit_Renamed
             End If
 
         End If
