@@ -92,13 +92,14 @@ Err_Part:
 
         ' JLY is not a month name DateValue recognises, so it becomes JUL only for parsing and is
         ' put back afterwards. Callers keep seeing the deck's own spelling in zDate and zMonth.
+        Dim qJly As Boolean = (zDate(1) = "JLY")
         If (zDate(1) = "JLY") Then
             zDate(1) = "JUL"
         End If
 
         zCurrent = zDate(1) + " " + zDate(0) + ", " + zDate(2)
         dTimePrevious = DateValue(zCurrent)
-        If (zDate(1) = "JUL") Then
+        If (qJly) Then
             zDate(1) = "JLY"
         End If
         If (zMonth = "JLY") Then
@@ -363,7 +364,7 @@ Err_Part:
                     End If
                     ' Val gives 0 for a non-numeric token, so such a fourth token is also
                     ' rewritten as 1. The line is then rebuilt with single spaces.
-                    If (fValue = 0) Then
+                    If (nData > 3 AndAlso fValue = 0) Then
                         zVector(3) = "1"
                         zMoni = ""
                         For j = 1 To nData
