@@ -189,7 +189,7 @@ Partial Module Eclipse2ImexSCHEDULE
                                 If xInputStrings(2) = "BHP" Then
                                     zGroupOverride = ""
                                 Else
-                                    zGroupOverride = xInputStrings(2).Substring(0, 4).Trim
+                                    zGroupOverride = Strings.Left(xInputStrings(2), 4).Trim
                                 End If
 
                             End If
@@ -315,7 +315,7 @@ Partial Module Eclipse2ImexSCHEDULE
                             'check for a constraint data only well
                             If CDbl(zNewVal) = 0.0 And zWellInitializationData(2) = "*OPEN " Then
                                 checkwellstatus(zNewName, qComShutin)
-                                If Not qComShutin Then
+                                If qComShutin Then
                                     zWellInitializationData(2) = "*SHUTIN "
                                 Else
                                     zWellInitializationData(2) = "*MODELSHUT " & setWellName(zNewName) & " *ON" & Environment.NewLine & "*SHUTIN "
