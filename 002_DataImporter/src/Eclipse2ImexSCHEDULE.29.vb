@@ -81,9 +81,9 @@ Partial Module Eclipse2ImexSCHEDULE
                 ReDim Preserve zMonitor_AG(3 - 1, 5 - 1, MAXWEL - 1)
                 ReDim Preserve qWellPerfSupportWarning_AG(MAXWEL - 1)
                 ReDim Preserve zSeparatorWell_AG(2 - 1, MAXWEL - 1)
-                'repoint list
-                If (MAXWEL < nWellNames_G) Then nWellNames_G = MAXWEL
             End If
+            'repoint list
+            If (MAXWEL < nWellNames_G) Then nWellNames_G = MAXWEL
         Else
             ReDim vWellData_AG(27 - 1, MAXWEL - 1)
             ' A fresh allocation starts with no well names registered.
@@ -105,7 +105,7 @@ Partial Module Eclipse2ImexSCHEDULE
                 JPERF = 3 * NGROUP + 1
                 ReDim Preserve vGroupData_AG(20 - 1, JPERF - 1)
                 'repoint list
-                If (nGroups_G < JPERF) Then nGroups_G = JPERF
+                If (nGroups_G > JPERF) Then nGroups_G = JPERF
             End If
         Else
             JPERF = 3 * NGROUP + 1
@@ -461,12 +461,13 @@ ErrorHandler:
         For j = 1 To 100
             nn = 0
             For i = 1 To nover
+                m3 = 0
                 Do While m3 < 3                'choose two cities 'to reverse or re-route
                     n(0) = 1 + Int(ncity * ran3(idum))
                     n(1) = 1 + Int((ncity - 1) * ran3(idum))
                     If (n(1) > n(0)) Then
                         n(1) = n(1) + 1
-                        m3 = 1 + (n(1) - n(2) + ncity - 1) Mod ncity
+                        m3 = 1 + (n(0) - n(1) + ncity - 1) Mod ncity
                     End If
                 Loop
 
@@ -615,7 +616,7 @@ ErrorHandler:
         n(4) = 1 + ((n(0) + ncity - 2) Mod ncity)
         n(5) = 1 + (n(1) Mod ncity)
         For I = 1 To 6
-            m = iorder(n(I - 1))
+            m = iorder(n(I - 1) - 1)
             xx(I - 1) = xcoordinate(m - 1)
             yy(I - 1) = ycoordinate(m - 1)
         Next I
@@ -714,10 +715,10 @@ ErrorHandler:
         Dim mseed As Integer
         Dim mz As Integer
         Dim fac As Double
-        Dim inext As Integer
-        Dim inextp As Integer
-        Dim ma(56 - 1) As Integer
-        Dim iff As Integer
+        Static inext As Integer
+        Static inextp As Integer
+        Static ma(56 - 1) As Integer
+        Static iff As Integer
         Dim i As Integer
         Dim k As Integer
         Dim mj As Integer
@@ -730,7 +731,6 @@ ErrorHandler:
         mseed = 161803398
         mz = 0
         fac = 1.0 / mbig
-        iff = 0
 
         ' A negative idum seeds the table, and idum is set to 1 on return.
         If ((idum < 0) Or (iff = 0)) Then
