@@ -166,6 +166,7 @@ ErrorHandler:
                                     vWellPerfData_AG(9, (iI - 1), (nWellLink - 1)) = ""
                                     vWellPerfData_AG(7, (iI - 1), (nWellLink - 1)) = ""
                                     vWellPerfData_AG(10, (iI - 1), (nWellLink - 1)) = ""
+                                    vWellPerfData_AG(11, (iI - 1), (nWellLink - 1)) = ""
                                     vWellPerfData_AG(18, (iI - 1), (nWellLink - 1)) = ""
 
                                     vWellPerfData_AG(12, (iI - 1), (nWellLink - 1)) = ""
@@ -302,7 +303,8 @@ ErrorHandler:
                         ' A lower layer of 0 widens the range to 0 to 999, so every layer of the
                         ' matched wells is selected.
                         If (iL = 0) Then
-                            iM = 999
+                            iM = 0
+                            iL = 999
                         End If
 
                         For iC = 1 To nWellNames_G
@@ -332,7 +334,7 @@ ErrorHandler:
 
                                     If (iT = 0 Or iT = nCom1) Then
                                         If (iJ = 0 Or iJ = nBD1) Then
-                                            If (nIP1 <= iM And nIP1 >= iL) Then
+                                            If (nIP1 >= iM And nIP1 <= iL) Then
 
                                                 If (zKey = "COMPRP") Then
                                                     zLine2 = Val(CStr(nCom1)) & " " & Val(CStr(nBD1)) & " " & Val(CStr(nIP1))
