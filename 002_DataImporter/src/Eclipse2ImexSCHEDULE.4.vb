@@ -211,6 +211,7 @@ ErrorExit:
                         zRecord = "**The following table was " & VFPINDEXMAP(0, i - 1) & " table number " & VFPINDEXMAP(1, i - 1) & " in the original E100 dataset at date " & VFPINDEXMAP(4, i - 1)
                     End If
                     count += 1
+                    ReDim Preserve zWarning(count)
                     zWarning(count - 1) = zRecord
                 End If
 
@@ -237,21 +238,21 @@ ErrorExit:
             Next i
 
             'Now insert these lines into the Runspec section
-            ReDim Preserve zImexRun_AG(nImexRun_G + zWarning.Length)
+            ReDim Preserve zImexRun_AG(nImexRun_G + count)
             ' Shift downward, from the last entry to index 2, so that no entry is overwritten
             ' before it has moved. With nImexRun_G = 5 and 3 lines to insert, entries 5..2 move to
             ' 8..5. Entries 0 and 1 stay at the top.
             For i = nImexRun_G To 2 Step -1
-                zImexRun_AG(i + zWarning.Length) = zImexRun_AG(i)
+                zImexRun_AG(i + count) = zImexRun_AG(i)
             Next i
 
-            For i = 1 To zWarning.Length
+            For i = 1 To count
                 ' The lines fill the gap opened above, starting at index 2, just below the two top
                 ' entries.
                 zImexRun_AG(i + 1) = zWarning(i - 1)
             Next i
 
-            nImexRun_G = nImexRun_G + zWarning.Length
+            nImexRun_G = nImexRun_G + count
 
         End If
 
@@ -618,6 +619,7 @@ ErrorExit:
             'Now add in the END card at the end
             If count > 1 Then
                 count += 1
+                If count > UBound(zWarning) + 1 Then ReDim Preserve zWarning(count + 99)
                 zWarning(count - 1) = zFHFENTRY
             End If
 
