@@ -39,7 +39,7 @@ Partial Module Eclipse2ImexSCHEDULE
             nDimZ = NDIVIZ_G
         End If
 
-        iRefLayer = nDimZ
+        iRefLayer = nDimZ + 1
 
         ' Column 19 of the well record holds the perforation count; with none there is no
         ' reference depth, and qRefDepth is cleared only in this case.
@@ -342,7 +342,7 @@ ErrorHandler:
                         ' entries are enough.
                         If nPerfs > 0 Then
                             ReDim K3(nPerfs)
-                            ReDim K4(nPerfs)
+                            ReDim Preserve K4(nPerfs)
                         End If
 
                         For iPerf = 1 To nPerfs
@@ -580,7 +580,7 @@ ErrorHandler:
 
             ' Only turbulence entries dated at the current COMPORD date are written. For example,
             ' name P1 with 0.002 gives "*WELGEO 'P1' *WDFAC 0.002". ToString follows the current
-            ' culture's decimal separator.
+            ' culture, which InitGlobals sets so that the decimal separator is a period.
             If zTURBULACE_AG(IS_DATE_CG - 1, j - 1) = zCOMPORDDATE Then
 
                 ix = zTURBULACE_AG(IS_TURBULACE_CG - 1, j - 1)
