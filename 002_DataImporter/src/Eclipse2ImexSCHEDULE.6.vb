@@ -115,12 +115,11 @@ Partial Module Eclipse2ImexSCHEDULE
 
             ' Text is joined across lines, with a space between them, until a line with a slash
             ' completes the record. zEclipse_AG is zero-based while LINE counts from one.
-            zLine = zLine + " " + zEclipse_AG(LINE - 1)
-
-            If (checkIfCommentLine(zLine)) Then
+            If (checkIfCommentLine(zEclipse_AG(LINE - 1))) Then
                 Call TransLateCommentsToImex(qComments, LINE, LINE + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qDebug)
 
             Else
+                zLine = zLine + " " + zEclipse_AG(LINE - 1)
 
                 ' A line without a slash adds to the record and waits for the next line.
                 If (InStr(1, zLine, "/") > 0) Then
@@ -881,7 +880,7 @@ ErrorHandler:
                                 If (ilength > 1) Then
                                     zWantswithdev = zArgEcl_0(1).Substring(0, 2).Trim()
                                 Else
-                                    zWantswithdev = zArgEcl_0(2).Substring(0, ilength).Trim()
+                                    zWantswithdev = zArgEcl_0(1).Substring(0, ilength).Trim()
                                 End If
 
                                 'Get the phase type for oil, water, or gas
@@ -1348,6 +1347,7 @@ ErrorHandler:
 
                             If (zGroup = zrootname) Then
 
+                                zGuide = ""
                                 Call getWellNamesInGroup(zrootname, zWells, nWells1, qPresent, qDebug)
 
                                 For iWell1 = 1 To nWells1
