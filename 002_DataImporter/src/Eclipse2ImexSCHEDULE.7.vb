@@ -186,6 +186,7 @@ Partial Module Eclipse2ImexSCHEDULE
                                             If zMaxOilRateOptions = "ALL" Then
                                                 zWellStatus = "*SHUTALL"
                                             Else
+                                                zWellStatus = ""
                                             End If
                                         End If
                                     End If
@@ -517,6 +518,8 @@ ErrorHandler:
                                             End If
                                         End If
                                     End If
+                                Else
+                                    zWellStatus = ""
                                 End If
 
                                 ' Only the first two characters are tested, or three for WR and
@@ -579,6 +582,7 @@ ErrorHandler:
                                 ' The test is a text comparison with the default. A rate written
                                 ' as 1E+20 is not equal to "1.0E+20", so it is converted like any
                                 ' other value.
+                                zCommand = "*GCONP " & setWellName(zGroupNamei)
                                 If wRecord(2) = zDefault(2) Then
                                 Else
                                     zString2 = wRecord(2)
@@ -592,7 +596,7 @@ ErrorHandler:
                                     nValue2 = convertValue(zUnitCase, zFieldUnits, zUnits_G, nValue2)
                                     zString2 = nValue2.ToString
                                     If Not zControl = "*STO" Then
-                                        zCommand = "*MAX *STO  " & zString2
+                                        zCommand = zCommand & Environment.NewLine & "*MAX *STO  " & zString2
                                     End If
                                 End If
 
@@ -637,6 +641,9 @@ ErrorHandler:
                                 If zControl = "*STO" Then
 
                                 End If
+                                If InStr(1, zCommand, "*MAX") > 0 Then
+                                    Call recordItem(zCommand, wOutArray, nRecordLine, nLines, qSuccess)
+                                End If
 
                                 ' Second pass over the mode. The target value is taken from the
                                 ' rate column that matches it: ORAT uses column 2, WRAT column 3,
@@ -672,7 +679,7 @@ ErrorHandler:
                                                 zWellStatus = wRecord(10)
                                             End If
                                         Else
-                                            If InStr(1, zStatus, "G") > 0 Then
+                                            If InStr(1, zStatus, "GR") > 0 Then
                                                 zControl = "*STG "
                                                 zSecondLine = wRecord(4)
                                                 nValue4 = CDbl(zSecondLine)
@@ -684,7 +691,7 @@ ErrorHandler:
                                                     zWellStatus = wRecord(11)
                                                 End If
                                             Else
-                                                If InStr(1, zStatus, "L") > 0 Then
+                                                If InStr(1, zStatus, "LR") > 0 Then
                                                     zControl = "*STL "
                                                     zSecondLine = wRecord(5)
                                                     nValue5 = CDbl(zSecondLine)
@@ -756,7 +763,7 @@ ErrorHandler:
                                         ' It becomes *MAX only when an action is present, and that
                                         ' choice decides the keyword of the second line.
                                         zConstraint = "*GTARGET"
-                                        zCommand = zConstraint & zControl & " " & zSecondLine
+                                        zCommand = zConstraint & " " & zControl & " " & zSecondLine
                                         Call recordItem(zCommand, wOutArray, nRecordLine, nLines, qSuccess)
                                         zWellType_ar = ""
                                         Call UpdateGroupConstraints(zGroupNamei, zConstraint, zWellType_ar)
@@ -767,7 +774,7 @@ ErrorHandler:
 
                                     zTarget = " *CONT"
 
-                                    zCommand = zConstraint & zControl & " " & zSecondLine & zTarget
+                                    zCommand = zConstraint & " " & zControl & " " & zSecondLine & zTarget
                                     Call recordItem(zCommand, wOutArray, nRecordLine, nLines, qSuccess)
 
                                     zWellType_ar = ""
@@ -782,11 +789,11 @@ ErrorHandler:
                                     ' non-numeric guide rates therefore produce no *GUIDEP line.
                                     If Val(zSecondLine) > 0.0 Then
 
-                                        ' A positive guide rate needs a phase in column 9 of at
-                                        ' least three characters. The single-space default makes
-                                        ' Substring raise, and the error handler ends the keyword.
-                                        zStatus = wRecord(9).Substring(0, 2).Trim
-                                        zStatus3 = wRecord(9).Substring(0, 3).Trim
+                                        ' A positive guide rate takes its phase from column 9,
+                                        ' padded to three characters. The single-space default
+                                        ' matches no phase, so no *GUIDEP line is written.
+                                        zStatus = wRecord(9).PadRight(3).Substring(0, 2).Trim
+                                        zStatus3 = wRecord(9).PadRight(3).Substring(0, 3).Trim
 
                                         ' OI and WA are matched on three characters so they are
                                         ' tested before the single-letter checks for G and L. The
