@@ -363,9 +363,9 @@ Partial Module EclipseDictionary
         mNUM_ITEMS = 1
         addToDictionary(mMNEM, mSECTION, mTYPE, zDictionary_AG, NumKeyWords_G, pOK, mNUM_ITEMS)
 
-        ' ROCKDEN is the only entry here with section GRIDC. It also takes 1001 items, which go to
+        ' ROCKDEN is one of the GRID entries here. It also takes 1001 items, which go to
         ' addToDictionary exactly as written.
-        mMNEM = "ROCKDEN" : mSECTION = "GRIDC" : mTYPE = "E300" : mNUM_ITEMS = 1001
+        mMNEM = "ROCKDEN" : mSECTION = "GRID" : mTYPE = "E300" : mNUM_ITEMS = 1001
         addToDictionary(mMNEM, mSECTION, mTYPE, zDictionary_AG, NumKeyWords_G, pOK, mNUM_ITEMS)
 
         mMNEM = "ROCKDIMS"
