@@ -91,7 +91,6 @@ Partial Module EclipseDictionary
         addToDictionary("SGF3", "PROPS", "E300", zDictionary_AG, NumKeyWords_G, qStatus, 2)
         'SGFN
         addToDictionary("SGFN", "PROPS", "E100", zDictionary_AG, NumKeyWords_G, qStatus, 2)
-        addToDictionary("SGWFN", "PROPS", "E100", zDictionary_AG, NumKeyWords_G, qStatus, 2)
         ' These are the base keyword and its six directional forms, all with the same section,
         ' variant and data kind.
         addToDictionary("SGL", "PROPS", "E100", zDictionary_AG, NumKeyWords_G, qStatus, 1001)
@@ -274,7 +273,7 @@ Partial Module EclipseDictionary
         addToDictionary("SURFWNUM", "REGIONS", "E100", zDictionary_AG, NumKeyWords_G, qStatus, 1000)
 
         addToDictionary("SWAT", "SOLUTION", "E100", zDictionary_AG, NumKeyWords_G, qStatus, 1001)
-        addToDictionary("SWATINIT", "PROPS", "E100", zDictionary_AG, NumKeyWords_G, qOK, 1001)
+        addToDictionary("SWATINIT", "PROPS", "E100", zDictionary_AG, NumKeyWords_G, qStatus, 1001)
         ' These are the base keyword and its six directional forms, all with the same section,
         ' variant and data kind.
         addToDictionary("SWCR", "PROPS", "E100", zDictionary_AG, NumKeyWords_G, qStatus, 1001)
@@ -292,7 +291,6 @@ Partial Module EclipseDictionary
 
 
         addToDictionary("SWL", "PROPS", "E100", zDictionary_AG, NumKeyWords_G, qStatus, 1001)
-        addToDictionary("DUMMY_CONNATE_LIQUID_KEY", "PROPS", "E100", zDictionary_AG, NumKeyWords_G, qStatus, 1001)
 
 
         ' These are the directional forms of SWL, all with the same section, variant and data kind
