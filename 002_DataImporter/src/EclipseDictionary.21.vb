@@ -127,7 +127,7 @@ Partial Module EclipseDictionary
         Call addToDictionary("WFRICTNL", "SCHEDULE", "E200", zDictionary_AG, NumKeyWords_G, qNewItem, 1)
         Call addToDictionary("WG1PR", "SUMMARY", "E300", zDictionary_AG, NumKeyWords_G, qNewItem, 1)
         Call addToDictionary("WG2PR", "SUMMARY", "E300", zDictionary_AG, NumKeyWords_G, qNewItem, 1)
-        Call addToDictionary("WG2PR", "SUMMARY", "E300", zDictionary_AG, NumKeyWords_G, qNewItem, 1)
+        Call addToDictionary("WG3PR", "SUMMARY", "E300", zDictionary_AG, NumKeyWords_G, qNewItem, 1)
         Call addToDictionary("WG1PT", "SUMMARY", "E300", zDictionary_AG, NumKeyWords_G, qNewItem, 1)
         Call addToDictionary("WG2PT", "SUMMARY", "E300", zDictionary_AG, NumKeyWords_G, qNewItem, 1)
         Call addToDictionary("WG3PT", "SUMMARY", "E300", zDictionary_AG, NumKeyWords_G, qNewItem, 1)
