@@ -178,7 +178,7 @@ Partial Module EclipseDictionary
         Call addToDictionary(zKeyWord, zSection, zProgram, zDictionary_AG, NumKeyWords_G, ok, 1)
 
         zKeyWord = "ENDBOX"
-        zSection = "REGIONS"
+        zSection = "SCHEDULE"
         zProgram = "E100"
         Call addToDictionary(zKeyWord, zSection, zProgram, zDictionary_AG, NumKeyWords_G, ok, 1)
 
