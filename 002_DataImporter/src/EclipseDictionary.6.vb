@@ -76,7 +76,7 @@ Partial Module EclipseDictionary
         Call addToDictionary("FFGT", "PROPS", "E300", zDictionary_AG, NumKeyWords_G, Success, 1)
         Call addToDictionary("FG1PR", "SUMMARY", "E300", zDictionary_AG, NumKeyWords_G, Success, 1)
         Call addToDictionary("FG2PR", "SUMMARY", "E300", zDictionary_AG, NumKeyWords_G, Success, 1)
-        Call addToDictionary("FG2PR", "SUMMARY", "E300", zDictionary_AG, NumKeyWords_G, Success, 1)
+        Call addToDictionary("FG3PR", "SUMMARY", "E300", zDictionary_AG, NumKeyWords_G, Success, 1)
         Call addToDictionary("FG1PT", "SUMMARY", "E300", zDictionary_AG, NumKeyWords_G, Success, 1)
         Call addToDictionary("FG2PT", "SUMMARY", "E300", zDictionary_AG, NumKeyWords_G, Success, 1)
         Call addToDictionary("FG3PT", "SUMMARY", "E300", zDictionary_AG, NumKeyWords_G, Success, 1)
