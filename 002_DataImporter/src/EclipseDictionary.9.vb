@@ -71,7 +71,7 @@ On Error GoTo L1
         ' One of the few E300 entries in this block. Its format code differs from the E100 PROPS
         ' keywords around it, so copy it only for E300 keywords.
         Call addToDictionary("IKU3P", "PROPS", "E300", EclipseDictionaryGlobals.zDictionary_AG, EclipseDictionaryGlobals.NumKeyWords_G, qOK_, 1)
-        Call addToDictionary("IMBNUM", "REGIONS", "E100", EclipseDictionaryGlobals.zDictionary_AG, EclipseDictionaryGlobals.NumKeyWords_G, qOK, 1000)
+        Call addToDictionary("IMBNUM", "REGIONS", "E100", EclipseDictionaryGlobals.zDictionary_AG, EclipseDictionaryGlobals.NumKeyWords_G, qOK_, 1000)
         Call addToDictionary("IMBNUMMF", "REGIONS", "E100", EclipseDictionaryGlobals.zDictionary_AG, EclipseDictionaryGlobals.NumKeyWords_G, qOK_, 1000)
         Call addToDictionary("IMBNUMR", "REGIONS", "E100", EclipseDictionaryGlobals.zDictionary_AG, EclipseDictionaryGlobals.NumKeyWords_G, qOK_, 1000)
         Call addToDictionary("IMBNUMR-", "REGIONS", "E100", EclipseDictionaryGlobals.zDictionary_AG, EclipseDictionaryGlobals.NumKeyWords_G, qOK_, 1000)
