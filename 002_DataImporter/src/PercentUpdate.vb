@@ -37,6 +37,7 @@ Module PercentUpdate
       G.FillRectangle(MyBrush, MyRect)
     End If
 
+    G.Dispose()
     Exit Sub
 ErrHandler:
     Call DataImporterDebug("DEBUG", ErrorToString() & " in PercentUpdate - UpdatePercentBar", True)
