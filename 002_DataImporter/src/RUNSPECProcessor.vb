@@ -639,17 +639,24 @@ FaultHandler:
             nRunspec = nRunspec + 1
             zRunSpec(nRunspec - 1) = "ENDSCALE"
             nRunspec = nRunspec + 1
-            ' This line starts from an unset entry, so if no option applies it is only " /". Field
-            ' 10 is appended before field 9, each only when it differs from 1 and 20 respectively.
+            ' This line starts from an unset entry. Field 10 is appended before field 9. An option
+            ' that does not apply, or field 10 equal to 1, is written as 1* to hold its position.
+            ' Field 9 is appended only when it differs from 20.
             If zRecord12(7) = "T" Then
                 zRunSpec(nRunspec - 1) = zRunSpec(nRunspec - 1) & " DIRECT" 'DIRECT end point scaling option (T/F)
+            Else
+                zRunSpec(nRunspec - 1) = zRunSpec(nRunspec - 1) & " 1*"
             End If
 
             If zRecord12(8) = "F" Then
                 zRunSpec(nRunspec - 1) = zRunSpec(nRunspec - 1) & " IRREVERS"
+            Else
+                zRunSpec(nRunspec - 1) = zRunSpec(nRunspec - 1) & " 1*"
             End If
             If Val(zRecord12(10)) <> 1 Then
                 zRunSpec(nRunspec - 1) = zRunSpec(nRunspec - 1) & " " & zRecord12(10) 'number of saturation nodes in saturation function tables default = 1
+            Else
+                zRunSpec(nRunspec - 1) = zRunSpec(nRunspec - 1) & " 1*"
             End If
             If Val(zRecord12(9)) <> 20 Then
                 zRunSpec(nRunspec - 1) = zRunSpec(nRunspec - 1) & " " & zRecord12(9)  'number of pressure points
@@ -842,7 +849,7 @@ FaultHandler:
             nRunspec = nRunspec + 1
             zRunSpec(nRunspec - 1) = "COMPS"
             nRunspec = nRunspec + 1
-            zRunSpec(nRunspec - 1) = zRecord28(3)
+            zRunSpec(nRunspec - 1) = zRecord28(3) & " /"
         End If
 
         zStore = ""
@@ -943,6 +950,7 @@ FaultHandler:
             If zRecord30(10) = "F" Then
                 zRunSpec(nRunspec - 1) = zRunSpec(nRunspec - 1) & " DISTRIBUTED"
             End If
+            zRunSpec(nRunspec - 1) = zRunSpec(nRunspec - 1) & " /"
         End If
 
         ' Grouped keywords are written in this fixed order: AQUDIMS, DISKING, LGR, MISCIBLE,
@@ -1111,8 +1119,9 @@ FaultHandler:
         ReDim zrecord28(0)
         ReDim zrecord30(0)
         ReDim zrunspec(0)
-        ' Each step's qYES is overwritten by the next without being read, so a failed step does
-        ' not stop the chain. Only the splice result, or a raised error, decides qOK.
+        ' Up to translation, each step's qYES is overwritten by the next without being read, so a
+        ' failed step does not stop the chain. A failed translation stops before the splice;
+        ' otherwise only the splice result, or a raised error, decides qOK.
         Call EclipseDictionary.initRUNSPECDefaults(zDefRecord1, zDefRecord2, zDefRecord4, zDefRecord6, zDefRecord8, zDefRecord10,
                                                          zDefRecord12, zDefRecord14, zDefRecord16, zDefRecord18, zDefRecord20,
                                                          zDefRecord22, zDefRecord24, zDefRecord26, zDefRecord28, zDefRecord30, qYES)
@@ -1129,6 +1138,7 @@ FaultHandler:
 
         Call TransLateOldRUNSPEC(zrecord1, zrecord2, zrecord4, zrecord6, zrecord8, zrecord10, zrecord12,
                              zrecord14, zrecord16, zrecord18, zrecord20, zrecord22, zrecord24, zrecord26, zrecord28, zrecord30, zrunspec, qYES)
+        If qYES = False Then Exit Sub
         ' update
 
         Call upDateRUNSPECdata(zrunspec, qYES)
