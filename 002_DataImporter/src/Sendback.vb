@@ -72,6 +72,7 @@ Public Class sendback
         ' The archive path is the folder path with ".zip" appended. With includeBaseDirectory
         ' False, the two logs sit at the archive root.
         Dim zipFilename = Sendbackfolder + ".zip"
+        If System.IO.File.Exists(zipFilename) Then System.IO.File.Delete(zipFilename)
         System.IO.Compression.ZipFile.CreateFromDirectory(Sendbackfolder, zipFilename, CompressionLevel.Optimal, False)
         ' The MD5 of the zip is sent alongside the file so the server can check the upload.
         params.Add("md5", GetFileHash(zipFilename))
@@ -178,8 +179,9 @@ Public Class sendback
         ' = 23 bytes. The zip must not change between here and the copy loop.
         Dim length As Long = requestStream.Length + (fileInfo.Length + trailer.Length)
         request.ContentLength = length
-        Dim dataStream As Stream = request.GetRequestStream()
+        Dim dataStream As Stream = Nothing
         Try
+            dataStream = request.GetRequestStream()
 
             Dim tempBuffer() As Byte = requestStream.ToArray
 
@@ -202,6 +204,8 @@ Public Class sendback
             dataStream.Write(trailer, 0, trailer.Length)
             dataStream.Close()
 
+        Catch ex As Exception
+            Return False
         Finally
 
             If Not dataStream Is Nothing Then DirectCast(dataStream, IDisposable).Dispose()
@@ -219,6 +223,8 @@ Public Class sendback
             Dim responseReader As StreamReader =
                             New StreamReader(responseStream)
 
+            responseReader.Close()
+            response.Close()
             retval = True
 
         Catch exception As Exception
@@ -250,7 +256,7 @@ Public Class sendback
         strpath = String.Empty
         For i As Integer = 0 To pathArray.Length - 1
             If pathArray(i) <> "" Then
-                strpath = strpath & pathArray(i)
+                strpath = strpath & pathArray(i) & "\"
             End If
         Next
         Return IO.Directory.Exists(strpath)
