@@ -268,15 +268,11 @@ ErrorHandler:
         For rowp3 = 1 To iNumRows
             zOne(rowp3 - 1) = convertValue("API", "OILDENSITY", zUnits_G, zOne(rowp3 - 1))
         Next rowp3
-        ' The depth column is copied to the output before the unit scaling below, which for METRIC
-        ' and LAB changes column 1 of zSolutionData.
+        ' The depth column is copied to the output as it is. Only the RS column is scaled, from
+        ' Mscf/stb to scf/stb in FIELD units, as convertValue does for GOR.
         upDateTableColumn(1, zSolutionData, 1, zPBVD, qdone)
         If zUnits_G = "FIELD" Then
             Call modifyTableColumn(1000.0, 0.0, 1.0, 0.0, 2, zSolutionData, qdone)
-        ElseIf zUnits_G = "METRIC" Then
-            Call modifyTableColumn(100.0, 0.0, 1.0, 0.0, 1, zSolutionData, qdone)
-        ElseIf zUnits_G = "LAB" Then
-            Call modifyTableColumn(101.325, 0.0, 1.0, 0.0, 1, zSolutionData, qdone)
         End If
         apiIndex = 0
         Call getTableColumnValues(zSolutionData, 1, p3, qdone)
@@ -429,7 +425,7 @@ ErrorHandler:
     ''' Dew-point counterpart of processEclipseRSVDTable. Column 1 is the RVVD depth; column 2 is
     ''' the value interpolated from the PVTG-derived table at each RVVD value.
     ''' </summary>
-    Public Sub processEclipseRVVDTable(ByVal iTable As Long, ByRef zPDVD(,) As String, ByVal qOK As Boolean)
+    Public Sub processEclipseRVVDTable(ByVal iTable As Long, ByRef zPDVD(,) As String, ByRef qOK As Boolean)
         qOK = False
         On Error GoTo ErrorHandler
         Dim pres, ddum, dummy As Double
@@ -457,7 +453,14 @@ ErrorHandler:
         If qPVTG_G Then
             INUM = 0
             ipos = 0
-            getEclipseTable(iPVTGKey_G, iTable, 2, True, iPVTG_AG, zEclipse_AG, INUM, ipos, zPVCO, ncolumn, ncolumn_gor, ncolumn_Num, qkeyword, qdone)
+            Dim nType As Integer = CInt(iTable)
+            For p1 = 1 To UBound(iPVTA_AG) + 1
+                If iTable = iEQUILA_AG(p1 - 1) Then
+                    nType = iPVTA_AG(p1 - 1)
+                    Exit For
+                End If
+            Next
+            getEclipseTable(iPVTGKey_G, nType, 2, True, iPVTG_AG, zEclipse_AG, INUM, ipos, zPVCO, ncolumn, ncolumn_gor, ncolumn_Num, qkeyword, qdone)
             getTableRules("PVTG", "PBT", iNotUsed, ppp2, ipos, qdone)
             processExtendedEclipseTable(zPVCO, zAPIVD, zPDVD1, qdone)
         End If
@@ -667,7 +670,7 @@ ErrorHandler:
                 ' PVTNUM is always read on the global grid, with region 1 where it is not given.
                 ' ProcessRsArray maps refined cells to their global location.
                 Call allocate3DSingleArray(nDivix_G, nDiviy_G, nDiviz_G, True, 1.0F, PVTNUM_G, qDone)
-                Call getKeywordArray("PVTNUM", "GLOBAL", 5, i1, True, PVTNUM_G, qtense1, qDone)
+                Call getKeywordArray("PVTNUM", "GLOBAL", 5, i1, True, PVTNUM_G, qset, qDone)
                 nThreads = System.Environment.ProcessorCount
                 ' Threads are used only when nIsize - 1 is at least twice the processor count.
                 ' Smaller grids run as a single thread covering 1 to nIsize.
@@ -1078,7 +1081,7 @@ ErrorHandler:
     ''' <summary>
     ''' Same as createPBArray but for *PDEW, and written for every target.
     ''' </summary>
-    Public Sub createPDewArray(ByRef RefPres() As Double, ByVal qOK As Boolean)
+    Public Sub createPDewArray(ByRef RefPres() As Double, ByRef qOK As Boolean)
         qOK = False
         On Error GoTo ErrorHandler
         Dim nToken As Integer
