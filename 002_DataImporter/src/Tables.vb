@@ -25,7 +25,7 @@ Module Tables
                 If IsNumeric(zCol(i - 1)) Then
                     dp = Val(zCol(i - 1))
                     If dp < dPMin Then
-                        If zDefault = "" Then
+                        If zDefault = "" Or i = 1 Then
                             zCol(i - 1) = zLow
                         Else
                             ' Takes the row above, which has already been checked, so a run of low
@@ -53,7 +53,7 @@ Module Tables
                     If IsNumeric(zCol(i - 1)) Then
                         dp = Val(zCol(i - 1))
                         If dp < dPMin Then
-                            If zDefault = "" Then
+                            If zDefault = "" Or i = 1 Then
                                 zCol(i - 1) = zLow
                             Else
                                 zCol(i - 1) = zCol(i - 2)
@@ -292,8 +292,9 @@ errorhandler:
         getTableColumn(zTable, 3, colz, qX)
         getTableColumn(zTable, 1, colx, qX)
         m = UBound(colz) + 1
-        ' The ramp is applied only when the first entry of column 3 is zero.
-        If Val(colz(0)) = 0 Then qChange = True
+        ' The ramp is applied only when the first entry of column 3 is zero and the first and last
+        ' entries of column 1 differ.
+        If Val(colz(0)) = 0 And Val(colx(m - 1)) <> Val(colx(0)) Then qChange = True
         If qChange Then
             For n = 1 To m
                 ' Rewrites column 3 as a ramp from 1e-4 at the first row to 0 at the last, spaced
@@ -450,8 +451,8 @@ errorhandler:
         i = UBound(zTable, 1) + 1
         If iCol > 0 And iCol <= i Then
             For i = 1 To n
-                ' Double.ToString follows the current culture's decimal separator, while Val reads
-                ' only a period.
+                ' Double.ToString follows the current culture, which InitGlobals sets so that the
+                ' decimal separator is the period that Val reads.
                 zTable(iCol - 1, i - 1) = dCol(i - 1).ToString
             Next i
             qOK = True
