@@ -183,7 +183,7 @@ CatchAll:
             On Error GoTo CatchAll
             ' Fixed lines are table, depth, flow label, rates, THP label, THP values and "*BHP",
             ' followed by one line per rate.
-            ReDim _zImexOut(7 + _iRecordCounts(2))
+            ReDim _zImexOut(6 + _iRecordCounts(2))
             _zImexOut(0) = "*ITUBE1 " & zTableNumber
             _zImexOut(1) = "*DEPTH " & zDepth
             Dim i As Integer = 2
@@ -244,11 +244,11 @@ CatchAll:
                 i += 1
             Next
 
-            VFPTABLE(nVFPTABLE_G - 1).VFPLength = i + 1
+            VFPTABLE(nVFPTABLE_G - 1).VFPLength = i
             ' The lines are also copied onto the current VFPTABLE entry, which SetBasicTokens
             ' tagged with this table number.
-            ReDim VFPTABLE(nVFPTABLE_G - 1).sVFP(i)
-            For j = 0 To i
+            ReDim VFPTABLE(nVFPTABLE_G - 1).sVFP(i - 1)
+            For j = 0 To i - 1
                 VFPTABLE(nVFPTABLE_G - 1).sVFP(j) = _zImexOut(j)
             Next
 
