@@ -55,13 +55,17 @@ Friend Class frmECL
             End If
         End If
 
-        ' Replace is case-sensitive: only ".DATA" and then ".data" become "_imex.dat", e.g.
-        ' C:\x\CASE.DATA becomes C:\x\CASE_imex.dat; setting the text also raises
-        ' txtFileOut_TextChanged, which updates zOutFile.
+        ' ".DATA" and then ".data" become "_imex.dat", and failing those a final .dat or .data in
+        ' any case does, e.g. C:\x\CASE.DATA becomes C:\x\CASE_imex.dat; setting the text also
+        ' raises txtFileOut_TextChanged, which updates zOutFile.
         txtFileOut.Text = zInFile.Replace(".DATA", "_imex.dat")
 
         If txtFileOut.Text = zInFile Then
             txtFileOut.Text = zInFile.Replace(".data", "_imex.dat")
+        End If
+
+        If txtFileOut.Text = zInFile Then
+            txtFileOut.Text = System.Text.RegularExpressions.Regex.Replace(zInFile, "\.data?$", "_imex.dat", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
         End If
 
         If Not qSilent_G Then
@@ -485,6 +489,7 @@ Error_Handler:
             End If
 
             If Not String.IsNullOrEmpty(zInFile) Then
+                UpdateButtons()
                 txtFileOut.Focus()
             End If
         End If
