@@ -94,6 +94,7 @@ ErrorHandler:
         ' so 2.5 gives 2, 3.5 gives 4 and -1.5 gives -2. A value outside the Integer range raises
         ' an overflow, which is logged, and qOK stays False.
         copy3DSingleArrayTo3DLongArray(sArrIn, iArrOut, qOK2)
+        If Not qOK2 Then GoTo ExitHere
         copy3DLongArrayTo3DSingleArray(iArrOut, sArrIn, qOK2)
         qOK = True
 
@@ -927,7 +928,7 @@ ErrorHandler:
             End If
             While qMore
                 iPos = InStr(iPos, zStr, zToken, vbBinaryCompare)
-                If iPos > 1 Then
+                If iPos > 0 Then
                     nToken = nToken + 1
                     If nToken = iToken Then
                         qMore = False
@@ -1282,10 +1283,10 @@ ErrorHandler:
 
                     zTemp = zStr.Substring(ifs - 1, ipos - ifs)
 
-                    ' When the text up to the first separator starts with a double quote, the item
-                    ' runs to the next double quote after that separator, and the quotes are left
-                    ' out.
-                    If InStr(zTemp, zDQU_CG, vbBinaryCompare) = 1 Then
+                    ' When the text up to the first separator starts with a double quote that is
+                    ' not closed before it, the item runs to the next double quote after that
+                    ' separator, and the quotes are left out.
+                    If InStr(zTemp, zDQU_CG, vbBinaryCompare) = 1 AndAlso InStr(2, zTemp, zDQU_CG, vbBinaryCompare) = 0 Then
                         ile = (InStr(ipos + 1, zStr, zDQU_CG, vbBinaryCompare))
                         loopLen = ile - ifs - 1
                         ifs = ifs + 1
@@ -1607,6 +1608,8 @@ ErrorHandler:
                             If startPos >= size Then
                                 qMore = False
                             End If
+                        Else
+                            qMore = False
                         End If
                         zDecimal = ""
                         zItem = ""
@@ -1670,8 +1673,8 @@ ErrorHandler:
                     ' reading continues from a fresh buffer. The count is clamped so it does not
                     ' run past FileLength.
                     iTemp = BufLen_CG - bPos + 1
-                    If tFILETYPE.iPos + iTemp > tFILETYPE.FileLength Then
-                        iTemp = tFILETYPE.FileLength - tFILETYPE.iPos + 1
+                    If fPos + iTemp > fLenght Then
+                        iTemp = fLenght - fPos + 1
                     End If
                     iStep = iTemp
                     qTemp2 = False
@@ -2315,7 +2318,7 @@ ErrorHandler:
             Else
                 lenStr = zStr.Length
             End If
-            If iStartToken > 1 Then
+            If iStartToken > 0 Then
                 ' The substring keeps the separator itself, since iStartToken is its 1-based
                 ' position.
                 zBefore = zStr.Substring(0, iStartToken)
@@ -2638,7 +2641,7 @@ ErrorHandler:
                     Next
                 Else
                     For iloop = 1 To nloop
-                        sOut(j + iloop - 1) = zValue
+                        sOut(j + iloop - 1) = 0
                     Next
                 End If
                 itotal = itotal + nloop
