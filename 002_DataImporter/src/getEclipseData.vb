@@ -1709,6 +1709,7 @@ ErrorHandler:
         ' So just the new table
         If iTable = 1 Then
             zData(iTabName - 1) = zName
+            iSt = iTabName
            
         End If
         For j = 1 To jT
@@ -2238,7 +2239,7 @@ ErrorHandler:
                         End If
                         If zT = " " Then
                             If iQuote = 1 Then
-                                zStr = zStr.Insert(i - 1, "|")
+                                zStr = zStr.Remove(i - 1, 1).Insert(i - 1, "|")
                             End If
                         End If
                     Next i
@@ -2285,7 +2286,7 @@ ErrorHandler:
                 '
                 nI = 0
                 For jj = 1 To nSplit
-                    zSplit(jj - 1) = Remove(zSplit(jj - 1), "|")
+                    zSplit(jj - 1) = zSplit(jj - 1).Replace("|", " ")
                     ' A token with "*" after its first character, such as "3*0.2", is handed to
                     ' InterPretMultipleArgs, which returns k1 values in zT2. That buffer holds 100
                     ' values. A token that starts with "*" is kept as one argument.
@@ -2871,7 +2872,7 @@ ErrorHandler:
         If ic > 0 Then
             zEclipse_AG(ic - 1) = "2"
         End If
-        If nL > 0 Then
+        If nL > 0 And i > ic Then
             For i = i To ie
                 zEclipse_AG(i - 1) = ""
             Next i
