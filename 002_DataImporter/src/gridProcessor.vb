@@ -232,7 +232,8 @@ PROC_ERR:
 
         Next
 
-        '
+        'success
+        qOK = True
         Exit Sub
 
 
@@ -748,7 +749,7 @@ PROC_EXIT:
                 Next K
 
                 'now copy the pinchout flags back out
-                Call CommonProcessor.copy3DArrayBox(sDZ, 1, NDIVIX, 1, NDIVIY, N4 + 1, NDIVIZ, 1, 1, 1, sTempPV, qOK2)
+                Call CommonProcessor.copy3DArrayBox(sDZ, 1, NDIVIX, 1, NDIVIY, 1, N4, 1, 1, 1, sTempPV, qOK2)
 
                 s3dllext.put3DSingleArray(sTempPV, sPinchout, qOK2)
 
