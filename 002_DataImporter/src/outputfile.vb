@@ -70,6 +70,7 @@ ErrorHandler:   ' Error-handling routine.
 ExitHere:
         Exit Sub
 ErrorHandler:   ' Error-handling routine.
+        If iUnit <> 0 Then FileClose(iUnit)
         Dim zT As String = "DEBUG"
         Dim zText1 As String = ErrorToString() + " in writeEclipseKeyWords"
         Dim qOK1 As Boolean
@@ -127,33 +128,42 @@ ErrorHandler:   ' Error-handling routine.
         Dim iUnit As Short
         Dim iSection As Integer
         Dim qBuff As Boolean
+        Dim qAll As Boolean = True
         qOK = False
         On Error GoTo ErrorHandler
         Call OpenOutputFile(zOutFile, iUnit, qBuff)
+        qAll = qAll And qBuff
         ' write out io datum
         iSection = 1
         ' Sections are written in this fixed order, and each number selects its header in
         ' zImexSections_AG.
         WriteImexSection(iUnit, iSection, nImexIO_G, zImexIO_AG, qBuff)
+        qAll = qAll And qBuff
         ' write out grid datum
         iSection = 2
         WriteImexSection(iUnit, iSection, nImexGrid_G, zImexGrid_AG, qBuff)
+        qAll = qAll And qBuff
         ' write out model datum
         iSection = 3
         WriteImexSection(iUnit, iSection, nImexModel_G, zImexModel_AG, qBuff)
+        qAll = qAll And qBuff
         ' write out rock-fluid datum 
         iSection = 4
         WriteImexSection(iUnit, iSection, nImexRockFluid_G, zImexRockFluid_AG, qBuff)
+        qAll = qAll And qBuff
         ' write out initial datum 
         iSection = 5
         WriteImexSection(iUnit, iSection, nImexInitial_G, zImexInitial_AG, qBuff)
+        qAll = qAll And qBuff
         ' write out numerical datum 
         iSection = 6
         WriteImexSection(iUnit, iSection, nImexNumerical_G, zImexNumerical_AG, qBuff)
+        qAll = qAll And qBuff
         ' write out run data
         iSection = 7
         WriteImexSection(iUnit, iSection, nImexRun_G, zImexRun_AG, qBuff)
-        qOK = True
+        qAll = qAll And qBuff
+        qOK = qAll
         GoTo Cleanup
 ErrorHandler:   ' Error-handling routine.
         Dim zT As String = "DEBUG"
