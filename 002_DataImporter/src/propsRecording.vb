@@ -173,7 +173,7 @@ ErrorHandler:
                 ' A lone "/" ends the record and carries no arguments.
                 If zLine = "/" Then GoTo nextK
                 If checkIfCommentLine(zLine) Then
-                    Call TransLateCommentsToImex(qComments, nPos1, nPos1 + 1, zImexModel_AG, nImexModel_G, mImexModel_G, nTrans, qProp)
+                    Call TransLateCommentsToImex(qComments, k, k + 1, zImexModel_AG, nImexModel_G, mImexModel_G, nTrans, qProp)
                 Else
                     Call processEclipseArgumentLine(zLine, toks1, nArgs, qProp)
                     If zKey = "EOS" Then
@@ -182,7 +182,7 @@ ErrorHandler:
                             i = 0
                             Do While i < nArgs
                                 i = i + 1
-                                ReDim zEOS(i - 1)
+                                ReDim Preserve zEOS(i - 1)
                                 ' This is a substring test, so any token containing "PR" maps to
                                 ' Peng-Robinson. Tokens without PR or SRK are kept as written and
                                 ' reported as unsupported.
@@ -201,8 +201,8 @@ ErrorHandler:
                                 End If
                                 'check the eos model of each region
                                 Dim k1 As Integer
-                                For k1 = 1 To nArgs - 1
-                                    If zEOS(k1 - 1) <> zEOS(nArgs - 1) Then
+                                For k1 = 1 To i - 1
+                                    If zEOS(k1 - 1) <> zEOS(i - 1) Then
                                         zMessage = "WARNING: GEM does not support different EOS models in multiple EOS regions."
                                         If Not qSilent_G Then MsgBox(zMessage)
                                         zOperator = "DEBUG"
