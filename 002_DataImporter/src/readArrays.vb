@@ -367,7 +367,7 @@ Err_Renamed:
             Exit Sub
         End If
 
-        nseg = total * 4
+        nseg = nData * 4
         System.Buffer.BlockCopy(sData, 0, sArray, 0, nseg)
         qOK = True
 
@@ -629,6 +629,9 @@ Err_Renamed:
             Exit Sub
         End If
 
+        If mvar_iRes <= 0 And NUMRES_G > 1 Then
+            iData = iData * NUMRES_G
+        End If
         readEclipseDoubleArray(iData, tFILETYPE, dArray, ip, qLocalFail)
         ArrayValueCount("COORD", iData, ip, qLocalFail)
         allocateCORNERDATA(qLocalFail)
@@ -779,6 +782,9 @@ Err_Renamed:
         iRes = getGridIndex(zGrid)
         getBoxLimits(iX, iXU, iY, iYU, iZ, iZU, qLocalFail)
         iData = ((iYU - iY + 1) + 1) * ((iXU - iX + 1) + 1) * 6
+        If mvar_iRes <= 0 And NUMRES_G > 1 Then
+            iData = iData * NUMRES_G
+        End If
         ReDim iArray(iData - 1)
         For iseg1 = 1 To iData
             iArray(iseg1 - 1) = tEGRIDArrayData_AG(nEGRIDArrayData_G - 1).sArray(iseg1 - 1)
