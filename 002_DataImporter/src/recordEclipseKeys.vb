@@ -74,6 +74,7 @@ Err_Renamed:
                     Exit For
                 End If
             Next
+            If i > nGrids_G Then Exit Sub
         End If
 
         Nx = vGrids_AG(1, i - 1)
@@ -294,7 +295,7 @@ Err_Renamed:
         qOK = False
         On Error GoTo Err_Renamed
         Dim qerror As Boolean
-        If zKey = "DUALPORO" Or zKey = "DUALPERM " Then
+        If zKey = "DUALPORO" Or zKey = "DUALPERM" Then
             Call parseDUALPORO(zKey, qerror)
         ElseIf zKey = "START" Then
             'YYYY MMM DD
