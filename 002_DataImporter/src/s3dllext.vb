@@ -91,7 +91,7 @@ L1:
 		If qSizeOK Then
 			
 			iBig = False
-			If (iPos * jPos * kPos) = 1 Then
+			If (iPos * jPos * kPos) = 1 And nSArr >= nI * nJ * nK Then
 				If iL = 1 Then
 					If iU = nI Then
 						If jL = 1 Then
@@ -308,11 +308,11 @@ L0:
 		
 		Dim i As Integer
 		Dim j As Integer
-		Dim ii As Integer
+		Dim ii As Long
 		Dim jRef As Integer
 		
 		Dim nArr As Integer
-		Dim lArrCheck As Integer
+		Dim lArrCheck As Long
 		Dim jSwap As Integer
 		
 		Dim qSame As Boolean
@@ -333,7 +333,7 @@ L0:
 		nArr = UBound(dArr) + 1
 		
 		jRef = (nArr \ 2) + 1
-		lArrCheck = nArr * nArr
+		lArrCheck = CLng(nArr) * nArr
 		
 		
 		If (UBound(iSorted) + 1 < nArr) Then
@@ -364,6 +364,7 @@ L0:
 				
 				If (nArr = 1) Then
 					iSorted(0) = jSwap
+					qOK = True
 					GoTo L0
 				End If
 				
@@ -597,8 +598,8 @@ L1:
 			End If
 			qOK = True
 		ElseIf (nArr = 1) Then 
-			iLow = xA(0)
-			iHigh = xA(0)
+			iLow = 1
+			iHigh = 1
 			qOK = True
 		End If
 		
