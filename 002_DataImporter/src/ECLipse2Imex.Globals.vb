@@ -296,9 +296,9 @@ ErrorHandler:
 
         On Error GoTo ErrorHandler
 
-        ' Twelve header lines fill indices 0 to 12 and BHP rows start at 13. For example, 10
-        ' flows, 3 GFR, 4 WFR and 2 ALQ values give 240 rows and an upper bound of 253.
-        ReDim _zImexOut(13 + _iRecordCounts(2) * _iRecordCounts(5) * _iRecordCounts(4) * _iRecordCounts(6))
+        ' Thirteen header lines fill indices 0 to 12 and BHP rows start at 13. For example, 10
+        ' flows, 3 GFR, 4 WFR and 2 ALQ values give 240 rows and an upper bound of 252.
+        ReDim _zImexOut(12 + _iRecordCounts(2) * _iRecordCounts(5) * _iRecordCounts(4) * _iRecordCounts(6))
 
         Dim iHour As Integer
         Dim sBhp As Double
@@ -425,12 +425,12 @@ ErrorHandler:
         Next
 
         'Ensuring more memory is set aside for temportart Imex Arrays
-        VFPTABLE(nVFPTABLE_G - 1).VFPLength = iImexOut + 1
+        VFPTABLE(nVFPTABLE_G - 1).VFPLength = iImexOut
         ' This is reached only after every section converted, so any earlier failure leaves the
         ' shared entry unchanged.
-        ReDim VFPTABLE(nVFPTABLE_G - 1).sVFP(iImexOut)
+        ReDim VFPTABLE(nVFPTABLE_G - 1).sVFP(iImexOut - 1)
 
-        For iLoop = 0 To iImexOut
+        For iLoop = 0 To iImexOut - 1
             VFPTABLE(nVFPTABLE_G - 1).sVFP(iLoop) = _zImexOut(iLoop)
         Next
 
