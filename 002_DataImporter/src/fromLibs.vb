@@ -663,6 +663,10 @@ ErrorHandler:
 
         qAskAboutWells_G = True
         qSortWellArrays_G = False
+        ' Decks are read and written with a period as the decimal separator and English month
+        ' names, whatever the machine's regional settings; new threads take the same culture.
+        System.Globalization.CultureInfo.DefaultThreadCurrentCulture = System.Globalization.CultureInfo.InvariantCulture
+        System.Threading.Thread.CurrentThread.CurrentCulture = System.Globalization.CultureInfo.InvariantCulture
         qOK = True
 
 ExitHere:
