@@ -23,6 +23,18 @@ Public Class TranslationTests
         Assert.Null(UnTranslatedReason("OIL"))
     End Sub
 
+    ''' <summary>On a machine whose culture writes a decimal comma, the deck still gets decimal points.</summary>
+    <Fact>
+    Public Sub DecimalPointUnderCommaCulture()
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Assert.Matches("\*POR \*ALL\s+12\*0\.25\s", TranslateText(Deck()))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
+
     ''' <summary>
     ''' The command line's silent path (-IN, -OUT, -SILENT, -NONULLS): DoTranslation writes the
     ''' deck, the debug log and the list, and no window opens. A keyword repeated in a section is

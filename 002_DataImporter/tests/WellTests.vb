@@ -23,6 +23,23 @@ Public Class WellTests
                       " 2 1 1 1.0", " 2 1 2 1.0", "*OPEN 'INJ1'", "*DATE 2020 3 1", "*SHUTIN 'PROD2'", "*TIME 70", "*TIME 90", "*STOP")
     End Sub
 
+    ''' <summary>GCONPROD with its action items defaulted gives the group a *GTARGET, not a *MAX.</summary>
+    <Fact>
+    Public Sub GroupRateControlIsATarget()
+        Dim dat As String = TranslateText(Deck("SCHEDULE", "WELSPECS" & vbLf & " 'P1' 'G1' 1 1 2000 'OIL' /" & vbLf & "/" & vbLf &
+                                                           "GCONPROD" & vbLf & " 'G1' 'GRAT' 2* 5000 /" & vbLf & "/"))
+        AssertInOrder(dat, "*GCONP 'G1'", "*GTARGET *STG  5000 *CONT")
+    End Sub
+
+    ''' <summary>VFPPROD gives a *PTUBE1 table in the run section, one BHP row per flow rate.</summary>
+    <Fact>
+    Public Sub ProductionTableReachesTheRunSection()
+        Dim dat As String = TranslateText(Deck("SCHEDULE", "VFPPROD" & vbLf & " 1 2000 OIL WCT GOR THP /" & vbLf & " 100 200 /" & vbLf & " 50 /" & vbLf &
+                                                           " 0 /" & vbLf & " 0 /" & vbLf & " 0 /" & vbLf & " 1 1 1 1 150 160 /"))
+        AssertInOrder(dat, "*RUN", "*PTUBE1 1", "*DEPTH 2000", "*OIL", "100 200", "*WHP", "5000", "*BHP", "1 1 1 1 15000", "2 1 1 1 16000")
+        Assert.Matches("2 1 1 1 16000\r?\n\S", dat)
+    End Sub
+
     ''' <summary>WELSPECL and COMPDATL in a CARFIN give refined-cell *PERF rows.</summary>
     <Fact>
     Public Sub LocalGridWellIsPerforatedInRefinedCells()
