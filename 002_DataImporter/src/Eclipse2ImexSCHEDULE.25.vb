@@ -126,8 +126,8 @@ Partial Module Eclipse2ImexSCHEDULE
                                 ' A phase shorter than three characters gives shorter prefixes,
                                 ' and an empty one gives none. The quote
                                 ' is kept, so "'RESV'" gives WellGrp "'R" and zTarget "'RE".
-                                WellGrp = Strings.Left(zValue(3), 2).Trim()
-                                zTarget = Strings.Left(zValue(3), 3).Trim()
+                                WellGrp = Left(zValue(3), 2).Trim()
+                                zTarget = Left(zValue(3), 3).Trim()
 
                                 ' O, W, G and L are tested before RE, so only a phase whose first
                                 ' letter is none of these becomes *BHF.

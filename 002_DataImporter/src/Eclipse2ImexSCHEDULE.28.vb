@@ -189,7 +189,7 @@ Partial Module Eclipse2ImexSCHEDULE
                                 If xInputStrings(2) = "BHP" Then
                                     zGroupOverride = ""
                                 Else
-                                    zGroupOverride = Strings.Left(xInputStrings(2), 4).Trim
+                                    zGroupOverride = Left(xInputStrings(2), 4).Trim
                                 End If
 
                             End If
