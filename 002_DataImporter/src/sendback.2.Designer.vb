@@ -1,4 +1,0 @@
-Partial Class sendback
-    Inherits System.Windows.Forms.Form
-
-End Class
