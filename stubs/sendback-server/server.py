@@ -1,6 +1,6 @@
 #!/usr/bin/env python3
 """Stand-in for the send-back and ping servers that DataImporter posts to (Sendback.vb,
-sendback.2.vb, frmUnTrans.vb). Those hosts cannot be reached here. This server listens on
+Sendback.Report.vb, frmUnTrans.vb). Those hosts cannot be reached here. This server listens on
 127.0.0.1 and accepts any path:
 
 - a multipart/form-data upload: the file part is kept, its MD5 is checked against the "md5"
