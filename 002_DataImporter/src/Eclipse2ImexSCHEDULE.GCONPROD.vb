@@ -274,8 +274,8 @@ Partial Module Eclipse2ImexSCHEDULE
                                     ' guide rate writes no *GUIDEP line.
                                     If Val(zImexValue) > 0 Then
                                         '
-                                        zLimit = zGroupNames(9).PadRight(3).Substring(0, 2).Trim
-                                        zTargetType = zGroupNames(9).PadRight(3).Substring(0, 3).Trim
+                                        zLimit = Left(zGroupNames(9), 2).Trim
+                                        zTargetType = Left(zGroupNames(9), 3).Trim
                                         '
                                         If InStr(1, zTargetType, "OI") > 0 Then
                                             '   oil guide rate 

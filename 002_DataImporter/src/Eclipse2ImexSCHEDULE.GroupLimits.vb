@@ -789,11 +789,11 @@ ErrorHandler:
                                     ' non-numeric guide rates therefore produce no *GUIDEP line.
                                     If Val(zSecondLine) > 0.0 Then
 
-                                        ' A positive guide rate takes its phase from column 9,
-                                        ' padded to three characters. The single-space default
-                                        ' matches no phase, so no *GUIDEP line is written.
-                                        zStatus = wRecord(9).PadRight(3).Substring(0, 2).Trim
-                                        zStatus3 = wRecord(9).PadRight(3).Substring(0, 3).Trim
+                                        ' A positive guide rate takes its phase from the first
+                                        ' characters of column 9. The single-space default matches
+                                        ' no phase, so no *GUIDEP line is written.
+                                        zStatus = Left(wRecord(9), 2).Trim
+                                        zStatus3 = Left(wRecord(9), 3).Trim
 
                                         ' OI and WA are matched on three characters so they are
                                         ' tested before the single-letter checks for G and L. The

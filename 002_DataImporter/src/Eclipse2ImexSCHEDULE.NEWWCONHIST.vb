@@ -209,14 +209,14 @@ Partial Module Eclipse2ImexSCHEDULE
                                 If CStr(zArray(2)) = "BHP" Then
                                     zWrk_Well2 = ""
                                 Else
-                                    zWrk_Well2 = zWrk3.Substring(0, Math.Min(4, zWrk3.Length)).Trim
+                                    zWrk_Well2 = Left(zWrk3, 4).Trim
                                 End If
                             Else
                                 zWrk1 = zArray(2).Substring(0, 2).Trim
                                 If CStr(zArray(2)) = "BHP" Then
                                     zWrk_Well2 = ""
                                 Else
-                                    zWrk_Well2 = zArray(2).Substring(0, Math.Min(4, zArray(2).Length)).Trim
+                                    zWrk_Well2 = Left(zArray(2), 4).Trim
                                 End If
                             End If
 
