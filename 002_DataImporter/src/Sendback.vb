@@ -305,11 +305,8 @@ Public Class sendback
     End Sub
 
     Private Sub sendback_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
-        Dim qok As Boolean
-        ' Closing the form always uploads the report unless the Send button already did, so
-        ' dismissing the dialog still sends it.
+        ' Only the Send button uploads the report; dismissing the dialog sends nothing.
         If qSendButton = True Then Exit Sub
-        SendbackSYVOLIA(qok)
         MsgBox("For further help about conversion, please contact conversion-support@vendor.example")
 
     End Sub
