@@ -448,6 +448,8 @@ Partial Module Eclipse2ImexSCHEDULE
                                     End Select
 
                                 Next 'next completion
+                                ' The next matching well converts the record's own factor again.
+                                aEDat(7 + JTW) = zD_kh
                                 ' When WellNameRoot returns False, only the first well in the list
                                 ' that matches the root is completed. Otherwise every matching
                                 ' well gets the same perforations.
@@ -820,9 +822,11 @@ L1:     Call DataImporterDebug("DEBUG", ErrorToString() & " in ECLipse2ImexSCHED
 
                                     Call UpdateNEWPerfList(zWell, zD_S, zD_Layer, zRow, aEDat(5 + JTW), aEDat(7 + JTW), aEDat(6 + JTW), aEDat(9 + JTW), zDir, zOptions, zGeometry, zPerfOpts, zRes, zD_Diam, zD_Open, zTurb, zLayer, "", "", "")
 
-                                    If Not qgrid Then Exit For
-
                                 Next
+
+                                ' The next matching well converts the record's own WI again.
+                                aEDat(7) = zWI
+                                If Not qgrid Then Exit For
 
                             End If
 

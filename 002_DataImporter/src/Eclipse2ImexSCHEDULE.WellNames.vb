@@ -9,7 +9,7 @@ Partial Module Eclipse2ImexSCHEDULE
         On Error GoTo LocalError
         zWell = vWellData_AG(0, iWell - 1)
         If qTrun Then
-            zTrun = zWell.Substring(0, nLeng).Trim
+            zTrun = Left(zWell, nLeng).Trim
         Else
             zTrun = zWell
         End If

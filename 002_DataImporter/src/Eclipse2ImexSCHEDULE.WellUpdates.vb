@@ -395,16 +395,17 @@ Err_Renamed:
                         zOperateType_AG(0, J - 1) = zType(0) & setWellName(zWellName)
                         zOperateType_AG(1, J - 1) = zType(1)
                         If (Not (String.IsNullOrEmpty(zType(2)))) Then
-                            ' If column 11 is False, the MODELSHUT text is replaced with an
-                            ' explicit *MODELSHUT name *OFF followed by *SHUTIN. zType is ByRef,
-                            ' so the caller sees the rewritten text.
-                            If (InStr(1, zType(2), "MODELSHUT") > 0) Then
+                            ' If column 11 is False, this well's MODELSHUT text is replaced with
+                            ' an explicit *MODELSHUT name *OFF followed by *SHUTIN. The caller's
+                            ' zType is left as it was for the other wells.
+                            Dim zState As String = zType(2)
+                            If (InStr(1, zState, "MODELSHUT") > 0) Then
                                 qModelshut = CBool(vWellData_AG(11, J - 1))
                                 If (Not (qModelshut)) Then
-                                    zType(2) = "*MODELSHUT " & setWellName(zWellName) & " *OFF" & Environment.NewLine & "*SHUTIN "
+                                    zState = "*MODELSHUT " & setWellName(zWellName) & " *OFF" & Environment.NewLine & "*SHUTIN "
                                 End If
                             End If
-                            zOperateType_AG(2, J - 1) = zType(2) & setWellName(zWellName)
+                            zOperateType_AG(2, J - 1) = zState & setWellName(zWellName)
                         End If
                     End If
                     zOperateWell_AG(J - 1) = zWellName
@@ -561,7 +562,7 @@ Err_Renamed:
 
     End Sub
 
-    Public Sub checkwellstatus(ByRef zWell As String, ByVal qModelshut As Boolean)
+    Public Sub checkwellstatus(ByRef zWell As String, ByRef qModelshut As Boolean)
         On Error GoTo Err_Renamed
 
         Dim Err_Renamed As Boolean
@@ -588,7 +589,7 @@ Err_Renamed:
                     qWell = True
                     K = I
                     zStatus = CStr(vWellData_AG(18, I - 1))
-                    qShut = CBool(vWellData_AG(11, nCount - 1))
+                    qShut = CBool(vWellData_AG(11, I - 1))
                     If ((InStr(1, zStatus, "ST") > 0) And qShut) Then
                         qModelshut = True
                     Else
