@@ -433,21 +433,21 @@ Err_Renamed:
 
                     ' Arguments 3 to 8 are the I, J and K box bounds. They are written to the
                     ' global box, so a line that omits them reuses the box left by earlier code.
-                    If nLineArgs >= 3 Then
+                    If nLineArgs >= 4 Then
                         If IsNumeric(zArr(2)) And IsNumeric(zArr(3)) Then
                             iboxXL_G = zArr(2)
                             iboxXU_G = zArr(3)
                         End If
 
                     End If
-                    If nLineArgs >= 4 Then
+                    If nLineArgs >= 6 Then
                         If IsNumeric(zArr(4)) And IsNumeric(zArr(5)) Then
                             iboxYL_G = zArr(4)
                             iboxYU_G = zArr(5)
                         End If
 
                     End If
-                    If nLineArgs >= 6 Then
+                    If nLineArgs >= 8 Then
                         If IsNumeric(zArr(6)) And IsNumeric(zArr(7)) Then
                             iboxZL_G = zArr(6)
                             iboxZU_G = zArr(7)
