@@ -1348,6 +1348,8 @@ ErrorHandler:
                             If (zGroup = zrootname) Then
 
                                 zGuide = ""
+                                ' The list is appended to, so each group starts it empty.
+                                nWells1 = 0
                                 Call getWellNamesInGroup(zrootname, zWells, nWells1, qPresent, qDebug)
 
                                 For iWell1 = 1 To nWells1
@@ -1361,7 +1363,8 @@ ErrorHandler:
 
                                 Next
 
-                                If (zGuide <> "") Then
+                                ' A defaulted lift gas rate sets no limit, so nothing is written.
+                                If (zGuide <> "" And IsNumeric(zArgEcl0(1))) Then
 
                                     zLine = "*GLIFT *RATE " + zGuide
 
