@@ -1,3 +1,4 @@
+Imports System.Text.RegularExpressions
 Imports Xunit
 
 Public Class WellTests
@@ -40,15 +41,43 @@ Public Class WellTests
         Assert.Matches("2 1 1 1 16000\r?\n\S", dat)
     End Sub
 
-    ''' <summary>WELSPECL and COMPDATL in a CARFIN give refined-cell *PERF rows.</summary>
+    ''' <summary>
+    ''' WELSPECL and COMPDATL in a CARFIN give refined-cell *PERF rows; an EQUALS there that gives
+    ''' only the I bounds sets its array on the refined block group.
+    ''' </summary>
     <Fact>
     Public Sub LocalGridWellIsPerforatedInRefinedCells()
         Dim dat As String = TranslateText(Deck("DISGAS", "LGR" & vbLf & " 1 100 /",
-                                               "NOECHO", "CARFIN" & vbLf & " 'LGR1' 1 2 1 1 1 2 4 2 4 /" & vbLf & "ENDFIN",
+                                               "NOECHO", "CARFIN" & vbLf & " 'LGR1' 1 2 1 1 1 2 4 2 4 /" & vbLf & "EQUALS" & vbLf & " 'PORO' 0.3 1 2 /" & vbLf & "/" & vbLf & "ENDFIN",
                                                "SCHEDULE", "WELSPECL" & vbLf & " 'P1' 'G1' 'LGR1' 2 1 2000 'OIL' /" & vbLf & "/" & vbLf &
                                                            "COMPDATL" & vbLf & " 'P1' 'LGR1' 2 1 1 2 'OPEN' /" & vbLf & "/" & vbLf &
                                                            "WCONPROD" & vbLf & " 'P1' 'OPEN' 'ORAT' 1000 4* 100 /" & vbLf & "/"))
-        AssertInOrder(dat, "*WELL 'P1' *ATTACHTO 'G1'", "*PERF *GEOA  'P1'", " 1 1 1 / 2 1 1 1.0", " 1 1 1 / 2 1 2 1.0", "*OPEN 'P1'")
+        AssertInOrder(dat, "*SBLOCKGROUP 'LGR1_EQUALS'", "*POR *SBG 'LGR1_EQUALS'", "2*0.3",
+                      "*WELL 'P1' *ATTACHTO 'G1'", "*PERF *GEOA  'P1'", " 1 1 1 / 2 1 1 1.0", " 1 1 1 / 2 1 2 1.0", "*OPEN 'P1'")
+    End Sub
+
+    ''' <summary>
+    ''' A name pattern reaches each matching well alone: each gets the record's own converted WI
+    ''' and its own model shut-in, and a shorter name that does not match gets nothing.
+    ''' </summary>
+    <Fact>
+    Public Sub PatternRecordsReachEachMatchingWell()
+        Dim dat As String = TranslateText(Deck("SCHEDULE",
+            "WELSPECS" & vbLf & " 'PROD1' 'G1' 1 1 2000 'OIL' 3* 'NO' /" & vbLf & " 'P3' 'G1' 3 1 2000 'OIL' /" & vbLf & " 'PROD2' 'G1' 2 1 2000 'OIL' /" & vbLf & "/" & vbLf &
+            "COMPDAT" & vbLf & " 'PROD*' 2* 1 1 'OPEN' 1* 1.5 /" & vbLf & "/" & vbLf &
+            "WCONHIST" & vbLf & " 'PROD*' 'STOP' 'ORAT' 100 /" & vbLf & "/"))
+        AssertInOrder(dat, "*PERF *WI  'PROD1'", " 1 1 1 175.91181", "*PERF *WI  'PROD2'", " 2 1 1 175.91181")
+        Assert.DoesNotMatch("\*PERF .*'P3'", dat)
+        Assert.Single(Regex.Matches(dat, "\*MODELSHUT 'PROD1' \*OFF"))
+    End Sub
+
+    ''' <summary>GLIFTOPT with a defaulted lift gas rate sets nothing; the records after it are translated.</summary>
+    <Fact>
+    Public Sub GasLiftAfterADefaultedRate()
+        Dim dat As String = TranslateText(Deck("SCHEDULE", "WELSPECS" & vbLf & " 'P1' 'G1' 1 1 2000 'OIL' /" & vbLf & " 'P2' 'G2' 2 1 2000 'OIL' /" & vbLf & "/" & vbLf &
+                                                           "GLIFTOPT" & vbLf & " 'G1' /" & vbLf & " 'G2' 5000 /" & vbLf & "/"))
+        AssertInOrder(dat, "*GLIFT *RATE 'P2'", "5000")
+        Assert.DoesNotContain("*GLIFT *RATE 'P1'", dat)
     End Sub
 
     ''' <summary>In dual porosity, COMPDAT layers of the lower half are fracture cells.</summary>
