@@ -28,8 +28,7 @@ Friend Class frmUnTrans
 
     Private Sub cmdExit_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdExit.Click
 
-        WriteFile((txtFile.Text))
-
+        ' The closed handler writes the list.
         Me.Close()
 
     End Sub
@@ -52,7 +51,7 @@ Friend Class frmUnTrans
 
         ' The count is the number of entries MakeList gave zList, its upper bound plus one.
         If nModelInfo_G > 0 Then
-            For i = 1 To nUnTransKeyWords_G + nModelInfo_G + Number_KeyWords_G + 7
+            For i = 1 To UBound(zList) + 1
                 PrintLine(iFile, zList(i - 1))
             Next i
         Else
@@ -93,8 +92,9 @@ Friend Class frmUnTrans
         ' C:\out\deck_SYVOLIA gives C:\out\deck_SYVOLIA.zip, with the copied files at the
         ' archive root.
         Dim zipsendFile As String = Sendbackfolder & ".zip"
-        ' CreateFromDirectory throws if the zip already exists; it is deleted only after a
-        ' successful upload.
+        ' CreateFromDirectory throws if the zip already exists, so one left by a failed upload is
+        ' deleted first.
+        If IO.File.Exists(zipsendFile) Then IO.File.Delete(zipsendFile)
         IO.Compression.ZipFile.CreateFromDirectory(Sendbackfolder, zipsendFile, IO.Compression.CompressionLevel.Optimal, False)
         ' The hash is taken before upload so the server can check the received archive.
         nvc.Add("md5", GetFileHash(zipsendFile))
@@ -259,14 +259,11 @@ Friend Class frmUnTrans
         zSectionIMEX = ""
         Dim zLine As String
 
+        ' The extension after the last dot, in any case, becomes "txt", as the .dbg name is made.
         If qSilent_G Then
-            ' Only ".dat" and ".DAT" are replaced, anywhere in the path; other casings keep their
-            ' extension.
-            zFileOut = zFileOut.Replace(".dat", ".txt")
-            zFileOut = zFileOut.Replace(".DAT", ".txt")
+            zFileOut = zFileOut.Substring(0, InStrRev(zFileOut, ".")) & "txt"
         Else
-            txtFile.Text = zFileOut.Replace(".dat", ".txt")
-            txtFile.Text = txtFile.Text.Replace(".DAT", ".txt")
+            txtFile.Text = zFileOut.Substring(0, InStrRev(zFileOut, ".")) & "txt"
         End If
         lenMaxKey = 0
 
@@ -337,7 +334,7 @@ Friend Class frmUnTrans
                 n = 32768
             Else
                 If nModelInfo_G > 0 Then
-                    n = nUnTransKeyWords_G + nModelInfo_G + Number_KeyWords_G + 7
+                    n = UBound(zList) + 1
                 Else
                     n = nUnTransKeyWords_G + 2
                 End If

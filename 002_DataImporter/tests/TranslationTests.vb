@@ -46,17 +46,7 @@ Public Class TranslationTests
         Directory.CreateDirectory(dir)
         Dim zIn As String = Path.Combine(dir, "CASE.DATA")
         File.WriteAllText(zIn, Deck("NUPCOL", " 4 /" & vbLf & "NUPCOL"))
-        StartBehindLicence()
-        qSilent_G = True : qSendback_G = False
-        Using form As New frmECL()
-            Dim flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
-            GetType(frmECL).GetField("zInFile", flags).SetValue(form, zIn)
-            GetType(frmECL).GetField("zOutFile", flags).SetValue(form, Path.Combine(dir, "CASE_imex.dat"))
-            GetType(frmECL).GetField("qNulls", flags).SetValue(form, False)
-            GetType(frmECL).GetField("qComments", flags).SetValue(form, True)
-            GetType(frmECL).GetMethod("DoTranslation", flags).Invoke(form, Nothing)
-            Assert.False(form.Visible)
-        End Using
+        SilentTranslation(zIn, Path.Combine(dir, "CASE_imex.dat"))
         Assert.Empty(System.Windows.Forms.Application.OpenForms)
         Assert.Contains("*RUN", File.ReadAllText(Path.Combine(dir, "CASE_imex.dat")))
         Assert.True(File.Exists(Path.Combine(dir, "CASE_imex.dbg")))
@@ -64,5 +54,35 @@ Public Class TranslationTests
         Assert.Single(Regex.Matches(list, "NUPCOL\s+RUNSPEC\s+UNKNOWN"))
         ' The list ends with every processed keyword, the last one included.
         Assert.EndsWith("END", list.TrimEnd())
+    End Sub
+
+    ''' <summary>
+    ''' A deck with no keywords still gets its list, ending with the model lines, and an output
+    ''' extension in mixed case gives the list its own .txt file beside the deck.
+    ''' </summary>
+    <Fact>
+    Public Sub ListOfADeckWithoutKeywords()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "di-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(dir)
+        Dim zIn As String = Path.Combine(dir, "CASE.DATA")
+        File.WriteAllText(zIn, "-- nothing yet" & vbLf)
+        SilentTranslation(zIn, Path.Combine(dir, "CASE_imex.Dat"))
+        Assert.Contains("*RUN", File.ReadAllText(Path.Combine(dir, "CASE_imex.Dat")))
+        Assert.EndsWith("TOTAL WELLS: 0", File.ReadAllText(Path.Combine(dir, "CASE_imex.txt")).TrimEnd())
+    End Sub
+
+    ''' <summary>Runs frmECL's DoTranslation as the command line's silent path does.</summary>
+    Private Sub SilentTranslation(zIn As String, zOut As String)
+        StartBehindLicence()
+        qSilent_G = True : qSendback_G = False
+        Using form As New frmECL()
+            Dim flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+            GetType(frmECL).GetField("zInFile", flags).SetValue(form, zIn)
+            GetType(frmECL).GetField("zOutFile", flags).SetValue(form, zOut)
+            GetType(frmECL).GetField("qNulls", flags).SetValue(form, False)
+            GetType(frmECL).GetField("qComments", flags).SetValue(form, True)
+            GetType(frmECL).GetMethod("DoTranslation", flags).Invoke(form, Nothing)
+            Assert.False(form.Visible)
+        End Using
     End Sub
 End Class
