@@ -408,7 +408,7 @@ Partial Module EclipseDictionary
         zonLoad = 1
         addToDictionary(zKeyword, zSectionName, zDataType, zDictionary_AG, NumKeyWords_G, qExists, zonLoad)
 
-        zKeyword = "GG2PR"
+        zKeyword = "GG3PR"
         zSectionName = "SUMMARY"
         zDataType = "E300"
         zonLoad = 1
