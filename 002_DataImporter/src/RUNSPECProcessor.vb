@@ -789,7 +789,8 @@ FaultHandler:
             nRunspec = nRunspec + 1
             zRunSpec(nRunspec - 1) = "FRICTION"
             nRunspec = nRunspec + 1
-            zRunSpec(nRunspec - 1) = zRecord20(1) & " /" 'number of nodes for pipeline pressure drop calculations
+            ' Record 20 holds no count of pipeline nodes, so FRICTION takes its defaults.
+            zRunSpec(nRunspec - 1) = "/"
         End If
 
         nRunspec = nRunspec + 1
