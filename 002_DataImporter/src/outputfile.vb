@@ -9,11 +9,10 @@ Module OutputFile
         Dim zExt As String = ""
         Dim zIncludeFIle As String = ""
         fromLibs.SplitFileName(zOutFile, zDrive, zPath, zName, zExt)
-        ' Unix names always keep the path, with backslashes turned to forward slashes, and never
-        ' carry the grid or property suffix.
+        ' Unix names always keep the path, with backslashes turned to forward slashes.
         If qUnix Then
             Dim zPath1 As String = zPath.Replace("\", "/")
-            zIncludeFIle = zPath1 + "/" + zName + "." + zInclude
+            zIncludeFIle = zPath1 + "/" + zName
         Else
             zIncludeFIle = ""
             If qFullPath Then
@@ -25,16 +24,16 @@ Module OutputFile
                 End If
             End If
             zIncludeFIle += zName
-            ' The GLOBAL grid adds no suffix. For name CASE, grid LGR1, property PORO and
-            ' extension inc the result is CASE_LGR1_PORO.inc.
-            If zGrid <> "GLOBAL" Then
-                zIncludeFIle += "_" + zGrid
-            End If
-            If Not String.IsNullOrEmpty(zProperty) Then
-                zIncludeFIle += "_" + zProperty
-            End If
-            zIncludeFIle += "." + zInclude
         End If
+        ' The GLOBAL grid adds no suffix. For name CASE, grid LGR1, property PORO and
+        ' extension inc the result is CASE_LGR1_PORO.inc.
+        If zGrid <> "GLOBAL" Then
+            zIncludeFIle += "_" + zGrid
+        End If
+        If Not String.IsNullOrEmpty(zProperty) Then
+            zIncludeFIle += "_" + zProperty
+        End If
+        zIncludeFIle += "." + zInclude
         ' The result is assigned only here, so any earlier error makes the function return
         ' Nothing.
         createIncludeFileName = zIncludeFIle
