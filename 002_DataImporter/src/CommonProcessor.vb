@@ -404,9 +404,7 @@ L1:
                             Call allocate3DSingleArray(nx, ny, nz, True, sUnDefGridValue_CG, sarr, qHaveGrid)
                             Call getProcessedArray(zKey, zGrid, iSect, iStopPos, sarr, qArrayFlag, qHaveGrid)
                             Call TranslateKeywordArray(zKey, zGrid, iSect, iStopPos, sarr, True, qmultbyHTotal, qHaveGrid)
-                            ' Returns at once, so keys after MULTPV in zKWords_AG are not handled
-                            ' by this call.
-                            Exit Sub
+                            Continue For
                         End If
                     End If
 
