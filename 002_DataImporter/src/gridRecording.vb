@@ -60,9 +60,10 @@ Module gridRecording
 
 
                 ' Reset on each line so that a line giving only the fault name sets the multiplier
-                ' to 1.
+                ' to 1, and a line giving no name sets none.
                 scalefactor = 1
                 zFaultName = ""
+                zFaultMult = ""
 
                 If nLineArgs > 0 Then
                     zFaultMult = zArr(0)
