@@ -465,16 +465,17 @@ ErrorHandler:
         ' A *CON 1 default is written first, then *MOD overrides the box with the array values.
         Call TransLateToken(0, 0, 0, zToken, zname, Btran, zName1, 7, i, ip, OK)
 
+        Dim iZL As Integer = iboxZL_G, iZU As Integer = iboxZU_G
         If QDPORO_G Then
             Dim iadd As Integer
             ' Integer division, e.g. NDIVIZ_G=10 gives 5: Z bound 7 becomes 2, bound 3 stays 3.
-            ' The global box bounds stay shifted after this call.
+            ' Copies are shifted, so the box keeps its bounds for the keywords after this one.
             iadd = NDIVIZ_G \ 2
-            If iboxZL_G > iadd Then iboxZL_G = iboxZL_G - iadd
-            If iboxZU_G > iadd Then iboxZU_G = iboxZU_G - iadd
+            If iZL > iadd Then iZL = iZL - iadd
+            If iZU > iadd Then iZU = iZU - iadd
         End If
-        zMultix = "*MOD " & iboxXL_G & ":" & iboxXU_G & " " & iboxYL_G & ":" & iboxYU_G & " " & iboxZL_G & ":" &
-             iboxZU_G & " *ARRAY"
+        zMultix = "*MOD " & iboxXL_G & ":" & iboxXU_G & " " & iboxYL_G & ":" & iboxYU_G & " " & iZL & ":" &
+             iZU & " *ARRAY"
 
         Call TransLateToken(0, 0, 0, zMultix, zname, Btran, zName1, 7, i, ip, OK)
 
