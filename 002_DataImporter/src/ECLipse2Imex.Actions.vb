@@ -145,7 +145,7 @@ Partial Module ECLipse2Imex
 
                 ' Comment lines can appear before the record without using up qSkip. They go to
                 ' the run output arrays, like the trigger lines.
-                Call TransLateCommentsToImex(qComments, k, k + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qDefault)
+                Call TransLateCommentsToImex(qComments, k + 1, k, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qDefault)
             Else
                 If qSkip Then
 

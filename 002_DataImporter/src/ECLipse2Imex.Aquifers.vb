@@ -92,7 +92,7 @@ Partial Module ECLipse2Imex
                 ElseIf (checkIfCommentLine(zLine) = True) Then
 
                     ' Comment lines are passed the keyword's start iXP0, not KK.
-                    Call TransLateCommentsToImex(qComments, iXP0, iXP0 + 1, zImexGrid_AG, nImexGrid_G, mImexGrid_G, nTrans,
+                    Call TransLateCommentsToImex(qComments, iXP0 + 1, iXP0, zImexGrid_AG, nImexGrid_G, mImexGrid_G, nTrans,
                                                  qTransLated)
 
                 Else
@@ -451,7 +451,7 @@ ErrorFound:
 
                 ElseIf (checkIfCommentLine(zLine) = True) Then
 
-                    Call TransLateCommentsToImex(qComments, iXP0, iXP0 + 1, zImexGrid_AG, nImexGrid_G, mImexGrid_G,
+                    Call TransLateCommentsToImex(qComments, iXP0 + 1, iXP0, zImexGrid_AG, nImexGrid_G, mImexGrid_G,
                                                  nTrans, qTransLated)
 
                 Else
@@ -623,7 +623,7 @@ ErrorFound:
 
                 ElseIf (checkIfCommentLine(zLine) = True) Then
 
-                    Call TransLateCommentsToImex(qComments, iXP0, iXP0 + 1, zImexGrid_AG, nImexGrid_G, mImexGrid_G,
+                    Call TransLateCommentsToImex(qComments, iXP0 + 1, iXP0, zImexGrid_AG, nImexGrid_G, mImexGrid_G,
                                                  nTrans, qTransLated)
 
                 Else

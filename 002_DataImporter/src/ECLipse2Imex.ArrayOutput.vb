@@ -57,7 +57,7 @@ Partial Module ECLipse2Imex
                 If checkIfCommentLine(zKey) Then
                     'Comment
                     'Move it to grid section
-                    TransLateCommentsToImex(qComments, i, i + 1, zImexGrid_AG, nImexGrid_G, mImexGrid_G, nTrans, qAxis)
+                    TransLateCommentsToImex(qComments, i + 1, i, zImexGrid_AG, nImexGrid_G, mImexGrid_G, nTrans, qAxis)
 
                 Else
                     'Process arguments on keyword line

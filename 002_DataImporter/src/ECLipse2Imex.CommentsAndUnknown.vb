@@ -299,7 +299,7 @@ Err_Renamed:
             For ii = iTEnd To iNums
                 zArgLine = zEclipse_AG(ii - 1)
                 If checkIfCommentLine(zArgLine) Then
-                    TransLateCommentsToImex(qComments, ii, ii + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qDebug)
+                    TransLateCommentsToImex(qComments, ii + 1, ii, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qDebug)
                 Else
                     getEclipseData.processEclipseArgumentLine(zArgLine, zVal, ireply, qDebug)
                     ' Only a line with a positive reply names a refinement. Its first value

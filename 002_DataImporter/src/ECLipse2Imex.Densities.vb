@@ -53,7 +53,7 @@ Partial Module ECLipse2Imex
 
                 zLine = zEclipse_AG(iLine1 - 1)
                 If checkIfCommentLine(zLine) Then
-                    Call TransLateCommentsToImex(qComments, iLine1, iLine1 + 1, zImexIO_AG, nImexIO_G, mImexIO_G, nTrans, qTrans)
+                    Call TransLateCommentsToImex(qComments, iLine1 + 1, iLine1, zImexIO_AG, nImexIO_G, mImexIO_G, nTrans, qTrans)
                 Else
                     Call processEclipseArgumentLine(zLine, zArgc, nArgc, qTrans)
 
@@ -267,7 +267,7 @@ ErrorHandler:
                 zLine = zEclipse_AG(iLine1 - 1)
                 If checkIfCommentLine(zLine) Then
                     'TransLate the comments into IMEX format
-                    Call TransLateCommentsToImex(qComments, iLine1, iLine1 + 1, zImexIO_AG, nImexIO_G, mImexIO_G, nTrans, qTrans)
+                    Call TransLateCommentsToImex(qComments, iLine1 + 1, iLine1, zImexIO_AG, nImexIO_G, mImexIO_G, nTrans, qTrans)
                 Else
 
                     'process un-commented data lines: grab and preserve arguments!
@@ -474,7 +474,7 @@ ErrorHandler:
                     zLine = zEclipse_AG(iLine - 1)
 
                     If checkIfCommentLine(zLine) Then
-                        Call TransLateCommentsToImex(qComments, iLine, iLine + 1, zImexGrid_AG, nImexGrid_G, mImexGrid_G, nTrans, qTrans)
+                        Call TransLateCommentsToImex(qComments, iLine + 1, iLine, zImexGrid_AG, nImexGrid_G, mImexGrid_G, nTrans, qTrans)
                     Else
 
                         If zLine = "/" Then

@@ -96,8 +96,8 @@ Partial Module ECLipse2Imex
                 If checkIfCommentLine(zLine) Then
                     'Transfer comment line to IMEX array
                     TransLateCommentsToImex(qComments,
-                                            i,
                                             i + 1,
+                                            i,
                                             zImexRun_AG,
                                             nImexRun_G,
                                             mImexRun_G,

@@ -120,7 +120,7 @@ Partial Module ECLipse2Imex
 
                         If checkIfCommentLine(zTemp) Then
 
-                            TransLateCommentsToImex(qComments, i, i + 1, zImexInitial_AG, nImexInitial_G, mImexInitial_G, nTrans, qKeyTranslated)
+                            TransLateCommentsToImex(qComments, i + 1, i, zImexInitial_AG, nImexInitial_G, mImexInitial_G, nTrans, qKeyTranslated)
 
                         Else
 
@@ -466,7 +466,7 @@ l_Error:
                 If zTemp <> "/" Then
 
                     If checkIfCommentLine(zTemp) Then
-                        TransLateCommentsToImex(qComments, i, i + 1, zImexIO_AG, nImexIO_G, mImexIO_G, nTrans, qKeyTranslated)
+                        TransLateCommentsToImex(qComments, i + 1, i, zImexIO_AG, nImexIO_G, mImexIO_G, nTrans, qKeyTranslated)
                     Else
 
                         zStr = zTemp
@@ -549,7 +549,7 @@ l_Error:
 
                 zEclLine = zEclipse_AG(i - 1)
 
-                Call TransLateCommentsToImex(qComments, i, i + 1, zImexGrid_AG, nImexGrid_G, mImexGrid_G, nTrans, qKeyTranslated)
+                Call TransLateCommentsToImex(qComments, i + 1, i, zImexGrid_AG, nImexGrid_G, mImexGrid_G, nTrans, qKeyTranslated)
 
             Next i
 
@@ -659,7 +659,7 @@ l_Error:
                 zline = zEclipse_AG(i - 1)
 
                 If checkIfCommentLine(zline) Then
-                    TransLateCommentsToImex(qComments, i, i + 1, zImexModel_AG, nImexModel_G, mImexModel_G, nTrans, qKeyTranslated)
+                    TransLateCommentsToImex(qComments, i + 1, i, zImexModel_AG, nImexModel_G, mImexModel_G, nTrans, qKeyTranslated)
                 Else
                     ' A lone "/" record copies the previous table. As the first record it leaves
                     ' table 1 at zero from ReDim.

@@ -42,7 +42,7 @@ Partial Module ECLipse2Imex
                     ' arguments.
                     If checkIfCommentLine(zLine) Then
                         'This is a comment line, so leave it for manual translation
-                        Call TransLateCommentsToImex(qComments, m, m + 1, zImexIO_AG, nImexIO_G, mImexIO_G, nTrans, iProblem)
+                        Call TransLateCommentsToImex(qComments, m + 1, m, zImexIO_AG, nImexIO_G, mImexIO_G, nTrans, iProblem)
                     Else
                         'Process numeric or Ascii line
                         Call processEclipseArgumentLine(zLine, zArgs, nTotalArgs, iProblem)

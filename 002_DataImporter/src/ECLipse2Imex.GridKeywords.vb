@@ -162,7 +162,7 @@ Err1:
                 ' seek if comments
 
                 If checkIfCommentLine(zItem) Then
-                    Call TransLateCommentsToImex(qComments, iLine, iLine + 1, zImexIO_AG, nImexIO_G, mImexIO_G, nTrans, qRecord)
+                    Call TransLateCommentsToImex(qComments, iLine + 1, iLine, zImexIO_AG, nImexIO_G, mImexIO_G, nTrans, qRecord)
 
                 Else
 
@@ -447,7 +447,7 @@ Err1:
             ' flagged as translated.
             If zKey = "/" Then
             ElseIf checkIfCommentLine(zKey) Then
-                Call TransLateCommentsToImex(qComments, iLine, iLine + 1, zImexGrid_AG, nImexGrid_G, mImexGrid_G, nTrans, qRecord)
+                Call TransLateCommentsToImex(qComments, iLine + 1, iLine, zImexGrid_AG, nImexGrid_G, mImexGrid_G, nTrans, qRecord)
             Else
 
                 ' Each data line must carry at least six words, the two cell triplets. Fewer words

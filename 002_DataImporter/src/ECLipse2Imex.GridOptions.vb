@@ -591,7 +591,7 @@ Err_Sub:
                 ' Empty lines are skipped without being flagged.
                 If String.IsNullOrEmpty(zNRec) = False Then
                     If checkIfCommentLine(zNRec) Then
-                        Call TransLateCommentsToImex(qComments, n1, n1 + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qDebugOn)
+                        Call TransLateCommentsToImex(qComments, n1 + 1, n1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qDebugOn)
                     Else
                         Call getEclipseData.processEclipseArgumentLine(zNRec, zOptionList, nVar, qDebugOn)
                         If nVar > 0 Then

@@ -77,7 +77,7 @@ Partial Module ECLipse2Imex
                 If Not String.IsNullOrEmpty(sPreviousKeyword) Then
 
                     If checkIfCommentLine(sPreviousKeyword) Then
-                        Call TransLateCommentsToImex(qComments, k, k + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qSucces)
+                        Call TransLateCommentsToImex(qComments, k + 1, k, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qSucces)
 
                     Else
 
@@ -363,7 +363,7 @@ PROC_ERR:
                 If Not String.IsNullOrEmpty(sPreviousKeyword) Then
 
                     If checkIfCommentLine(sPreviousKeyword) Then
-                        Call TransLateCommentsToImex(qComments, k, k + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qSucces)
+                        Call TransLateCommentsToImex(qComments, k + 1, k, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qSucces)
 
                     Else
 

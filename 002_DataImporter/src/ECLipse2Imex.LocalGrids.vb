@@ -119,7 +119,7 @@ Partial Module ECLipse2Imex
                     ' Comments are copied only in pass 2, so they are not written twice.
                     If checkIfCommentLine(zVariable) Then
                         If iPass = 2 Then
-                            Call TransLateCommentsToImex(qComments, l, l + 1, zImexGrid_AG, nImexGrid_G, mImexGrid_G, nTrans, qOK_L)
+                            Call TransLateCommentsToImex(qComments, l + 1, l, zImexGrid_AG, nImexGrid_G, mImexGrid_G, nTrans, qOK_L)
                         End If
                     Else 'not a comment
                         Select Case zVariable

@@ -356,7 +356,7 @@ L1:
 				If (Not String.IsNullOrEmpty(eclstring)) Then
 					If (checkIfCommentLine(eclstring)) Then
 						' The range ni to ni + 1 carries over only the current comment line.
-						TransLateCommentsToImex(qComments, ni, ni + 1, zImexRockFluid_AG, nImexRockFluid_G, mImexRockFluid_G, nTrans, qFound)
+						TransLateCommentsToImex(qComments, ni + 1, ni, zImexRockFluid_AG, nImexRockFluid_G, mImexRockFluid_G, nTrans, qFound)
 						Continue For
 					End If
 					getEclipseData.processEclipseArgumentLine(eclstring, eclarray, ncount, qFound)
@@ -434,7 +434,7 @@ L1:
 				eclstr = zEclipse_AG(ni - 1)
 				If (Not String.IsNullOrEmpty(eclstr)) Then
 					If (checkIfCommentLine(eclstr)) Then
-						TransLateCommentsToImex(qComments, ni, ni + 1, zImexRockFluid_AG, nImexRockFluid_G, mImexRockFluid_G, nTrans, qFound)
+						TransLateCommentsToImex(qComments, ni + 1, ni, zImexRockFluid_AG, nImexRockFluid_G, mImexRockFluid_G, nTrans, qFound)
 						Continue For
 					End If
 					getEclipseData.processEclipseArgumentLine(eclstr, zarray, ncount, qFound)

@@ -176,7 +176,7 @@ MyErrorHandler:
                     If (checkIfCommentLine(zLine)) Then
                         ' Comment lines here go to the run deck, while MINPV sends them to the
                         ' grid deck.
-                        Call TransLateCommentsToImex(qComments, i, i + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qProcessed)
+                        Call TransLateCommentsToImex(qComments, i + 1, i, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qProcessed)
                     Else
                         Call processEclipseArgumentline(zLine, zProps, nArg, qProcessed)
                         ' Lines without arguments are skipped and the loop continues, unlike

@@ -32,7 +32,7 @@ Partial Module ECLipse2Imex
                 zText = EclipseDictionaryGlobals.zEclipse_AG(i - 1)
 
                 If (checkIfCommentLine(zText)) Then
-                    TransLateCommentsToImex(qComments, i, i + 1, Ecl2ImexGlobals.zImexIO_AG,
+                    TransLateCommentsToImex(qComments, i + 1, i, Ecl2ImexGlobals.zImexIO_AG,
                                             Ecl2ImexGlobals.nImexIO_G, Ecl2ImexGlobals.mImexIO_G, nTrans, qVector)
                 ElseIf (zText = "/") Then
                     ' The terminator line is skipped without counting, so nVector numbers only

@@ -348,7 +348,7 @@ Exit_Section:
             '
             qC = checkIfCommentLine(zLine)
             If qC Then
-                Call TransLateCommentsToImex(qComments, j, j, zImexGrid_AG, nImexGrid_G, mImexGrid_G, nTrans, qFound)
+                Call TransLateCommentsToImex(qComments, j + 1, j, zImexGrid_AG, nImexGrid_G, mImexGrid_G, nTrans, qFound)
 
                 GoTo nextSearch
             End If
@@ -548,7 +548,7 @@ Exit_Section:
             '
             qC = checkIfCommentLine(zLine)
             If qC Then
-                Call TransLateCommentsToImex(qComments, jStart, jStart + 1, zImexGrid_AG, nImexGrid_G, mImexGrid_G, nTrans, qFound)
+                Call TransLateCommentsToImex(qComments, jStart + 1, jStart, zImexGrid_AG, nImexGrid_G, mImexGrid_G, nTrans, qFound)
 
                 GoTo nextSearch
             End If

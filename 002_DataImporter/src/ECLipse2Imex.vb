@@ -381,7 +381,7 @@ ErrorHandler:
                 ' Empty lines are skipped and are not flagged as translated.
                 If Not String.IsNullOrEmpty(zLineIn) Then
                     If checkIfCommentLine(zLineIn) Then
-                        TransLateCommentsToImex(qComments, iELine, iELine + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, calc)
+                        TransLateCommentsToImex(qComments, iELine + 1, iELine, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, calc)
                     Else
                         ' For a nested block, this finds the next ACTIONX or ACTIONR in the
                         ' keyword list after iPos and recurses. iPos is ByRef, so the caller sees

@@ -28,7 +28,7 @@ Partial Module Eclipse2ImexSCHEDULE
 
                 If (checkIfCommentLine(zLine) = True) Then
 
-                    Call TransLateCommentsToImex(qComments, n, (n + 1), zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, bOK)
+                    Call TransLateCommentsToImex(qComments, n + 1, n, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, bOK)
 
                 Else
 
@@ -115,7 +115,7 @@ ErrorHandler:
 
                 If (checkIfCommentLine(zLine) = True) Then
 
-                    Call TransLateCommentsToImex(qComments, n, (n + 1), zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qOK2)
+                    Call TransLateCommentsToImex(qComments, n + 1, n, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qOK2)
 
                 Else
 
@@ -273,7 +273,7 @@ ErrorHandler:
 
                 If (checkIfCommentLine(zLine) = True) Then
 
-                    Call TransLateCommentsToImex(qComments, n, (n + 1), zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, bOK)
+                    Call TransLateCommentsToImex(qComments, n + 1, n, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, bOK)
 
                 Else
 

@@ -112,7 +112,7 @@ Partial Module Eclipse2ImexSCHEDULE
                 zLine = zEclipse_AG(iLine - 1)
 
                 If checkIfCommentLine(zLine) Then
-                    Call TransLateCommentsToImex(qComments, iLine, iLine + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qErr)
+                    Call TransLateCommentsToImex(qComments, iLine + 1, iLine, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qErr)
                 Else
                     Call processEclipseArgumentLine(zLine, aDef, n2, qErr)
                     'n2 = no. data items on line
@@ -579,7 +579,7 @@ L1:     Call DataImporterDebug("DEBUG", ErrorToString() & " in ECLipse2ImexSCHED
                 zLine = zEclipse_AG(iLine - 1)
 
                 If checkIfCommentLine(zLine) Then
-                    Call TransLateCommentsToImex(qComments, iLine, iLine + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qErr)
+                    Call TransLateCommentsToImex(qComments, iLine + 1, iLine, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qErr)
                 Else
                     Call processEclipseArgumentLine(zLine, aDef, n2, qErr)
                     'n2 = no. data items on line

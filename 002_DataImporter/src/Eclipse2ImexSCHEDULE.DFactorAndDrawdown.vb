@@ -72,7 +72,7 @@ Partial Module Eclipse2ImexSCHEDULE
                 ' Comment lines are copied to the Imex run through TransLateCommentsToImex. All
                 ' other lines are flagged as translated, even when no well matched.
                 If checkIfCommentLine(sComment) Then
-                    TransLateCommentsToImex(qComments, nDepth, nDepth + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans,
+                    TransLateCommentsToImex(qComments, nDepth + 1, nDepth, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans,
                                             qError)
                 Else
 
@@ -327,7 +327,7 @@ Err_Renamed:
                 sComment = EclipseDictionaryGlobals.zEclipse_AG(nDepth - 1)
 
                 If checkIfCommentLine(sComment) Then
-                    TransLateCommentsToImex(qComments, nDepth, nDepth + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans,
+                    TransLateCommentsToImex(qComments, nDepth + 1, nDepth, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans,
                                             qError)
                 Else
 
@@ -461,7 +461,7 @@ Err_Renamed:
                 'If the first character in Argline is * disregard the line
                 qMatch = False
                 If checkIfCommentLine(sComment) Then
-                    TransLateCommentsToImex(qComments, nDepth, nDepth + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans,
+                    TransLateCommentsToImex(qComments, nDepth + 1, nDepth, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans,
                                             qError)
                 Else
 

@@ -38,7 +38,7 @@ Partial Module Eclipse2ImexSCHEDULE
                 ' Comment lines inside a table go to the rock-fluid output in place, keeping their
                 ' position among the data rows.
                 If (checkIfCommentLine(zLine)) Then
-                    TransLateCommentsToImex(qComments, i, i + 1, zImexRockFluid_AG,
+                    TransLateCommentsToImex(qComments, i + 1, i, zImexRockFluid_AG,
                                             nImexRockFluid_G, mImexRockFluid_G, nTrans, qTrans)
                 Else
                     ' A line starting with "/" closes the whole keyword, while a "/" later in a

@@ -255,7 +255,7 @@ ErrorHandler:
 
                 If checkIfCommentLine(zLine) Then
                     ' This comment line gets written to zImexRun_AG().
-                    Call TransLateCommentsToImex(qComments, nInc, nInc + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qOK1)
+                    Call TransLateCommentsToImex(qComments, nInc + 1, nInc, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qOK1)
                 Else
                     ' Here, we found a non - comment line.Process it.
                     Call getEclipseData.processEclipseArgumentLine(zLine, zVals, nArgs, qOK1)
@@ -407,7 +407,7 @@ ErrorHandler:
                 '
                 If checkIfCommentLine(zLine) Then
                     '   This comment line gets written to zImexRun_AG()
-                    Call TransLateCommentsToImex(qComments, nInc, nInc + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qOK1)
+                    Call TransLateCommentsToImex(qComments, nInc + 1, nInc, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qOK1)
                 Else
                     '   Here, we found a non - comment line.Process it.
                     '
@@ -646,7 +646,7 @@ ErrorHandler:
                 If checkIfCommentLine(zLine) Then
                     ' This line gets written to zImexRun_AG().
                     ' It sets qOKF, too.
-                    Call TransLateCommentsToImex(qComments, nInc, nInc + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qOKF)
+                    Call TransLateCommentsToImex(qComments, nInc + 1, nInc, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qOKF)
                 Else
                     ' nInc-th line is not a comment.
                     ' Process the line.

@@ -435,7 +435,7 @@ Wrapup:
                 If checkIfCommentLine(znam) Then
                     'Data line is a comment
 
-                    TransLateCommentsToImex(qComments, i, i + 1, zImexRun_AG, _
+                    TransLateCommentsToImex(qComments, i + 1, i, zImexRun_AG, _
                                             nImexRun_G, mImexRun_G, nTrans, qWWEFAC)
 
                 Else
@@ -573,7 +573,7 @@ ErrorHandler:
                 If checkIfCommentLine(znam) Then
                     'Data line is a comment
 
-                    TransLateCommentsToImex(qComments, i, i + 1, zImexRun_AG, _
+                    TransLateCommentsToImex(qComments, i + 1, i, zImexRun_AG, _
                                             nImexRun_G, mImexRun_G, nTrans, qWGEFAC)
 
                 Else

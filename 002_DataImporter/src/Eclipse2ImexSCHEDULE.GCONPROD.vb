@@ -112,7 +112,7 @@ Partial Module Eclipse2ImexSCHEDULE
                     '   Line is a comment on GCONPROD
                     '   convert to Imex 
 
-                    Call TransLateCommentsToImex(qComments, i, i + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qTodo)
+                    Call TransLateCommentsToImex(qComments, i + 1, i, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qTodo)
 
 
                 Else

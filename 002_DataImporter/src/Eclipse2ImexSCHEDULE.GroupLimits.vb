@@ -137,7 +137,7 @@ Partial Module Eclipse2ImexSCHEDULE
                 If (checkIfCommentLine(zString)) Then
                     ' Comment lines are handed over one line at a time, iLine to iLine + 1, and
                     ' are not parsed as data.
-                    Call TransLateCommentsToImex(qComments, iLine, (iLine + 1), zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qSuccess)
+                    Call TransLateCommentsToImex(qComments, iLine + 1, iLine, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qSuccess)
 
                 Else
                     Call processEclipseArgumentLine(zString, zOldRecord, nArgs, qSuccess)
@@ -471,7 +471,7 @@ ErrorHandler:
 
                 'Check for Comment line
                 If (checkIfCommentLine(zString)) Then
-                    Call TransLateCommentsToImex(qComments, iLine, (iLine + 1), zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qSuccess)
+                    Call TransLateCommentsToImex(qComments, iLine + 1, iLine, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qSuccess)
                 Else
                     Call processEclipseArgumentLine(zString, zOldRecord, nArgs, qSuccess)
 

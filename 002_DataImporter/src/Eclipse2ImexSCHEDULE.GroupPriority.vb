@@ -92,7 +92,7 @@ Partial Module Eclipse2ImexSCHEDULE
                 s = zEclipse_AG(nCount - 1)
                 ' Write comment.
                 If checkIfCommentLine(s) Then
-                    Call TransLateCommentsToImex(qComments, nCount, nCount + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qStat)
+                    Call TransLateCommentsToImex(qComments, nCount + 1, nCount, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qStat)
                     Continue For
                 End If
                 ' Process Eclipse argument line.
@@ -448,7 +448,7 @@ Err_Renamed:
                 If String.IsNullOrEmpty(s) Then Continue For
                 ' Write comment.
                 If checkIfCommentLine(s) Then
-                    Call TransLateCommentsToImex(qComments, nCount, nCount + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qStat)
+                    Call TransLateCommentsToImex(qComments, nCount + 1, nCount, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qStat)
                     Continue For
                 End If
 

@@ -69,7 +69,7 @@ Partial Module Eclipse2ImexSCHEDULE
                 If (checkIfCommentLine(KeyWordPhrase)) Then
                     ' Comment lines are copied one at a time (iLine to iLine + 1) so they keep
                     ' their place among the translated records.
-                    TransLateCommentsToImex(qComments, iLine, iLine + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qDecode)
+                    TransLateCommentsToImex(qComments, iLine + 1, iLine, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qDecode)
                 Else
 
                     processEclipseArgumentLine(KeyWordPhrase, keyWordTokens, nTokens, qDecode)
@@ -285,7 +285,7 @@ PROC_ERR:
                 KeyWord = zEclipse_AG(iLine - 1)
 
                 If (checkIfCommentLine(KeyWord)) Then
-                    TransLateCommentsToImex(qComments, iLine, iLine + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qDecode)
+                    TransLateCommentsToImex(qComments, iLine + 1, iLine, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qDecode)
                 Else
                     ' nHierarchy receives the token count here and is the loop bound below.
                     Call processEclipseArgumentLine(KeyWord, Tokens, nHierarchy, qDecode)
@@ -358,7 +358,7 @@ PROC_ERR:
 
 
                 If (checkIfCommentLine(KeyWord)) Then
-                    TransLateCommentsToImex(qComments, iLine, iLine + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qDecode)
+                    TransLateCommentsToImex(qComments, iLine + 1, iLine, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qDecode)
                 Else
                     Call processEclipseArgumentLine(KeyWord, Tokens, nHierarchy, qDecode)
 
@@ -459,7 +459,7 @@ PROC_ERR:
                 KeyWordPhrase = zEclipse_AG(iLine - 1)
 
                 If (checkIfCommentLine(KeyWordPhrase)) Then
-                    TransLateCommentsToImex(qComments, iLine, iLine + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qDecode)
+                    TransLateCommentsToImex(qComments, iLine + 1, iLine, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qDecode)
                 Else
 
                     processEclipseArgumentLine(KeyWordPhrase, keyWordTokens, nTokens, qDecode)

@@ -160,7 +160,7 @@ Partial Module Eclipse2ImexSCHEDULE
                 If Not String.IsNullOrEmpty(zWrk0) Then
                     If checkIfCommentLine(zWrk0) Then
                         ' Comment lines are passed through unchanged in meaning.
-                        TransLateCommentsToImex(qComments, i, i + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qSkip)
+                        TransLateCommentsToImex(qComments, i + 1, i, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qSkip)
                     Else
                         getEclipseData.processEclipseArgumentLine(zWrk0, zArrayI, in_, qSkip)
                         If in_ > 0 Then

@@ -129,7 +129,7 @@ Partial Module Eclipse2ImexSCHEDULE
                 ' zero-based.
                 zLine = zEclipse_AG(j - 1)
                 If checkIfCommentLine(zLine) Then
-                    Call TransLateCommentsToImex(qComments, j, j + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qFound)
+                    Call TransLateCommentsToImex(qComments, j + 1, j, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qFound)
                 Else
                     Call processEclipseArgumentLine(zLine, zArguments, nArguments, qFound)
 
@@ -540,7 +540,7 @@ Err_Renamed:
             For j = iEnd To nArgument
                 zLine = zEclipse_AG(j - 1)
                 If checkIfCommentLine(zLine) Then
-                    Call TransLateCommentsToImex(qComments, j, j + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qFound)
+                    Call TransLateCommentsToImex(qComments, j + 1, j, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qFound)
                 Else
                     ' A data line without the "/" terminator is not parsed; it is reported as a
                     ' syntax error instead.

@@ -109,7 +109,7 @@ Partial Module Eclipse2ImexSCHEDULE
                     'translate any comment lines
                     If checkIfCommentLine(zEclipseLine) Then
 
-                        TransLateCommentsToImex(qComments, iEcllLine, iEcllLine + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qDebug)
+                        TransLateCommentsToImex(qComments, iEcllLine + 1, iEcllLine, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qDebug)
 
                     Else
 

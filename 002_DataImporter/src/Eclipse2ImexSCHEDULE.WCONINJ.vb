@@ -96,7 +96,7 @@ Partial Module Eclipse2ImexSCHEDULE
                 ' jst and jnd count from 1, while zEclipse_AG is indexed from 0.
                 zLine = zEclipse_AG(j1 - 1)
                 If checkIfCommentLine(zLine) Then
-                    Call TransLateCommentsToImex(qComments, j1, j1 + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qLimit)
+                    Call TransLateCommentsToImex(qComments, j1 + 1, j1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qLimit)
                 Else
                     Call processEclipseArgumentLine(zLine, zArgs0, nArgs, qLimit)
                     If nArgs > 0 Then

@@ -96,7 +96,7 @@ Partial Module Eclipse2ImexSCHEDULE
                 If checkIfCommentLine(UnitLine) = True Then
 
                     ' Comment lines are passed through and are not flagged as translated here.
-                    TransLateCommentsToImex(qComments, iLine, iLine + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qOK1)
+                    TransLateCommentsToImex(qComments, iLine + 1, iLine, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qOK1)
 
                 Else ' translate the data into Imex - pattern matching
                     'update arguments

@@ -104,7 +104,7 @@ Partial Module Eclipse2ImexSCHEDULE
                 zDataLine = zEclipse_AG(i - 1)
                 If checkIfCommentLine(zDataLine) Then
                     'Found a comment - translate to *COMMENTS
-                    Call TransLateCommentsToImex(qComments, i, i + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qStatus)
+                    Call TransLateCommentsToImex(qComments, i + 1, i, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qStatus)
                 Else
                     Call processEclipseArgumentLine(zDataLine, sArguments, nArgs, qStatus)
                     If nArgs > 0 Then

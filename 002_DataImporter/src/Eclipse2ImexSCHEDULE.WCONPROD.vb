@@ -87,7 +87,7 @@ Partial Module Eclipse2ImexSCHEDULE
                 zArgument = zEclipse_AG(n - 1)
                 If Not String.IsNullOrEmpty(zArgument) Then
                     If checkIfCommentLine(zArgument) Then
-                        TransLateCommentsToImex(qComments, n, n + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qStatus)
+                        TransLateCommentsToImex(qComments, n + 1, n, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qStatus)
                     Else
                         getEclipseData.processEclipseArgumentLine(zArgument, zArguments, jArgs, qStatus)
                         If jArgs > 0 Then
@@ -402,7 +402,7 @@ L1:     DataImporterDebug("DEBUG", ErrorToString() & " in ECLipse2ImexSCHEDULE -
         For n = lArguStartIndex To lArguEndIndex
             zArgument = zEclipse_AG(n - 1)
             If checkIfCommentLine(zArgument) Then
-                TransLateCommentsToImex(qComments, n, n + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qStatus)
+                TransLateCommentsToImex(qComments, n + 1, n, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qStatus)
                 Continue For
             End If
             getEclipseData.processEclipseArgumentLine(zArgument, zArguments, iArguments, qStatus)
@@ -469,7 +469,7 @@ L1:     DataImporterDebug("DEBUG", ErrorToString() & " in ECLipse2ImexSCHEDULE -
             For n = lArguStartIndex To lArguEndIndex
                 zArgument = zEclipse_AG(n - 1)
                 If checkIfCommentLine(zArgument) Then
-                    TransLateCommentsToImex(qComments, n, n + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qStatus)
+                    TransLateCommentsToImex(qComments, n + 1, n, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qStatus)
                     Continue For
                 End If
                 ' Only slots 0 and 1 are read. They go to UpdateWellSeparator as read, with no
@@ -577,7 +577,7 @@ L1:     DataImporterDebug("DEBUG", ErrorToString() & " in ECLipse2ImexSCHEDULE -
             For n = lArguStartIndex To lArguEndIndex
                 zArgument = zEclipse_AG(n - 1)
                 If checkIfCommentLine(zArgument) Then
-                    TransLateCommentsToImex(qComments, n, n + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qStatus)
+                    TransLateCommentsToImex(qComments, n + 1, n, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qStatus)
                     Continue For
                 End If
                 getEclipseData.processEclipseArgumentLine(zArgument, zArguments, iArguments, qStatus)

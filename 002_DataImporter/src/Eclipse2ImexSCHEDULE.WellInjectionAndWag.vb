@@ -98,7 +98,7 @@ Partial Module Eclipse2ImexSCHEDULE
                 zInputLine = EclipseDictionaryGlobals.zEclipse_AG(iLine - 1)
                 'Look for comments
                 If checkIfCommentLine(zInputLine) Then
-                    TransLateCommentsToImex(qComments, iLine, iLine + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qError)
+                    TransLateCommentsToImex(qComments, iLine + 1, iLine, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qError)
                 Else
                     'Process the line
                     getEclipseData.processEclipseArgumentLine(zInputLine, zArgList, nArgs, qError)
@@ -489,7 +489,7 @@ Err_:
                 zInputLine = EclipseDictionaryGlobals.zEclipse_AG(iLine - 1)
 
                 If checkIfCommentLine(zInputLine) Then
-                    TransLateCommentsToImex(qComments, iLine, iLine + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qError)
+                    TransLateCommentsToImex(qComments, iLine + 1, iLine, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qError)
                 Else
                     'Process the line
                     Call getEclipseData.processEclipseArgumentLine(zInputLine, zArgList, nArgs, qError)
@@ -689,7 +689,7 @@ Err_:
 
                 If checkIfCommentLine(zInputLine) Then
 
-                    TransLateCommentsToImex(qComments, iLine, iLine + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qError)
+                    TransLateCommentsToImex(qComments, iLine + 1, iLine, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qError)
                 Else
 
                     Call getEclipseData.processEclipseArgumentLine(zInputLine, zArgList, nArgs, qError)

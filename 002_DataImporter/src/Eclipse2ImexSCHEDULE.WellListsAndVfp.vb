@@ -116,7 +116,7 @@ Partial Module Eclipse2ImexSCHEDULE
             ' Text is joined across lines, with a space between them, until a line with a slash
             ' completes the record. zEclipse_AG is zero-based while LINE counts from one.
             If (checkIfCommentLine(zEclipse_AG(LINE - 1))) Then
-                Call TransLateCommentsToImex(qComments, LINE, LINE + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qDebug)
+                Call TransLateCommentsToImex(qComments, LINE + 1, LINE, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qDebug)
 
             Else
                 zLine = zLine + " " + zEclipse_AG(LINE - 1)
@@ -420,7 +420,7 @@ ErrorHandler:
 
                 If (checkIfCommentLine(zLine)) Then
 
-                    Call TransLateCommentsToImex(qComments, LINE, LINE + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qDebug)
+                    Call TransLateCommentsToImex(qComments, LINE + 1, LINE, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qDebug)
 
                 Else
 
@@ -773,7 +773,7 @@ ErrorHandler:
 
 
                 If (checkIfCommentLine(zLine)) Then
-                    Call TransLateCommentsToImex(qComments, LINE, LINE + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qDebug)
+                    Call TransLateCommentsToImex(qComments, LINE + 1, LINE, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qDebug)
                 Else
 
                     Call getEclipseData.processEclipseArgumentLine(zLine, zArgEcl, nArgEcl, qDebug)
@@ -1326,7 +1326,7 @@ ErrorHandler:
 
 
                 If (checkIfCommentLine(zLine)) Then
-                    Call TransLateCommentsToImex(qComments, LINE, LINE + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qDebug)
+                    Call TransLateCommentsToImex(qComments, LINE + 1, LINE, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qDebug)
                 Else
 
                     Call getEclipseData.processEclipseArgumentLine(zLine, zArgEcl, nArgEcl, qDebug)

@@ -92,7 +92,7 @@ ErrorHandler:
                 ' so they are not flagged by this loop.
                 If (checkIfCommentLine(thisArgLine) = True) Then
 
-                    Call TransLateCommentsToImex(qComments, j, j + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qLine)
+                    Call TransLateCommentsToImex(qComments, j + 1, j, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qLine)
 
                     GoTo skip1
 
@@ -215,7 +215,7 @@ ErrorHandler:
 
                 If (checkIfCommentLine(thisLine) = True) Then
 
-                    Call TransLateCommentsToImex(qComments, j, j + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qLine)
+                    Call TransLateCommentsToImex(qComments, j + 1, j, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qLine)
 
                     GoTo skip1
 
@@ -330,7 +330,7 @@ ErrorHandler:
 
                 If (checkIfCommentLine(thisLine) = True) Then
 
-                    Call TransLateCommentsToImex(qComments, j, j + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qLine)
+                    Call TransLateCommentsToImex(qComments, j + 1, j, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qLine)
 
                     GoTo skip1
 
@@ -533,7 +533,7 @@ ErrorHandler:
 
                 If (checkIfCommentLine(thisLine) = True) Then
 
-                    Call TransLateCommentsToImex(qComments, j, j + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qLine)
+                    Call TransLateCommentsToImex(qComments, j + 1, j, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qLine)
 
                     GoTo skip1
 
@@ -706,7 +706,7 @@ ErrorHandler:
 
                 If (checkIfCommentLine(thisArgLine) = True) Then
 
-                    Call TransLateCommentsToImex(qComments, j, j + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qLine)
+                    Call TransLateCommentsToImex(qComments, j + 1, j, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qLine)
 
                     GoTo skip1
 

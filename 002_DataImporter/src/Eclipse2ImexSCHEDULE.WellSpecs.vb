@@ -40,7 +40,7 @@ Partial Module Eclipse2ImexSCHEDULE
             For nInc = n_aa To nLast
                 zLine = zEclipse_AG(nInc - 1)
                 If checkIfCommentLine(zLine) Then
-                    Call TransLateCommentsToImex(qComments, nInc, nInc + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qOKF)
+                    Call TransLateCommentsToImex(qComments, nInc + 1, nInc, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qOKF)
                 Else
                     Call getEclipseData.processEclipseArgumentLine(zLine, zArgs, nArgs, qOKF)
                     If (nArgs > 0) Then
@@ -131,7 +131,7 @@ ErrorHandler:
             For nInc = n_aa To nLast
                 zLine = zEclipse_AG(nInc - 1)
                 If checkIfCommentLine(zLine) Then
-                    Call TransLateCommentsToImex(qComments, nInc, nInc + 1, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qOKF)
+                    Call TransLateCommentsToImex(qComments, nInc + 1, nInc, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qOKF)
                 Else
                     Call getEclipseData.processEclipseArgumentLine(zLine, zArgs, nArgs, qOKF)
                     If (nArgs > 0) Then

@@ -80,7 +80,7 @@ Partial Module Eclipse2ImexSCHEDULE
 
                 If checkIfCommentLine(aLine) Then
 
-                    TransLateCommentsToImex(qComments, n, (n + 1), zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qArg)
+                    TransLateCommentsToImex(qComments, n + 1, n, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qArg)
 
                 Else
 
@@ -317,7 +317,7 @@ Err_Renamed:
                 'Test For Comments
                 If checkIfCommentLine(xLine) Then
 
-                    TransLateCommentsToImex(qComments, n, (n + 1), zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qArg)
+                    TransLateCommentsToImex(qComments, n + 1, n, zImexRun_AG, nImexRun_G, mImexRun_G, nTrans, qArg)
 
                 Else
 

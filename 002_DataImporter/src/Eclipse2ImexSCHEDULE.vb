@@ -89,7 +89,7 @@ Partial Module Eclipse2ImexSCHEDULE
                 If ECLipse2Imex.checkIfCommentLine(MyString) = True Then
 
                     ECLipse2Imex.TransLateCommentsToImex(qComments,
-                                                         i, i + 1,
+                                                         i + 1, i,
                                                          zImexRun_AG,
                                                          nImexRun_G,
                                                          mImexRun_G,
@@ -309,7 +309,7 @@ errHandler:
                 If ECLipse2Imex.checkIfCommentLine(MyString) = True Then
 
                     ECLipse2Imex.TransLateCommentsToImex(qComments,
-                                                         i, i + 1,
+                                                         i + 1, i,
                                                          zImexRun_AG,
                                                          nImexRun_G,
                                                          mImexRun_G,
@@ -435,7 +435,7 @@ errHandler:
                 '*** **********************************************************************
                 If ECLipse2Imex.checkIfCommentLine(MyString) = True Then
 
-                    ECLipse2Imex.TransLateCommentsToImex(qComments, i, i + 1,
+                    ECLipse2Imex.TransLateCommentsToImex(qComments, i + 1, i,
                                                          zImexRun_AG,
                                                          nImexRun_G,
                                                          mImexRun_G,
@@ -576,7 +576,7 @@ errHandler:
                 If ECLipse2Imex.checkIfCommentLine(MyString) = True Then
 
                     ECLipse2Imex.TransLateCommentsToImex(qComments,
-                                                         i, i + 1,
+                                                         i + 1, i,
                                                          zImexRun_AG,
                                                          nImexRun_G,
                                                          mImexRun_G,
@@ -804,7 +804,7 @@ errHandler:
 
                 If ECLipse2Imex.checkIfCommentLine(MyString) = True Then
 
-                    ECLipse2Imex.TransLateCommentsToImex(qComments, i, i + 1,
+                    ECLipse2Imex.TransLateCommentsToImex(qComments, i + 1, i,
                                                          zImexRun_AG,
                                                          nImexRun_G,
                                                          mImexRun_G,

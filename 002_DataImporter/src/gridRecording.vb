@@ -425,7 +425,7 @@ Err_Renamed:
                 ' and reading continues to nLine.
                 If Not (zkeyword.Substring(0, 1) = "/") Then
                     If ECLipse2Imex.checkIfCommentLine(zkeyword) Then
-                        Call ECLipse2Imex.TransLateCommentsToImex(qComments, loopline, loopline + 1, zImexGrid_AG, nImexGrid_G, mImexGrid_G, nTrans, qError)
+                        Call ECLipse2Imex.TransLateCommentsToImex(qComments, loopline + 1, loopline, zImexGrid_AG, nImexGrid_G, mImexGrid_G, nTrans, qError)
                         GoTo NextLine
                     End If
 

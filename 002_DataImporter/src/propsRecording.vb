@@ -173,7 +173,7 @@ ErrorHandler:
                 ' A lone "/" ends the record and carries no arguments.
                 If zLine = "/" Then GoTo nextK
                 If checkIfCommentLine(zLine) Then
-                    Call TransLateCommentsToImex(qComments, k, k + 1, zImexModel_AG, nImexModel_G, mImexModel_G, nTrans, qProp)
+                    Call TransLateCommentsToImex(qComments, k + 1, k, zImexModel_AG, nImexModel_G, mImexModel_G, nTrans, qProp)
                 Else
                     Call processEclipseArgumentLine(zLine, toks1, nArgs, qProp)
                     If zKey = "EOS" Then

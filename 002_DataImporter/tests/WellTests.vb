@@ -5,12 +5,13 @@ Public Class WellTests
     ''' <summary>
     ''' Two producers (completed through a name pattern with defaulted I and J) and an injector:
     ''' each *WELL, its *OPERATE and *MONITOR lines and *PERF rows with the deck's cells before
-    ''' the next time card, then the shut-in and the later time cards in order.
+    ''' the next time card, then the shut-in and the later time cards in order; a comment among
+    ''' the records is kept.
     ''' </summary>
     <Fact>
     Public Sub WellsReachTheRunSection()
         Dim dat As String = TranslateText(Deck("SCHEDULE",
-            "WELSPECS" & vbLf & " 'PROD1' 'G1' 1 1 2000 'OIL' /" & vbLf & " 'PROD2' 'G1' 3 2 1* 'OIL' /" & vbLf & " 'INJ1' 'G2' 2 1 2000 'WATER' /" & vbLf & "/" & vbLf &
+            "WELSPECS" & vbLf & " 'PROD1' 'G1' 1 1 2000 'OIL' /" & vbLf & " 'PROD2' 'G1' 3 2 1* 'OIL' /" & vbLf & "-- the injector" & vbLf & " 'INJ1' 'G2' 2 1 2000 'WATER' /" & vbLf & "/" & vbLf &
             "COMPDAT" & vbLf & " 'PROD*' 2* 1 2 'OPEN' 1* 1* 0.2 /" & vbLf & " 'INJ1' 2 1 1 2 'OPEN' 1* 1* 0.2 /" & vbLf & "/" & vbLf &
             "WCONPROD" & vbLf & " 'PROD1' 'OPEN' 'ORAT' 1000 4* 100 /" & vbLf & " 'PROD2' 'OPEN' 'ORAT' 800 4* 100 /" & vbLf & "/" & vbLf &
             "WCONINJE" & vbLf & " 'INJ1' 'WATER' 'OPEN' 'RATE' 1500 1* 400 /" & vbLf & "/" & vbLf &
@@ -22,6 +23,8 @@ Public Class WellTests
                       "*PERF *GEOA  'PROD1'", " 1 1 1 1.0", " 1 1 2 1.0", "*OPEN 'PROD1'",
                       "*PRODUCER 'PROD2'", " 3 2 1 1.0", " 3 2 2 1.0", "*INJECTOR *MOBWEIGHT 'INJ1'", "*INCOMP *WATER", "*OPERATE *MAX *STW 1500",
                       " 2 1 1 1.0", " 2 1 2 1.0", "*OPEN 'INJ1'", "*DATE 2020 3 1", "*SHUTIN 'PROD2'", "*TIME 70", "*TIME 90", "*STOP")
+        ' A comment among a keyword's records is kept.
+        Assert.Contains("** the injector", dat)
     End Sub
 
     ''' <summary>GCONPROD with its action items defaulted gives the group a *GTARGET, not a *MAX.</summary>
