@@ -42,11 +42,7 @@ Public Class TranslationTests
     ''' </summary>
     <Fact>
     Public Sub SilentCommandLineWritesDeckLogAndList()
-        Dim dir As String = Path.Combine(Path.GetTempPath(), "di-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(dir)
-        Dim zIn As String = Path.Combine(dir, "CASE.DATA")
-        File.WriteAllText(zIn, Deck("NUPCOL", " 4 /" & vbLf & "NUPCOL"))
-        SilentTranslation(zIn, Path.Combine(dir, "CASE_imex.dat"))
+        Dim dir As String = SilentTranslation(Deck("NUPCOL", " 4 /" & vbLf & "NUPCOL"), "CASE_imex.dat")
         Assert.Empty(System.Windows.Forms.Application.OpenForms)
         Assert.Contains("*RUN", File.ReadAllText(Path.Combine(dir, "CASE_imex.dat")))
         Assert.True(File.Exists(Path.Combine(dir, "CASE_imex.dbg")))
@@ -62,27 +58,31 @@ Public Class TranslationTests
     ''' </summary>
     <Fact>
     Public Sub ListOfADeckWithoutKeywords()
-        Dim dir As String = Path.Combine(Path.GetTempPath(), "di-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(dir)
-        Dim zIn As String = Path.Combine(dir, "CASE.DATA")
-        File.WriteAllText(zIn, "-- nothing yet" & vbLf)
-        SilentTranslation(zIn, Path.Combine(dir, "CASE_imex.Dat"))
+        Dim dir As String = SilentTranslation("-- nothing yet" & vbLf, "CASE_imex.Dat")
         Assert.Contains("*RUN", File.ReadAllText(Path.Combine(dir, "CASE_imex.Dat")))
         Assert.EndsWith("TOTAL WELLS: 0", File.ReadAllText(Path.Combine(dir, "CASE_imex.txt")).TrimEnd())
     End Sub
 
-    ''' <summary>Runs frmECL's DoTranslation as the command line's silent path does.</summary>
-    Private Sub SilentTranslation(zIn As String, zOut As String)
+    ''' <summary>
+    ''' Writes the deck as CASE.DATA in a new folder and runs frmECL's DoTranslation on it as the
+    ''' command line's silent path does; returns the folder.
+    ''' </summary>
+    Private Function SilentTranslation(deckText As String, outName As String) As String
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "di-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(dir)
+        Dim zIn As String = Path.Combine(dir, "CASE.DATA")
+        File.WriteAllText(zIn, deckText)
         StartBehindLicence()
         qSilent_G = True : qSendback_G = False
         Using form As New frmECL()
             Dim flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
             GetType(frmECL).GetField("zInFile", flags).SetValue(form, zIn)
-            GetType(frmECL).GetField("zOutFile", flags).SetValue(form, zOut)
+            GetType(frmECL).GetField("zOutFile", flags).SetValue(form, Path.Combine(dir, outName))
             GetType(frmECL).GetField("qNulls", flags).SetValue(form, False)
             GetType(frmECL).GetField("qComments", flags).SetValue(form, True)
             GetType(frmECL).GetMethod("DoTranslation", flags).Invoke(form, Nothing)
             Assert.False(form.Visible)
         End Using
-    End Sub
+        Return dir
+    End Function
 End Class
