@@ -36,8 +36,8 @@ Public Class sendback
         Dim qok As Boolean
         SendbackSYVOLIA(qok)
         MsgBox("For further help about conversion, please contact conversion-support@vendor.example")
-        ' Set before Me.Close() so the FormClosing handler sees it and does not upload a second
-        ' time.
+        ' Set before Me.Close() so the FormClosing handler sees it and does not show the help
+        ' address a second time.
         qSendButton = True
         Me.Close()
     End Sub
